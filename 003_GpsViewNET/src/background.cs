@@ -1,0 +1,7 @@
+using GpsToolsNET;
+using GpsShapeNET;
+using System.Windows.Forms;
+
+namespace GpsViewNET
+{
+}

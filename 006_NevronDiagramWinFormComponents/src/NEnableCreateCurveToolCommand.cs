@@ -1,0 +1,59 @@
+using Nevron.Diagram.WinForm.Components;
+
+namespace Nevron.Diagram.WinForm.Components
+{
+	/// <summary>
+	/// Check command that makes the curve creation tool the only enabled tool.
+	/// </summary>
+	public class NEnableCreateCurveToolCommand : NDiagramCheckButtonCommand
+	{
+		public NEnableCreateCurveToolCommand():
+			base(5,74,"Curve tool","Curve tool")
+		{
+		}
+		
+		#region Public Overrides
+		public override bool Enabled
+		{
+			get
+			{
+				if(this.m_View == null || this.m_View.m_View == null)
+					return false;
+
+				return true;
+			}
+		}
+		
+		public override bool Checked
+		{
+			get
+			{
+				if(this.m_View == null)
+					return false;
+
+				NDrawingView view = this.m_View.m_View;
+				
+				if(view == null)
+					return false;
+				
+				// Checked only while the curve tool is enabled.
+				return view.Controller.Tools.IsToolEnabled(NDWFR.ToolCreateCurve);
+			}
+		}
+		
+		public override void Execute()
+		{
+			if(this.m_View == null)
+				return;
+
+			NDrawingView view = this.m_View.m_View;
+			
+			if(view == null)
+				return;
+			
+			view.Controller.Tools.SingleEnableTool(NDWFR.ToolCreateCurve);
+		}
+		
+		#endregion
+	}
+}

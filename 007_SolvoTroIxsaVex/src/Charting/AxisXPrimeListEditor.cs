@@ -1,0 +1,94 @@
+using System;
+
+namespace SolvoTro.IxsaVex.Charting 
+{
+  /// <summary>
+  /// This class is a customized editor associated with the
+  /// AxisXPrimeList collection
+  /// </summary>
+	public class AxisXPrimeListEditor : AxisTypeListEditorBase {
+		public AxisXPrimeListEditor(Type type) : base(type) 
+		{
+			// must specify this
+			types = new Type[] {typeof(AxisTypeListBase)};
+
+		}
+
+		/// <summary>
+		/// Builds a new secondary horizontal axis for the collection editor, seeded with the grid's
+		/// own secondary horizontal axis settings so an added axis matches the existing one.
+		/// </summary>
+		protected override object CreateInstance(Type itemType) 
+		{
+			AxisXPrime axis = new AxisXPrime();
+
+      try
+      {
+        // Any failure while reading the grid axis, such as a missing chart or grid, is swallowed
+        // and leaves the rest of the properties at the constructor defaults.
+        AxisXPrime gridAxis = chart.Grid.AxisXPrime;
+
+        axis.AxisLabelGenerator = gridAxis.AxisLabelGenerator;
+        axis.AxisMode = gridAxis.AxisMode;
+        axis.AxisPosition = gridAxis.AxisPosition;
+        axis.AxisScale = gridAxis.AxisScale;
+        axis.Color = gridAxis.Color;
+        axis.DateMaxAxisValueUser = gridAxis.DateMaxAxisValueUser;
+        axis.DateMinAxisValueUser = gridAxis.DateMinAxisValueUser;
+        axis.DisplayOriginLine = gridAxis.DisplayOriginLine;
+        // Grid line, label and origin line settings are copied member by member, so the new axis
+        // gets its own property objects instead of sharing the grid axis's.
+        axis.GridLineProperties.Color = gridAxis.GridLineProperties.Color;
+        axis.GridLineProperties.DashPattern = gridAxis.GridLineProperties.DashPattern;
+        axis.GridLineProperties.DashStyle = gridAxis.GridLineProperties.DashStyle;
+        axis.GridLineProperties.Thickness = gridAxis.GridLineProperties.Thickness;
+        axis.GridLineProperties.Transparency = gridAxis.GridLineProperties.Transparency;
+        axis.GridLinesOn = gridAxis.GridLinesOn;
+        axis.IsActive = gridAxis.IsActive;
+        axis.IsGapAligned = gridAxis.IsGapAligned;
+        axis.LabelFormatMask = gridAxis.LabelFormatMask;
+        axis.LabelOffset = gridAxis.LabelOffset;
+
+        axis.LabelProperties.Color = gridAxis.LabelProperties.Color;
+        axis.LabelProperties.DrawShadow = gridAxis.LabelProperties.DrawShadow;
+        axis.LabelProperties.Font = gridAxis.LabelProperties.Font;
+        axis.LabelProperties.HorizontalAlignment = gridAxis.LabelProperties.HorizontalAlignment;
+        axis.LabelProperties.RotateAngle = gridAxis.LabelProperties.RotateAngle;
+        axis.LabelProperties.TextRenderingMode = gridAxis.LabelProperties.TextRenderingMode;
+        axis.LabelProperties.TextTransparency = gridAxis.LabelProperties.TextTransparency;
+        axis.LabelProperties.TextTrimmingMode = gridAxis.LabelProperties.TextTrimmingMode;
+        axis.LabelProperties.VerticalAlignment = gridAxis.LabelProperties.VerticalAlignment;
+
+        axis.LabelSeries = gridAxis.LabelSeries;
+        axis.LineWidth = gridAxis.LineWidth;
+        axis.MajorTickCount = gridAxis.MajorTickCount;
+        axis.MajorTickGenerator = gridAxis.MajorTickGenerator;
+        axis.MajorTickInterval = gridAxis.MajorTickInterval;
+        axis.MaxAxisValueUser = gridAxis.MaxAxisValueUser;
+        axis.MaxDisplayedLabelChars = gridAxis.MaxDisplayedLabelChars;
+        axis.MinAxisValueUser = gridAxis.MinAxisValueUser;
+        // Reads the minorTicks field directly instead of a property.
+        axis.MinorTicks = gridAxis.minorTicks;
+        axis.Offset = gridAxis.Offset;
+        axis.OriginLine.Color = gridAxis.OriginLine.Color;
+        axis.OriginLine.DashPattern = gridAxis.OriginLine.DashPattern;
+        axis.OriginLine.DashStyle = gridAxis.OriginLine.DashStyle;
+        axis.OriginLine.Thickness = gridAxis.OriginLine.Thickness;
+        axis.OriginLine.Transparency = gridAxis.OriginLine.Transparency;
+        axis.ReverseValueDirection = gridAxis.ReverseValueDirection;
+        axis.TickDrawStyle = gridAxis.TickDrawStyle;
+        axis.TickMode = gridAxis.TickMode;
+        axis.TickSize = gridAxis.TickSize;
+
+      }
+      catch (Exception)
+      {
+      }
+      
+
+			// Always returns an axis, even when copying stopped partway.
+			return axis;
+		}
+	}
+
+}

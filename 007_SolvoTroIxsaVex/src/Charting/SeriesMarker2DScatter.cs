@@ -1,0 +1,131 @@
+using System; // for Exceptions
+using System.Drawing; // for PointF
+using System.Collections; // for ArrayList
+using System.Windows.Forms; // for PaintEventArgs
+
+namespace SolvoTro.IxsaVex.Charting {
+
+	// Scatter Marker
+
+	/// <summary>
+	/// This is a 2D linear marker for the scatter chart type. A marker consists of one 
+	/// or more Drawing objects that are positioned relative to the grid and axes. 
+	/// Scatter maps do not by default connect any of its points with lines.
+	/// </summary>
+	public class SeriesMarker2DScatter : SeriesMarker2DLinear {
+		/// <summary>
+		/// This creates a 2D linear marker for the scatter chart type.
+		/// </summary>
+		/// <param name="grid">This is a Grid object that is used by this series.</param>
+		/// <param name="wrapper">This is a SeriesDrawingScatter object that this marker is associated with.</param>
+		/// <param name="axisMap">This is the hashtable that maps axis types to axis objects.</param>
+		public SeriesMarker2DScatter (Grid grid, SeriesDrawing wrapper, Hashtable axisMap): 
+			base (grid, wrapper, axisMap)
+		{
+		}
+		
+		// This method overrides its counterpart in the parent class
+		/// <summary>
+		/// This method generates all of the drawing objects that are used by this marker. 
+		/// If the chart uses zooming, this method will only generate markers for the data that 
+		/// is currently being displayed.
+		/// </summary>
+		/// <param name="startDataPoint">This is the starting data point index in sorted order.</param>
+		/// <param name="endDataPoint">This is the ending data point index in sorted order.</param>
+
+		public override void GenerateDrawingObjects (int startDataPoint, int endDataPoint) 
+		{  
+			  // protect against exceptions and crashes
+			  try 
+			  {
+
+				// local space for holding calculated marker point
+				PointF pos = new PointF ();
+				
+				// the previous scatter marker
+				Marker2DScatter prevMarkObj = null;
+
+				// get the marker co-ordinate of the base of the y-axis 
+				double zeroValue = axisY.GetZeroValue();
+				// The zero location is computed once per series and handed to every marker as its
+				// base line.
+				float zeroLoc = axisY.TransformPoint (zeroValue);
+			
+				// startValue and numPoints limit the loop to the points currently shown when the
+				// chart is zoomed.
+				int startValue = 0, endValue = 0;
+				int numPoints;
+				
+				// calculate the range of data points to render
+				CalcDataPointRange (startDataPoint, endDataPoint, out startValue, out endValue, out numPoints);
+			  
+				// render marker points
+				
+				for (int i = 0; i < numPoints; i++) {
+				  ArrayList labelsList = new ArrayList ();
+				  
+				  // if x-values are indexes
+					if (axisX.AxisMode == PlotModes.AX_ORDINAL) {
+
+				    // take effect of any axis x offset into account
+				    pos.X = axisX.TransformPoint ((float)(i + startValue));
+				  } else {
+				    // X is read at the loop index, but Y below is read at the sorted index, so the
+				    // two only match when the sort keeps the order.
+				    double dx = seriesDrawing.GetSeries ().GetValue (SeriesData.SeriesComponent.X, i + startValue);
+				    pos.X = axisX.TransformPoint (dx);
+				  
+				    // An X label is added only for non ordinal axes, so the Y label is either the
+				    // first or the second entry.
+				    CreateMarkerLabel (dx, seriesDrawing, axisX, labelsList);
+
+				  }
+
+
+				  // Y is read through the sorted index so points follow axis order.
+				  double dy = seriesDrawing.GetSeries ().GetValue (SeriesData.SeriesComponent.Y, axisX.GetSortedDataPoint (i + startValue));
+				  pos.Y = axisY.TransformPoint (dy);
+				  CreateMarkerLabel (dy, seriesDrawing, axisY, labelsList);
+
+				  // make sure that points are valid and in range
+				  if (!float.IsInfinity (pos.Y) && (!float.IsNaN (pos.Y)) && 
+					!float.IsInfinity (pos.X) && (!float.IsNaN (pos.X))) {
+						// create new marker and add to list of markers to display
+					  Marker2DScatter m = new Marker2DScatter (grid, seriesDrawing, axisX.GetSortedDataPoint (i + startValue), pos, prevMarkObj, zeroLoc, TextPainter.LabelPosition.Top, labelsList);
+					  // Each marker links to the last valid one, so skipped points are bridged if
+					  // the marker connects points.
+					  markerList.Add (m);
+					  prevMarkObj = m;
+				  }
+				}
+			  } 
+			  catch (Exception e)
+			  {
+			     // An exception stops the loop; markers already added are kept.
+			     string s = e.Message;
+			  }
+		}
+
+		/// <summary>
+		/// This method overrides the GDI+ Paint() callback method. This method is called whenever 
+		/// a Graphics object is created for this control and this method is simply used to render 
+		/// whatever bitmap we have constructed in pre-rendering. 
+		/// </summary>
+		/// <param name="e">This is the paint event that contains relevant graphics data</param>
+		public override void Paint (PaintEventArgs e) 
+		{
+		  // protect against exceptions and crashes
+			  
+		  try
+		  {
+			// Exceptions during drawing are swallowed so a failing marker does not stop the chart
+			// from painting.
+			base.Paint (e);
+		  }
+		  catch (Exception p) 
+		  {
+			 string s = p.Message;
+		  }
+		}
+  }
+}
