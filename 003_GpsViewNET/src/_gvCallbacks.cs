@@ -1,4 +1,5 @@
 using System.Windows.Forms;
+using System.Drawing;
 using GpsToolsNET;
 namespace GpsViewNET
 {

@@ -25,6 +25,9 @@ namespace GpsViewNET
 
       public int GetCount()
       {
+         if (m_err_num != 0)
+            m_clear_err0();
+
          try
          {
             return m_netDataRecord.Count;
@@ -38,6 +41,9 @@ namespace GpsViewNET
       }
       public gtDbfDataField GetFieldByIndex(int index)
       {
+         if (m_err_num != 0)
+            m_clear_err0();
+
          try
          {
             GpsShapeNET.DataField fld =
@@ -55,6 +61,9 @@ namespace GpsViewNET
       }
       public gtString GetColumnNameByIndex(int index)
       {
+         if (m_err_num != 0)
+            m_clear_err0();
+
          try
          {
             string col_name = m_netDataRecord.GetColumnNameByIndex(index);

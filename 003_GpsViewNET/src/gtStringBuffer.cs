@@ -120,7 +120,7 @@ namespace GpsViewNET
                real_len = real_unit - offset;
             else
                real_len = totalLength - offset;
-            EnsureCapacity(m_capacity + real_len);
+            EnsureCapacity(m_length + real_len);
             int off_iter = offset;
             int end = real_len + offset;
             if (offset < end)
