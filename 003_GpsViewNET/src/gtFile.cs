@@ -12,7 +12,6 @@ namespace GpsViewNET
       {
          Read = 0,
          Write = 1,
-         ReadWrite = 2,
       }
 
       public gtFile()
@@ -35,10 +34,8 @@ namespace GpsViewNET
          {
             if (mode == OpenMode.Read)
                m_stream = new FileStream(fileName.NETGetString(), FileMode.Open, FileAccess.Read);
-            else if (mode == OpenMode.Write)
-               m_stream = new FileStream(fileName.NETGetString(), FileMode.Create, FileAccess.Write);
             else
-               m_stream = new FileStream(fileName.NETGetString(), FileMode.OpenOrCreate, FileAccess.ReadWrite);
+               m_stream = new FileStream(fileName.NETGetString(), FileMode.Create, FileAccess.Write);
          }
          catch (Exception ex)
          {
