@@ -265,10 +265,10 @@ public class NGraphLayoutItem : NLayoutItem
 		for(int i = 0; i < count; i ++)
 		{
 			force = (vertices[i].Tag as NGraphVertexData).CurrentForce;
-			if(force.X > max.X)
-				max.X = force.X;
-			if(force.Y > max.Y)
-				max.Y = force.Y;
+			if(Math.Abs(force.X) > max.X)
+				max.X = Math.Abs(force.X);
+			if(Math.Abs(force.Y) > max.Y)
+				max.Y = Math.Abs(force.Y);
 		}
 
 		return max;
@@ -300,13 +300,13 @@ public class NGraphLayoutItem : NLayoutItem
 		{
 			// Locked vertices get no force, so they never move and never hold back the stop test,
 			// yet the others still feel their springs and repulsion.
-			vertexData.m_CurrentSpringForce = new NPointF(0, 0);
+			vertexData.m_CurrentForce = new NPointF(0, 0);
 			return;
 		}
 		NPointF sforce = CalculateVertexSpringForce(layout, vertex);
 		NPointF eforce = CalculateVertexElectricalRepulsiveForce(layout, vertex);
 			
-		vertexData.m_CurrentSpringForce = new NPointF(sforce.X + eforce.X, 
+		vertexData.m_CurrentForce = new NPointF(sforce.X + eforce.X, 
 			                                 sforce.Y + eforce.Y);
 	}
 	/// <summary>
@@ -322,18 +322,18 @@ public class NGraphLayoutItem : NLayoutItem
 			
 		// The summed force is scaled into a step length. With the default factor of 0.05, a force
 		// of 200 moves the vertex 10 units, and the step is then capped by MaxForce.
-		float dx = vertexData.m_CurrentSpringForce.X * layout.m_ForceMagnitudeFactor;
-		float dy = vertexData.m_CurrentSpringForce.Y * layout.m_ForceMagnitudeFactor;
-		if(dx > layout.m_MaxForce.X)
-			dx = layout.m_MaxForce.X;
-		if(dy > layout.m_MaxForce.Y)
-			dy = layout.m_MaxForce.Y;
+		float dx = vertexData.m_CurrentForce.X * layout.m_ForceMagnitudeFactor;
+		float dy = vertexData.m_CurrentForce.Y * layout.m_ForceMagnitudeFactor;
+		if(Math.Abs(dx) > layout.m_MaxForce.X)
+			dx = Math.Sign(dx) * layout.m_MaxForce.X;
+		if(Math.Abs(dy) > layout.m_MaxForce.Y)
+			dy = Math.Sign(dy) * layout.m_MaxForce.Y;
 		
 		// translate the data and keep the children data in sync
 		vertexData.Translate(dx, dy);
 
 		// set the current force to zero
-		vertexData.m_CurrentSpringForce = NPointF.Empty;
+		vertexData.m_CurrentForce = NPointF.Empty;
 	}
 	/// <summary>
 	/// Calculates the spring forces relative to the neighbour vertices
@@ -461,7 +461,7 @@ public class NForceDirectedLayout : NLayout
 	public NForceDirectedLayout()
 	{
 		// set the default label
-		m_Label = "Force directed layout";
+		m_sName = "Force directed layout";
 		// Both constructors set the same defaults. Change them together.
 		m_SpringLength = 100;
 		m_SpringStiffness = 1;
@@ -484,7 +484,7 @@ public class NForceDirectedLayout : NLayout
 	public NForceDirectedLayout(NDocument document) : base(document)
 	{
 		// set the default label
-		m_Label = "Force directed layout";
+		m_sName = "Force directed layout";
 		m_SpringLength = 100;
 		m_SpringStiffness = 1;
 		m_ElectricalRepulsion = 50000;
@@ -592,6 +592,7 @@ public class NForceDirectedLayout : NLayout
 	{
 		// Create the graph items
 		m_Items = new NLayoutItemCollection();
+		nodes = nodes.Filter(this.GetLayoutFilter());
 
 		// Each connected group of shapes becomes its own graph and layout item, and each is laid
 		// out independently.

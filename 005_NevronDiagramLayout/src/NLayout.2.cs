@@ -31,7 +31,7 @@ namespace Nevron.Diagram.Layout
 		{
 			// Both constructors set the same defaults and then load the normal compressed scheme,
 			// which fixes alignment, resize and span compression.
-			m_Name = "Tree layout";	
+			m_sName = "Tree layout";	
 			
 			m_Target						= TreeLayoutTarget.EntireTree;
 			m_LevelAlignment				= TreeLayoutAlign.Center;			
@@ -45,7 +45,7 @@ namespace Nevron.Diagram.Layout
 		/// <param name="document">Parent document.</param>
 		public NTreeLayout(NDocument document) : base(document)
 		{
-			m_Name = "Tree layout";
+			m_sName = "Tree layout";
 			
 			m_Target						= TreeLayoutTarget.EntireTree;
 			m_LevelAlignment				= TreeLayoutAlign.Center;			
@@ -118,7 +118,7 @@ namespace Nevron.Diagram.Layout
                 if (m_bPreserveRootsPosition)
                     this.OffsetByOldPositions();
                 else
-                    m_Layouter.Layout(m_Items);
+                    m_ItemLayout.Layout(m_Items);
                 
                 // Layout results are written back to the document only inside the transaction, so
                 // a failure can be rolled back completely.
@@ -417,8 +417,8 @@ namespace Nevron.Diagram.Layout
 					// Create trees that start from roots
 					foreach(NShape root in nodes)
 					{
-						// A root that is already inside a built tree ends the whole loop rather
-						// than skipping that shape, so later shapes get no tree of their own.
+						// A root that is already inside a built tree is skipped, so later shapes
+						// still get a tree of their own.
 						bool bContinue = false;
 						foreach(NTreeLayoutItem item in m_Items)
 							if(item.Tree.ContainsShape(root))
@@ -428,7 +428,7 @@ namespace Nevron.Diagram.Layout
 							}
 
 						if(bContinue)
-							break;
+							continue;
 
 						// Try to create a tree that starts at the given root
 						NTree tree = NTree.FromShape(root);
@@ -540,7 +540,7 @@ namespace Nevron.Diagram.Layout
 		/// </summary>
 		public NTableLayout() : base()
 		{
-			m_Name = "Table layout";
+			m_sName = "Table layout";
 			// By default only 2D shapes are arranged, which the filter below enforces.
 			m_bApplyToShapes2DOnly		= true;
 		}
@@ -550,7 +550,7 @@ namespace Nevron.Diagram.Layout
 		/// <param name="document">Parent document.</param>
 		public NTableLayout(NDocument document) : base(document)
 		{
-			m_Name = "Table layout";
+			m_sName = "Table layout";
 			m_bApplyToShapes2DOnly		= true;
 		}
 
@@ -586,7 +586,7 @@ namespace Nevron.Diagram.Layout
 					prevCenter = m_Items.ContentBounds.Center;
 
 				// Perform a layout
-				m_Layouter.Layout(m_Items);
+				m_ItemLayout.Layout(m_Items);
 
 				if(m_bPreserveNodesCenter)
 				{

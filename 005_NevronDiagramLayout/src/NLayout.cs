@@ -250,7 +250,7 @@ namespace Nevron.Diagram.Layout
 		/// </summary>
 		public virtual bool ShowDialog(NNodeList nodes)
 		{
-			NLayoutDialog layoutDialog = new NLayoutDialog(this, nodes);
+			NLayoutHostEditorForm layoutDialog = new NLayoutHostEditorForm(this, nodes);
 			return layoutDialog.ShowInHostForm() == DialogResult.OK;
 		}
 

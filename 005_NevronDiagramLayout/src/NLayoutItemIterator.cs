@@ -70,11 +70,11 @@ namespace Nevron.Diagram.Layout
 
 			// Horizontal expansion fills rows left to right and wraps to a new row; otherwise the
 			// items fill columns top to bottom and wrap to a new column.
-			HorzExpand = itemLayout.m_eExpandMode == ItemLayoutExpandMode.Horizontal;
+			HorzExpand = itemLayout.m_ExpandMode == ItemLayoutExpandMode.Horizontal;
 
 			if(HorzExpand)
 			{
-				MaxIndex	= (int)itemLayout.m_nMaxColumnCount;
+				MaxIndex	= (int)itemLayout.m_uiMaxColumnCount;
 				// MaxExpand is an absolute coordinate, the limit plus the origin, so it can be
 				// compared directly with a Right or Bottom edge.
 				MaxExpand	= itemLayout.m_fMaxWidth + itemLayout.m_Origin.X;
@@ -116,7 +116,7 @@ namespace Nevron.Diagram.Layout
 				// ItemBounds is overwritten with the cell, so GetCurrentItemSize must be read
 				// before it, as it is above.
 				Items[CurItemIndex].ItemBounds = bounds;
-				Items[CurItemIndex].AlignContentToItemBounds(ItemLayout.m_eCellAlignment);
+				Items[CurItemIndex].AlignContentToItemBounds(ItemLayout.m_ItemContentAlignment);
 				++CurItemIndex;
 			}
 		}
@@ -136,7 +136,7 @@ namespace Nevron.Diagram.Layout
 		{
 			NRectangleF bounds = new NRectangleF(NextLocation, curSize);
 
-			switch(ItemLayout.m_eConstrainMode)
+			switch(ItemLayout.m_ConstrainMode)
 			{
 				case ItemLayoutConstrainMode.Expand:
 				{
@@ -165,11 +165,11 @@ namespace Nevron.Diagram.Layout
 
 			// CurAlign keeps the deepest edge seen so far plus the padding, so the next line
 			// clears the tallest item of every earlier line and not only of the last one.
-			float nextAlign = bounds.Bottom + ItemLayout.m_fVertCellPadding;
+			float nextAlign = bounds.Bottom + ItemLayout.m_fVertSpacing;
 			if(nextAlign > CurAlign)
 				CurAlign = nextAlign;
 
-			NextLocation = new NPointF(bounds.Right + ItemLayout.m_fHorzCellPadding, bounds.Y);
+			NextLocation = new NPointF(bounds.Right + ItemLayout.m_fHorzSpacing, bounds.Y);
 			return bounds;
 		}
 
@@ -180,7 +180,7 @@ namespace Nevron.Diagram.Layout
 		{
 			NRectangleF bounds = new NRectangleF(NextLocation, cellSize);
 
-			switch(ItemLayout.m_eConstrainMode)
+			switch(ItemLayout.m_ConstrainMode)
 			{
 				case ItemLayoutConstrainMode.Expand:
 				{
@@ -204,11 +204,11 @@ namespace Nevron.Diagram.Layout
 
 			// This mirrors StepHorizontal with the axes swapped: the widest edge plus padding
 			// becomes the X of the next column.
-			float nextAlign = bounds.Right + ItemLayout.m_fHorzCellPadding;
+			float nextAlign = bounds.Right + ItemLayout.m_fHorzSpacing;
 			if(nextAlign > CurAlign)
 				CurAlign = nextAlign;
 
-			NextLocation = new NPointF(bounds.X, bounds.Bottom + ItemLayout.m_fVertCellPadding);
+			NextLocation = new NPointF(bounds.X, bounds.Bottom + ItemLayout.m_fVertSpacing);
 			return bounds;
 		}
 
@@ -233,11 +233,11 @@ namespace Nevron.Diagram.Layout
 			
 			uint rowCount, colCount;
 			int itemsCount = items.Count;
-			if(itemLayout.m_eConstrainMode == ItemLayoutConstrainMode.Dimension)
+			if(itemLayout.m_ConstrainMode == ItemLayoutConstrainMode.Dimension)
 			{
 				if(HorzExpand)
 				{
-					colCount = itemLayout.m_nMaxColumnCount;
+					colCount = itemLayout.m_uiMaxColumnCount;
 					// With 7 items and 3 columns this gives ceil(7 / 3) = 3 rows; the last row
 					// holds a single item.
 					rowCount = (uint)Math.Ceiling((float)itemsCount / (float)colCount);
@@ -263,7 +263,7 @@ namespace Nevron.Diagram.Layout
 					maxRowCount = colCount = 1;
 					maxColCount = rowCount = (uint)Math.Ceiling((float)itemsCount / (float)colCount);
 					this.PrepareTable(rowCount, colCount);
-					while(this.GetCurrentWidth() < MaxExpand)
+					while(this.GetCurrentWidth() < MaxExpand && colCount <= itemsCount)
 					{
 						maxColCount = rowCount;
 						maxRowCount = colCount;
@@ -286,7 +286,7 @@ namespace Nevron.Diagram.Layout
 					maxColCount = rowCount = 1;
 					maxRowCount = colCount = (uint)Math.Ceiling((float)itemsCount / (float)rowCount);
 					this.PrepareTable(rowCount, colCount);
-					while(this.GetCurrentWidth() < MaxExpand)
+					while(this.GetCurrentWidth() < MaxExpand && rowCount <= itemsCount)
 					{
 						maxColCount = rowCount;
 						maxRowCount = colCount;
@@ -389,7 +389,7 @@ namespace Nevron.Diagram.Layout
 				}
 				// The padding counts only the gaps between columns: 3 columns of width 50 with
 				// padding 10 give 150 + 20 = 170, plus the origin.
-				dExpand += (count - 1) * ItemLayout.m_fHorzCellPadding;
+				dExpand += (count - 1) * ItemLayout.m_fHorzSpacing;
 				dExpand += ItemLayout.m_Origin.X;
 			}
 			else
@@ -400,7 +400,7 @@ namespace Nevron.Diagram.Layout
 					dExpand += (float)m_arrSizeRow[i];
 				}
 
-				dExpand += (count - 1) * ItemLayout.m_fVertCellPadding;
+				dExpand += (count - 1) * ItemLayout.m_fVertSpacing;
 				dExpand += ItemLayout.m_Origin.Y;
 			}
 			return dExpand;
