@@ -296,7 +296,7 @@ Public Class dorveLia
                 ' already registered in the primary database.
                 If Not rs.BOF And Not rs.EOF Then
                     'Existing agent, set agent type
-                    If rs.Fields(0).Value <> 1 Or rs.Fields(0).Value <> 3 Then
+                    If rs.Fields(0).Value <> 1 And rs.Fields(0).Value <> 3 Then
                         rs.Close()
                         rs.Open("update lfAgent set Type = 3 where FQDN = '" & strFQDN & "'", Conn)
                         rs5.Open("update lfAgent set Type = 3 where FQDN = '" & strFQDN & "'", Conn5)
@@ -858,6 +858,12 @@ Public Class dorveLia
     End Function
 
     Protected Overrides Sub OnStop()
+        ' Ends the setup passes and the receive thread, which would otherwise keep the process alive.
+        tmrMain.Stop()
+        If Not thdUdp Is Nothing Then
+            thdUdp.Abort()
+            UDP_Listener.Close()
+        End If
         rs = Nothing
         rs5 = Nothing
         Conn = Nothing
@@ -1461,11 +1467,10 @@ Public Class dorveLia
             WriteAppLog("Failed to read registry variables.")
             WriteAppLog(exc.Message)
         End Try
-        ' If the key exists but SyslogPort is absent, GetValue returns Nothing and the port
-        ' converts to 0.
+        ' If the key exists but SyslogPort is absent, the port is 514 as well.
         If Not IsNothing(regMachine) Then
             'Read settings from registry
-            GetPort = regMachine.GetValue("SyslogPort")
+            GetPort = regMachine.GetValue("SyslogPort", 514)
             regMachine.Close()
             regMachine = Nothing
         Else
