@@ -405,8 +405,8 @@ Public Class dorveLia
     Private Sub GetUDPData()
         Dim strSyslog As String
 
-        ' Runs until the process ends; nothing breaks the loop.
-        While (True)
+        ' Runs until OnStop closes the listener, which also ends a Receive that is waiting.
+        While Not UDP_Listener.Client Is Nothing
             ' Any exception from one datagram, including a parse failure in PRIProcess or an error
             ' from UpdateLicense's caller path, drops that datagram and the loop continues.
             Try
@@ -860,10 +860,7 @@ Public Class dorveLia
     Protected Overrides Sub OnStop()
         ' Ends the setup passes and the receive thread, which would otherwise keep the process alive.
         tmrMain.Stop()
-        If Not thdUdp Is Nothing Then
-            thdUdp.Abort()
-            UDP_Listener.Close()
-        End If
+        If Not UDP_Listener Is Nothing Then UDP_Listener.Close()
         rs = Nothing
         rs5 = Nothing
         Conn = Nothing
