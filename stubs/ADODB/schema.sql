@@ -12,6 +12,9 @@ CREATE OR REPLACE FUNCTION public.object_id(text, text DEFAULT NULL) RETURNS big
 CREATE OR REPLACE FUNCTION public.db_id(text) RETURNS bigint LANGUAGE sql STABLE AS $$SELECT oid::bigint FROM pg_namespace WHERE nspname = lower($1)$$;
 CREATE OR REPLACE FUNCTION public.object_name(bigint) RETURNS citext LANGUAGE sql STABLE AS
 $$SELECT relname::citext FROM pg_class WHERE oid = $1::oid UNION ALL SELECT proname::citext FROM pg_proc WHERE oid = $1::oid LIMIT 1$$;
+-- contains(column, '"a" and not "b"'): SQL Server's full-text predicate over PostgreSQL's text search.
+CREATE OR REPLACE FUNCTION public.contains(text, text) RETURNS boolean LANGUAGE sql STABLE AS
+$$SELECT to_tsvector('simple', $1) @@ websearch_to_tsquery('simple', replace(replace(lower($2), ' and not ', ' -'), ' and ', ' '))$$;
 -- exec sp_password NULL, 'new', 'login'
 CREATE OR REPLACE FUNCTION public.sp_password(text, text, text) RETURNS void LANGUAGE plpgsql AS
 $$BEGIN EXECUTE format('ALTER ROLE %I PASSWORD %L', lower($3), $2); END$$;

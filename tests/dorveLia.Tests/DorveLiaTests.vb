@@ -17,6 +17,10 @@ Public Class DorveLiaTests
         Me.Db = db
     End Sub
 
+    <Runtime.InteropServices.DllImport("libc")>
+    Private Shared Function kill(ByVal pid As Integer, ByVal signal As Integer) As Integer
+    End Function
+
     Private Shared Function FreePort() As Integer
         Dim probe As New UdpClient(0)
         FreePort = CType(probe.Client.LocalEndPoint, IPEndPoint).Port
@@ -132,7 +136,7 @@ Public Class DorveLiaTests
             Assert.Equal(0L, Db.Scalar("select count(*) from lfEventsSyslog.lfString where String in ('gate1', 'noisy1')"))
             Assert.Equal(0L, Db.Scalar("select count(*) from lfEventsArchive.lfString where String = 'noisy1'"))
 
-            Process.Start("kill", "-TERM " & service.Id).WaitForExit()
+            kill(service.Id, 15) ' SIGTERM, as "kill `cat <lock file>`" ends a mono-service
             Assert.True(service.WaitForExit(20000), "service did not stop")
         Finally
             If Not service.HasExited Then service.Kill()
