@@ -106,14 +106,38 @@ BEGIN
   CREATE INDEX lfString_String_ind ON lfString (String);
   CREATE INDEX lfHashSyslog2_String_ind ON lfHashSyslog2 (String);
 
+  -- The ID of a name in a lookup table (lfString, lfLimited), inserted when it is new.
+  CREATE FUNCTION lf_intern(p_Table text, p_String varchar) RETURNS int LANGUAGE plpgsql SET search_path FROM CURRENT AS $p$
+  DECLARE v_Id int;
+  BEGIN
+    EXECUTE format('SELECT ID FROM %I WHERE String = $1', lower(p_Table)) INTO v_Id USING p_String;
+    IF v_Id IS NULL THEN EXECUTE format('INSERT INTO %I (String) VALUES ($1) RETURNING ID', lower(p_Table)) INTO v_Id USING p_String; END IF;
+    RETURN v_Id;
+  END$p$;
+
+  -- Event-log message text is stored once per ReHash (lfMessage, keyed through lfHash2 with an ID taken from lfHash;
+  -- lfMessageNS and lfHash2NS with p_NS 'NS'). The same text again counts up lfHash2.Number (null, then 2, 3, ...).
+  CREATE FUNCTION lf_rehash(p_NS text, p_ReHash varchar, p_Message varchar, OUT o_MessageId bigint, OUT o_ReHashId bigint)
+    LANGUAGE plpgsql SET search_path FROM CURRENT AS $p$
+  DECLARE v_MessageTest varchar;
+  BEGIN
+    EXECUTE format('SELECT ID, RefID FROM %I WHERE String = $1 ORDER BY ID DESC LIMIT 1', 'lfhash2' || lower(p_NS)) INTO o_ReHashId, o_MessageId USING p_ReHash;
+    EXECUTE format('SELECT String FROM %I WHERE ID = $1', 'lfmessage' || lower(p_NS)) INTO v_MessageTest USING o_MessageId;
+    IF o_ReHashId IS NULL OR v_MessageTest IS NULL OR v_MessageTest <> p_Message THEN
+      EXECUTE format('INSERT INTO %I (String) VALUES ($1) RETURNING ID', 'lfmessage' || lower(p_NS)) INTO o_MessageId USING p_Message;
+      INSERT INTO lfHash (String) VALUES ('') RETURNING ID INTO o_ReHashId;
+      EXECUTE format('INSERT INTO %I (ID, String, RefID) VALUES ($1, $2, $3)', 'lfhash2' || lower(p_NS)) USING o_ReHashId, p_ReHash, o_MessageId;
+    ELSE
+      EXECUTE format('UPDATE %I SET Number = COALESCE(Number + 1, 2) WHERE ID = $1', 'lfhash2' || lower(p_NS)) USING o_ReHashId;
+    END IF;
+  END$p$;
+
   -- lfinsertsyslog2: the time is shifted by @Offset hours, the host interned in lfString, the text stored once per
   -- Hash2 in lfMessageNS with lfHashSyslog2 counting its uses; lfHashSyslog takes the new lfSyslog row's ID.
   CREATE FUNCTION lfinsertsyslog2(p_TimeGenerated timestamp, p_Facility int, p_Priority int, p_Host varchar, p_Message varchar,
     p_Offset int, p_Hash varchar, p_Hash2 varchar) RETURNS void LANGUAGE plpgsql SET search_path FROM CURRENT AS $p$
-  DECLARE v_HostId int; v_MessageId bigint; v_Id bigint;
+  DECLARE v_MessageId bigint; v_Id bigint;
   BEGIN
-    v_HostId := (SELECT ID FROM lfString WHERE String = p_Host);
-    IF v_HostId IS NULL THEN INSERT INTO lfString (String) VALUES (p_Host) RETURNING ID INTO v_HostId; END IF;
     v_MessageId := (SELECT ID FROM lfHashSyslog2 WHERE String = p_Hash2);
     IF v_MessageId IS NULL THEN
       INSERT INTO lfMessageNS (String) VALUES (p_Message) RETURNING ID INTO v_MessageId;
@@ -122,75 +146,46 @@ BEGIN
       UPDATE lfHashSyslog2 SET Number = Number + 1 WHERE ID = v_MessageId;
     END IF;
     INSERT INTO lfSyslog (TimeGenerated, TimeCollected, Facility, Priority, Host, Message)
-      VALUES (p_TimeGenerated + make_interval(hours => p_Offset), getutcdate(), p_Facility, p_Priority, v_HostId, v_MessageId) RETURNING ID INTO v_Id;
+      VALUES (p_TimeGenerated + make_interval(hours => p_Offset), getutcdate(), p_Facility, p_Priority, lf_intern('lfString', p_Host), v_MessageId)
+      RETURNING ID INTO v_Id;
     INSERT INTO lfHashSyslog (ID, String) VALUES (v_Id, p_Hash);
   END$p$;
 
-  -- lfinserteventlogs2: the message text is stored once per ReHash (lfMessage, keyed through lfHash2 with an ID
-  -- taken from lfHash); a repeat counts up lfHash2.Number (null, then 2, 3, ...). Names are interned in lfLimited/lfString.
+  -- lfinserteventlogs2: one event-log row; agent by FQDN in lfAgent, names interned, text through lf_rehash.
   CREATE FUNCTION lfinserteventlogs2(p_CorrelationID bigint, p_FQDN varchar, p_Source varchar, p_RecordNumber bigint, p_SorF int,
     p_Category int, p_EventID int, p_TimeGenerated timestamp, p_TimeCollected timestamp, p_UserName varchar, p_Computer varchar,
     p_Message varchar, p_Hash varchar, p_ReHash varchar) RETURNS void LANGUAGE plpgsql SET search_path FROM CURRENT AS $p$
-  DECLARE v_FQDNId int; v_SourceId int; v_UserNameId int; v_ComputerId int; v_MessageId bigint; v_HashId bigint; v_ReHashId bigint; v_MessageTest varchar;
+  DECLARE v_FQDNId int; v_SourceId int; v_UserNameId int; v_ComputerId int; v_Text record; v_HashId bigint;
   BEGIN
     v_FQDNId := (SELECT ID FROM lfAgent WHERE FQDN = p_FQDN);
-    v_SourceId := (SELECT ID FROM lfLimited WHERE String = p_Source);
-    IF v_SourceId IS NULL THEN INSERT INTO lfLimited (String) VALUES (p_Source) RETURNING ID INTO v_SourceId; END IF;
-    v_UserNameId := (SELECT ID FROM lfString WHERE String = p_UserName);
-    IF v_UserNameId IS NULL THEN INSERT INTO lfString (String) VALUES (p_UserName) RETURNING ID INTO v_UserNameId; END IF;
-    v_ComputerId := (SELECT ID FROM lfString WHERE String = p_Computer);
-    IF v_ComputerId IS NULL THEN INSERT INTO lfString (String) VALUES (p_Computer) RETURNING ID INTO v_ComputerId; END IF;
-    v_ReHashId := (SELECT ID FROM lfHash2 WHERE String = p_ReHash ORDER BY ID DESC LIMIT 1);
-    IF v_ReHashId IS NOT NULL THEN
-      v_MessageId := (SELECT RefID FROM lfHash2 WHERE ID = v_ReHashId);
-      v_MessageTest := (SELECT String FROM lfMessage WHERE ID = v_MessageId);
-    END IF;
-    IF v_ReHashId IS NULL OR v_MessageTest IS NULL OR v_MessageTest <> p_Message THEN
-      INSERT INTO lfMessage (String) VALUES (p_Message) RETURNING ID INTO v_MessageId;
-      INSERT INTO lfHash (String) VALUES ('') RETURNING ID INTO v_ReHashId;
-      INSERT INTO lfHash2 (ID, String, RefID) VALUES (v_ReHashId, p_ReHash, v_MessageId);
-    ELSE
-      UPDATE lfHash2 SET Number = COALESCE(Number + 1, 2) WHERE ID = v_ReHashId;
-    END IF;
+    v_SourceId := lf_intern('lfLimited', p_Source);
+    v_UserNameId := lf_intern('lfString', p_UserName);
+    v_ComputerId := lf_intern('lfString', p_Computer);
+    v_Text := lf_rehash('', p_ReHash, p_Message);
     INSERT INTO lfHash (String) VALUES (p_Hash) RETURNING ID INTO v_HashId;
     INSERT INTO lfEventLogs (Agent, Source, IndexNumber, EntryType, Category, EventID, TimeGenerated, TimeCollected, UserName, Computer, Message, Hash, ReHash, CorrelationID)
-      VALUES (v_FQDNId, v_SourceId, p_RecordNumber, p_SorF, p_Category, p_EventID, p_TimeGenerated, p_TimeCollected, v_UserNameId, v_ComputerId, v_MessageId, v_HashId, v_ReHashId, p_CorrelationID);
+      VALUES (v_FQDNId, v_SourceId, p_RecordNumber, p_SorF, p_Category, p_EventID, p_TimeGenerated, p_TimeCollected, v_UserNameId, v_ComputerId,
+        v_Text.o_MessageId, v_HashId, v_Text.o_ReHashId, p_CorrelationID);
   END$p$;
 
-  -- lfinserteventlogsns2: as lfinserteventlogs2 over lfHash2NS/lfMessageNS; also interns the log name and category
-  -- in lfLimited and records the last insert in the agent's lfAgentNS row.
+  -- lfinserteventlogsns2: as lfinserteventlogs2 over lfHash2NS/lfMessageNS and lfEventLogsNS, with the agent's lfAgentNS
+  -- row (by FQDN and log name), the log name and category interned in lfLimited, and the agent's last insert recorded.
   CREATE FUNCTION lfinserteventlogsns2(p_LogDisplayName varchar, p_Idx int, p_FQDN varchar, p_Source varchar, p_RecordNumber bigint,
     p_SorF int, p_Category varchar, p_EventID int, p_TimeGenerated timestamp, p_TimeCollected timestamp, p_UserName varchar,
     p_Computer varchar, p_Message varchar, p_Hash varchar, p_ReHash varchar) RETURNS void LANGUAGE plpgsql SET search_path FROM CURRENT AS $p$
-  DECLARE v_LogDisplayNameId int; v_FQDNId int; v_SourceId int; v_CategoryId int; v_UserNameId int; v_ComputerId int;
-    v_MessageId bigint; v_HashId bigint; v_ReHashId bigint; v_MessageTest varchar;
+  DECLARE v_LogDisplayNameId int; v_FQDNId int; v_SourceId int; v_CategoryId int; v_UserNameId int; v_ComputerId int; v_Text record; v_HashId bigint;
   BEGIN
-    v_LogDisplayNameId := (SELECT ID FROM lfLimited WHERE String = p_LogDisplayName);
-    IF v_LogDisplayNameId IS NULL THEN INSERT INTO lfLimited (String) VALUES (p_LogDisplayName) RETURNING ID INTO v_LogDisplayNameId; END IF;
+    v_LogDisplayNameId := lf_intern('lfLimited', p_LogDisplayName);
     v_FQDNId := (SELECT ID FROM lfAgentNS WHERE FQDN = p_FQDN AND LogDisplayName = p_LogDisplayName);
-    v_SourceId := (SELECT ID FROM lfLimited WHERE String = p_Source);
-    IF v_SourceId IS NULL THEN INSERT INTO lfLimited (String) VALUES (p_Source) RETURNING ID INTO v_SourceId; END IF;
-    v_CategoryId := (SELECT ID FROM lfLimited WHERE String = p_Category);
-    IF v_CategoryId IS NULL THEN INSERT INTO lfLimited (String) VALUES (p_Category) RETURNING ID INTO v_CategoryId; END IF;
-    v_UserNameId := (SELECT ID FROM lfString WHERE String = p_UserName);
-    IF v_UserNameId IS NULL THEN INSERT INTO lfString (String) VALUES (p_UserName) RETURNING ID INTO v_UserNameId; END IF;
-    v_ComputerId := (SELECT ID FROM lfString WHERE String = p_Computer);
-    IF v_ComputerId IS NULL THEN INSERT INTO lfString (String) VALUES (p_Computer) RETURNING ID INTO v_ComputerId; END IF;
-    v_ReHashId := (SELECT ID FROM lfHash2NS WHERE String = p_ReHash ORDER BY ID DESC LIMIT 1);
-    IF v_ReHashId IS NOT NULL THEN
-      v_MessageId := (SELECT RefID FROM lfHash2NS WHERE ID = v_ReHashId);
-      v_MessageTest := (SELECT String FROM lfMessageNS WHERE ID = v_MessageId);
-    END IF;
-    IF v_ReHashId IS NULL OR v_MessageTest IS NULL OR v_MessageTest <> p_Message THEN
-      INSERT INTO lfMessageNS (String) VALUES (p_Message) RETURNING ID INTO v_MessageId;
-      INSERT INTO lfHash (String) VALUES ('') RETURNING ID INTO v_ReHashId;
-      INSERT INTO lfHash2NS (ID, String, RefID) VALUES (v_ReHashId, p_ReHash, v_MessageId);
-    ELSE
-      UPDATE lfHash2NS SET Number = COALESCE(Number + 1, 2) WHERE ID = v_ReHashId;
-    END IF;
+    v_SourceId := lf_intern('lfLimited', p_Source);
+    v_CategoryId := lf_intern('lfLimited', p_Category);
+    v_UserNameId := lf_intern('lfString', p_UserName);
+    v_ComputerId := lf_intern('lfString', p_Computer);
+    v_Text := lf_rehash('NS', p_ReHash, p_Message);
     INSERT INTO lfHash (String) VALUES (p_Hash) RETURNING ID INTO v_HashId;
     INSERT INTO lfEventLogsNS (Agent, LogDisplayName, Source, IndexNumber, EntryType, Category, EventID, TimeGenerated, TimeCollected, UserName, Computer, Message, Hash, ReHash)
-      VALUES (v_FQDNId, v_LogDisplayNameId, v_SourceId, p_RecordNumber, p_SorF, v_CategoryId, p_EventID, p_TimeGenerated, p_TimeCollected, v_UserNameId, v_ComputerId, v_MessageId, v_HashId, v_ReHashId);
+      VALUES (v_FQDNId, v_LogDisplayNameId, v_SourceId, p_RecordNumber, p_SorF, v_CategoryId, p_EventID, p_TimeGenerated, p_TimeCollected, v_UserNameId,
+        v_ComputerId, v_Text.o_MessageId, v_HashId, v_Text.o_ReHashId);
     UPDATE lfAgentNS SET LastInsert = p_TimeGenerated, LastContact = p_TimeCollected, RecordNumber = p_RecordNumber, Idx = p_Idx
       WHERE FQDN = p_FQDN AND LogDisplayName = p_LogDisplayName;
   END$p$;
