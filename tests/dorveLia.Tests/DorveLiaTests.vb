@@ -61,9 +61,32 @@ Public Class DorveLiaTests
     End Sub
 
     <Fact>
-    Public Sub UpdateLicenseAlertsOnceWhenUnlicensedWithMoreThanTenHosts()
+    Public Sub PRIProcessStoresHeaderlessTextAsUnspecifiedAndAsksTargetFilterAfterClientFilter()
+        Db.Scalar("insert into lfEvents.lfFilter (ID, Type, ClientFilter, TargetFilter) values (201, @p0, 'debug', 'alarm')", "Syslog\fw9\4\2")
+        Dim service As Global.dorveLia.dorveLia = ServiceWithConnections()
+
+        ServiceDatabase.Invoke(service, "PRIProcess", "<34>no header here")
+        ServiceDatabase.Invoke(service, "PRIProcess", "<34>Dec 15 01:02:03 fw9 fire alarm")
+        ServiceDatabase.Invoke(service, "PRIProcess", "<34>Dec 15 01:02:04 fw9 debug alarm")
+
+        Assert.Equal(1L, Db.SyslogRows("lfEventsSyslog", "Unspecified", 4, 2, "no header here"))
+        Assert.Equal(1L, Db.SyslogRows("lfEventsArchive", "fw9", 4, 2, "fire alarm"))
+        Assert.Equal(0L, Db.Scalar("select count(*) from lfEventsArchive.lfMessageNS where String = 'debug alarm'"))
+    End Sub
+
+    ''' <summary>A service that begins behind the setup pass, with both connection strings set.</summary>
+    Private Shared Function ServiceWithConnections() As Global.dorveLia.dorveLia
         Dim service As New Global.dorveLia.dorveLia()
-        service.GetType().GetField("DSN", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(service, ServiceDatabase.Dsn("lfEvents"))
+        For Each name As String In {"DSN", "DSN5"}
+            service.GetType().GetField(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(service, ServiceDatabase.Dsn(If(name = "DSN", "lfEvents", "lfEventsArchive")))
+        Next
+        Return service
+    End Function
+
+    <Fact>
+    Public Sub UpdateLicenseAlertsOnceWhenUnlicensedWithMoreThanTenHosts()
+        Dim service As Global.dorveLia.dorveLia = ServiceWithConnections()
+        Db.Scalar("truncate lfEventsSyslog.lfSyslog, lfEventsSyslog.lfString")
         Db.Scalar("insert into lfEventsSyslog.lfString (String) select 'host' || g from generate_series(1, 11) g")
         Db.Scalar("insert into lfEventsSyslog.lfSyslog (Host) select ID from lfEventsSyslog.lfString order by ID")
         Db.Scalar("insert into lfEvents.lfUsers (Username) values ('syslog')")
