@@ -712,9 +712,9 @@ namespace Nevron.Diagram.WinForm.Components
 		protected override bool IsEnabled()
 		{
             // This is reached only through the cached Enabled check, and the view is used without
-            // a null test. The enabled test asks CanBringForward while Execute calls BringToFront.
+            // a null test.
             NDrawingView view = m_Commander.m_View;
-            return view.Selection.BatchReorder.CanBringForward(false);
+            return view.Selection.BatchReorder.CanBringToFront(false);
 		}
 		#endregion
 	}

@@ -726,7 +726,7 @@ namespace Nevron.Diagram.WinForm.Components
 			{
 				Diagram.Extensions.NPersistencyManager manager = 
 					new Diagram.Extensions.NPersistencyManager ();
-				manager.SaveDocumentToFile (doc);
+				manager.SaveDrawingToFile (doc);
 			}
 		
 			return true;
@@ -753,7 +753,7 @@ namespace Nevron.Diagram.WinForm.Components
 		/// </summary>
 		public virtual void ShowOptionsDialog ()
 		{
-			Diagram.Editors.lI1111I11I optionsDialog = new Diagram.Editors.lI1111I11I ();
+			Diagram.Editors.NDiagramOptionsEditor optionsDialog = new Diagram.Editors.NDiagramOptionsEditor ();
 			
 			NDrawingDocument doc = Document;
 			

@@ -736,12 +736,12 @@ namespace Nevron.Diagram.WinForm.Components
 					break;
 				default:
 					// Free text such as "125" is read as a percent: 125 becomes a zoom of 1.25.
-					// The text is parsed with the current culture, and a "%" suffix would make
-					// parsing fail.
+					// The text is parsed with the current culture, and a "%" suffix, as
+					// GetEditText shows it, is dropped first.
 					val = 1.0f;
 					try
 					{
-						val = float.Parse(text);
+						val = float.Parse(text.Replace("%", "").Trim());
 						view.Zoom(val / 100.0f);
 					}
 					catch(Exception ex)

@@ -17,7 +17,7 @@ namespace Nevron.Diagram.WinForm.Components
 		{
 			get
 			{
-				if (this.m_View == null || this.m_View.Document == null)
+				if (this.m_Commander == null || this.m_Commander.Document == null)
 					return false;
 
 				return true;
@@ -26,10 +26,10 @@ namespace Nevron.Diagram.WinForm.Components
 		
 		public override void Execute()
 		{
-			if (this.m_View == null)
+			if (this.m_Commander == null)
 				return;
 
-			NDrawingDocument doc = this.m_View.Document;
+			NDrawingDocument doc = this.m_Commander.Document;
 			if (doc == null)
 				return;
 			

@@ -34,10 +34,10 @@ namespace Nevron.Diagram.WinForm.Components
 			imageList	= null;
 			imageIndex	= -1;
 
-			if(this.m_View == null)
+			if(this.m_Commander == null)
 				return false;
 
-			NDrawingView view = this.m_View.m_View;
+			NDrawingView view = this.m_Commander.m_View;
 			
 			if(view == null)
 				return false;
@@ -97,10 +97,10 @@ namespace Nevron.Diagram.WinForm.Components
 		/// </summary>
 		public virtual void Execute()
 		{
-			if(this.m_View == null)
+			if(this.m_Commander == null)
 				return;
 
-			NDrawingView view = this.m_View.m_View;
+			NDrawingView view = this.m_Commander.m_View;
 			
 			if(view == null)
 				return;
@@ -112,10 +112,10 @@ namespace Nevron.Diagram.WinForm.Components
 		{
 			get
 			{
-				if(this.m_View == null)
+				if(this.m_Commander == null)
 					return false;
 
-				NDrawingView view = this.m_View.m_View;
+				NDrawingView view = this.m_Commander.m_View;
 				
 				if(view == null)
 					return false;
@@ -131,7 +131,7 @@ namespace Nevron.Diagram.WinForm.Components
 		{
 			get
 			{
-				if(this.m_View == null || this.m_View.m_View == null)
+				if(this.m_Commander == null || this.m_Commander.m_View == null)
 					return false;
 
 				return true;

@@ -18,7 +18,7 @@ namespace Nevron.Diagram.WinForm.Components
 		{
 			get
 			{
-				if(this.m_View == null || this.m_View.m_LibraryBrowser == null)
+				if(this.m_Commander == null || this.m_Commander.m_LibraryBrowser == null)
 					return false;
 
 				return true;
@@ -29,10 +29,10 @@ namespace Nevron.Diagram.WinForm.Components
 		{
 			get
 			{
-				if(this.m_View == null)
+				if(this.m_Commander == null)
 					return false;
 
-				NLibraryBrowser browser = this.m_View.m_LibraryBrowser;
+				NLibraryBrowser browser = this.m_Commander.m_LibraryBrowser;
 				
 				if(browser == null)
 					return false;
@@ -46,10 +46,10 @@ namespace Nevron.Diagram.WinForm.Components
 		/// </summary>
 		public override void Execute()
 		{
-			if(this.m_View == null)
+			if(this.m_Commander == null)
 				return;
 
-			NLibraryBrowser browser = this.m_View.m_LibraryBrowser;
+			NLibraryBrowser browser = this.m_Commander.m_LibraryBrowser;
 			
 			if(browser == null)
 				return;

@@ -57,7 +57,7 @@ namespace Nevron.Diagram.WinForm.Components
 
                 // FontStyle is a flag set, so Italic is tested with a mask and other flags such as
                 // Bold are ignored.
-                return (style.m_FontStyle.m_Style & System.Drawing.FontStyle.Italic) != 0;
+                return (style.FontStyle.Style & System.Drawing.FontStyle.Italic) != 0;
             }
         }
 

@@ -16,11 +16,11 @@ namespace Nevron.Diagram.WinForm.Components
 		#region Overrides
 		public override void Execute()
 		{
-			if (this.m_View == null)
+			if (this.m_Commander == null)
 				return;
 
-			Nevron.Diagram.NDrawingDocument doc		= m_View.Document;
-			NDrawingView view						= m_View.m_View;
+			Nevron.Diagram.NDrawingDocument doc		= m_Commander.Document;
+			NDrawingView view						= m_Commander.m_View;
 			
 			if (doc == null || view == null)
 				return;
@@ -38,8 +38,8 @@ namespace Nevron.Diagram.WinForm.Components
 		/// </summary>
 		protected override bool IsEnabled()
 		{
-			NDrawingView view					= m_View.m_View;
-			Nevron.Diagram.NDrawingDocument doc	= m_View.Document;
+			NDrawingView view					= m_Commander.m_View;
+			Nevron.Diagram.NDrawingDocument doc	= m_Commander.Document;
 			float nudgeLeft = doc.Settings.NudgeLeft / view.SceneScaleToDeviceX;
 			return view.Selection.BatchTranslate.CanTranslate(-nudgeLeft, 0, false, false);
 		}

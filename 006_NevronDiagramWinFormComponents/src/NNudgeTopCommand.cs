@@ -47,7 +47,7 @@ namespace Nevron.Diagram.WinForm.Components
             NDrawingView pView = this.m_Commander.m_View;
             NDrawingDocument pDocument = this.m_Commander.Document;
 
-            float delta = pDocument.Settings.NudgeBottom / pView.SceneScaleToDeviceY;
+            float delta = pDocument.Settings.NudgeTop / pView.SceneScaleToDeviceY;
             return pView.Selection.BatchTranslate.CanTranslate(0, -delta, false, false);
         }
         #endregion

@@ -17,20 +17,20 @@ namespace Nevron.Diagram.WinForm.Components
 		{
 			get
 			{
-				if(this.m_View == null || this.m_View.m_View == null)
+				if(this.m_Commander == null || this.m_Commander.m_View == null)
 					return false;
 				
 				// Disabled when the current selection cannot be reversed.
-				return this.m_View.m_View.Selection.BatchAction.CanReverse();
+				return this.m_Commander.m_View.Selection.BatchAction.CanReverse();
 			}
 		}
 		
 		public override void Execute()
 		{
-			if(this.m_View == null)
+			if(this.m_Commander == null)
 				return;
 
-			NDrawingView view = this.m_View.m_View;
+			NDrawingView view = this.m_Commander.m_View;
 			
 			if(view == null)
 				return;

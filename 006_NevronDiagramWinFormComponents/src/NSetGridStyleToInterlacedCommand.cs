@@ -17,7 +17,7 @@ namespace Nevron.Diagram.WinForm.Components
 		{
 			get
 			{
-				if(this.m_View == null || this.m_View.m_View == null)
+				if(this.m_Commander == null || this.m_Commander.m_View == null)
 					return false;
 
 				return true;
@@ -28,10 +28,10 @@ namespace Nevron.Diagram.WinForm.Components
 		{
 			get
 			{
-				if(this.m_View == null)
+				if(this.m_Commander == null)
 					return false;
 
-				NDrawingView view = this.m_View.m_View;
+				NDrawingView view = this.m_Commander.m_View;
 				
 				if(view == null)
 					return false;
@@ -42,10 +42,10 @@ namespace Nevron.Diagram.WinForm.Components
 		
 		public override void Execute()
 		{
-			if(this.m_View == null)
+			if(this.m_Commander == null)
 				return;
 
-			NDrawingView view = this.m_View.m_View;
+			NDrawingView view = this.m_Commander.m_View;
 			
 			if(view == null)
 				return;

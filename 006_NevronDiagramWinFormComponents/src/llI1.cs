@@ -71,13 +71,13 @@ namespace Nevron.Diagram.WinForm.Components
 		}
 		public override void Execute ()
 		{
-			if(m_DiagramCommander == null)
+			if(m_Commander == null)
 				return;
 
-			NDrawingDocument doc = m_DiagramCommander.Document;
+			NDrawingDocument doc = m_Commander.Document;
 			// m_View is read directly; the internal field is reachable because the command sits in
 			// the same assembly.
-			NDrawingView view = m_DiagramCommander.m_View;
+			NDrawingView view = m_Commander.m_View;
 
 			if(doc == null || view == null)
 			   return;
@@ -89,8 +89,8 @@ namespace Nevron.Diagram.WinForm.Components
 		}
 		protected override bool IsEnabled ()
 		{
-			// m_DiagramCommander and the view are not null-checked here, unlike in Execute.
-			NDrawingView view = m_DiagramCommander.m_View;
+			// m_Commander and the view are not null-checked here, unlike in Execute.
+			NDrawingView view = m_Commander.m_View;
 
 			return view.Selection.BatchLayout.CanMakeHorizontalSpacingEqual ();
 		}
@@ -113,11 +113,11 @@ namespace Nevron.Diagram.WinForm.Components
 		}
 		public override void Execute ()
 		{
-			if(m_DiagramCommander == null)
+			if(m_Commander == null)
 				return;
 
-			NDrawingDocument doc = m_DiagramCommander.Document;
-			NDrawingView view = m_DiagramCommander.m_View;
+			NDrawingDocument doc = m_Commander.Document;
+			NDrawingView view = m_Commander.m_View;
 
 			if(doc == null || view == null)
 			   return;
@@ -130,8 +130,8 @@ namespace Nevron.Diagram.WinForm.Components
 		}
 		protected override bool IsEnabled ()
 		{
-			NDrawingView view = m_DiagramCommander.m_View;
-			NDrawingDocument doc = m_DiagramCommander.Document;
+			NDrawingView view = m_Commander.m_View;
+			NDrawingDocument doc = m_Commander.Document;
 
 			// The enabled check uses the same anchor and step as Execute, so the command is
 			// enabled only when that exact call can succeed.
@@ -157,11 +157,11 @@ namespace Nevron.Diagram.WinForm.Components
 		}
 		public override void Execute ()
 		{
-			if(m_DiagramCommander == null)
+			if(m_Commander == null)
 				return;
 
-			NDrawingDocument doc = m_DiagramCommander.Document;
-			NDrawingView view = m_DiagramCommander.m_View;
+			NDrawingDocument doc = m_Commander.Document;
+			NDrawingView view = m_Commander.m_View;
 
 			if(doc == null || view == null)
 			   return;
@@ -173,8 +173,8 @@ namespace Nevron.Diagram.WinForm.Components
 		}
 		protected override bool IsEnabled ()
 		{
-			NDrawingView view = m_DiagramCommander.m_View;
-			NDrawingDocument doc = m_DiagramCommander.Document;
+			NDrawingView view = m_Commander.m_View;
+			NDrawingDocument doc = m_Commander.Document;
 
 			return view.Selection.BatchLayout.CanDecreaseHorizontalSpacing (view.Selection.AnchorNode,
 																doc.Settings.HorizontalSpacingStep);

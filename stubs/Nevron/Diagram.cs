@@ -78,8 +78,10 @@ namespace Nevron.Diagram
 
 	/// <summary>Base of the document's elements: finds the owning document and records changes for undo.</summary>
 	[Serializable]
-	public abstract class NDiagramElement : INDiagramElement
+	public abstract class NDiagramElement : INDiagramElement, INStyleable
 	{
+		internal NStyle m_Style;
+
 		[NonSerialized]
 		internal INNode m_Parent;
 		internal NAbilities m_Protection;
@@ -116,6 +118,39 @@ namespace Nevron.Diagram
 
 		public virtual NAbilities Abilities { get { return new NAbilities(AbilitiesMask.AllAbilities); } }
 
+		/// <summary>The styles set on this element; what is not set is inherited from its parents.</summary>
+		public NStyle Style
+		{
+			get { return m_Style; }
+			set
+			{
+				RecordChange("Style", m_Style, delegate(object v) { m_Style = (NStyle)v; }, delegate { return m_Style; });
+				m_Style = value;
+			}
+		}
+
+		public NTextStyle ComposeTextStyle() { return Compose(delegate(NStyle s) { return s.TextStyle; }); }
+		public NFillStyle ComposeFillStyle() { return Compose(delegate(NStyle s) { return s.FillStyle; }); }
+		public NStrokeStyle ComposeStrokeStyle() { return Compose(delegate(NStyle s) { return s.StrokeStyle; }); }
+		public NShadowStyle ComposeShadowStyle() { return Compose(delegate(NStyle s) { return s.ShadowStyle; }); }
+		public NArrowheadStyle ComposeStartArrowheadStyle() { return Compose(delegate(NStyle s) { return s.StartArrowheadStyle; }); }
+		public NArrowheadStyle ComposeEndArrowheadStyle() { return Compose(delegate(NStyle s) { return s.EndArrowheadStyle; }); }
+		public NBridgeStyle ComposeBridgeStyle() { return Compose(delegate(NStyle s) { return s.BridgeStyle; }); }
+		public NInteractivityStyle ComposeInteractivityStyle() { return Compose(delegate(NStyle s) { return s.InteractivityStyle; }); }
+
+		/// <summary>The style part set nearest to this element, up through its parents; a default one when none is set.</summary>
+		private T Compose<T>(Func<NStyle, T> part) where T : class, new()
+		{
+			for(INNode node = this; node != null; node = node.ParentNode)
+			{
+				INStyleable styleable = node as INStyleable;
+				T value = styleable == null || styleable.Style == null ? null : part(styleable.Style);
+				if(value != null)
+					return value;
+			}
+			return new T();
+		}
+
 		/// <summary>Tells the document's history that a property is about to change.</summary>
 		protected internal void RecordChange(string property, object oldValue, Action<object> setter, Func<object> getter)
 		{
@@ -149,8 +184,56 @@ namespace Nevron.Diagram
 			m_Bounds = new NRectangleF(x, y, width, height);
 		}
 
+		internal NInteractionStyle m_InteractionStyle = new NInteractionStyle();
+		internal float m_Angle;
+		internal bool m_bFlipX;
+		internal bool m_bFlipY;
+
 		/// <summary>True for shapes that are lines between two points (connectors).</summary>
 		public virtual bool Is1D { get { return false; } }
+
+		public NInteractionStyle InteractionStyle
+		{
+			get { return m_InteractionStyle; }
+			set
+			{
+				RecordChange("InteractionStyle", m_InteractionStyle, delegate(object v) { m_InteractionStyle = (NInteractionStyle)v; }, delegate { return m_InteractionStyle; });
+				m_InteractionStyle = value;
+			}
+		}
+
+		/// <summary>The rotation of the shape about its pin point, in degrees.</summary>
+		public float Angle
+		{
+			get { return m_Angle; }
+			set
+			{
+				RecordChange("Angle", m_Angle, delegate(object v) { m_Angle = (float)v; }, delegate { return m_Angle; });
+				m_Angle = value;
+			}
+		}
+
+		/// <summary>Whether the shape's content is mirrored along X.</summary>
+		public bool FlipX
+		{
+			get { return m_bFlipX; }
+			set
+			{
+				RecordChange("FlipX", m_bFlipX, delegate(object v) { m_bFlipX = (bool)v; }, delegate { return m_bFlipX; });
+				m_bFlipX = value;
+			}
+		}
+
+		/// <summary>Whether the shape's content is mirrored along Y.</summary>
+		public bool FlipY
+		{
+			get { return m_bFlipY; }
+			set
+			{
+				RecordChange("FlipY", m_bFlipY, delegate(object v) { m_bFlipY = (bool)v; }, delegate { return m_bFlipY; });
+				m_bFlipY = value;
+			}
+		}
 
 		public virtual NRectangleF Bounds
 		{
@@ -239,6 +322,29 @@ namespace Nevron.Diagram
 				toShape.m_Connectors.Add(this);
 		}
 
+		/// <summary>Glues the ends to other shapes, as one undoable change.</summary>
+		public void Reconnect(NShape fromShape, NShape toShape)
+		{
+			RecordChange("Ends", new object[] { m_FromShape, m_ToShape, m_StartPoint, m_EndPoint },
+				delegate(object v) { object[] e = (object[])v; Connect((NShape)e[0], (NShape)e[1]); m_StartPoint = (NPointF)e[2]; m_EndPoint = (NPointF)e[3]; },
+				delegate { return new object[] { m_FromShape, m_ToShape, m_StartPoint, m_EndPoint }; });
+			Connect(fromShape, toShape);
+		}
+
+		/// <summary>Swaps the start and the end.</summary>
+		public void Reverse()
+		{
+			RecordChange("Ends", new object[] { m_FromShape, m_ToShape, m_StartPoint, m_EndPoint },
+				delegate(object v) { object[] e = (object[])v; m_FromShape = (NShape)e[0]; m_ToShape = (NShape)e[1]; m_StartPoint = (NPointF)e[2]; m_EndPoint = (NPointF)e[3]; },
+				delegate { return new object[] { m_FromShape, m_ToShape, m_StartPoint, m_EndPoint }; });
+			NShape from = m_FromShape;
+			m_FromShape = m_ToShape;
+			m_ToShape = from;
+			NPointF start = m_StartPoint;
+			m_StartPoint = m_EndPoint;
+			m_EndPoint = start;
+		}
+
 		public void Disconnect()
 		{
 			if(m_FromShape != null)
@@ -292,15 +398,49 @@ namespace Nevron.Diagram
 
 		public void AddChild(NDiagramElement child)
 		{
+			RecordChildren();
 			child.m_Parent = this;
 			m_Children.Add(child);
 		}
 
 		public void RemoveChild(NDiagramElement child)
 		{
+			RecordChildren();
 			m_Children.Remove(child);
 			if(child.m_Parent == this)
 				child.m_Parent = null;
+		}
+
+		/// <summary>Puts the children in the given order (a new z-order); the list must hold the same nodes.</summary>
+		public void SetChildrenOrder(INNode[] children)
+		{
+			RecordChildren();
+			m_Children.Clear();
+			foreach(INNode child in children)
+				m_Children.Add(child);
+		}
+
+		/// <summary>Records the list of children and their parents for undo.</summary>
+		internal void RecordChildren()
+		{
+			RecordChange("Children", Snapshot(), delegate(object v)
+			{
+				object[] state = (object[])v;
+				m_Children.Clear();
+				foreach(NDiagramElement child in (object[])state[0])
+				{
+					m_Children.Add(child);
+					child.m_Parent = this;
+				}
+			}, delegate { return Snapshot(); });
+		}
+
+		private object[] Snapshot()
+		{
+			object[] children = new object[m_Children.Count];
+			for(int i = 0; i < children.Length; i++)
+				children[i] = m_Children[i];
+			return new object[] { children };
 		}
 	}
 
@@ -323,6 +463,7 @@ namespace Nevron.Diagram
 		internal int m_UpdateCount;
 		internal bool m_bModified;
 		internal float m_Resolution = 96;
+		internal NBackgroundStyle m_BackgroundStyle = new NBackgroundStyle();
 		internal NMeasurementUnit m_MeasurementUnit = NGraphicsUnit.Pixel;
 
 		public NDocument()
@@ -338,6 +479,17 @@ namespace Nevron.Diagram
 		public NDocumentEventSinkService EventSinkService { get { return m_EventSinkService; } }
 
 		public bool IsModified { get { return m_bModified; } set { m_bModified = value; } }
+
+		public NBackgroundStyle BackgroundStyle
+		{
+			get { return m_BackgroundStyle; }
+			set
+			{
+				m_BackgroundStyle = value;
+				m_bModified = true;
+				SmartRefreshAllViews();
+			}
+		}
 
 		public float Resolution { get { return m_Resolution; } set { m_Resolution = value; } }
 
@@ -408,6 +560,122 @@ namespace Nevron.Diagram
 		public NLayerCollection Layers { get { return m_Layers; } }
 
 		public NLayer ActiveLayer { get { return m_ActiveLayer; } set { m_ActiveLayer = value; } }
+
+		/// <summary>The steps and page settings of the drawing.</summary>
+		public NDrawingDocumentSettings Settings { get { return m_Settings; } }
+
+		/// <summary>The page the drawing is laid out on, at the origin.</summary>
+		public NRectangleF Bounds
+		{
+			get { return new NRectangleF(0, 0, m_Width, m_Height); }
+		}
+
+		public float Width { get { return m_Width; } set { m_Width = value; } }
+		public float Height { get { return m_Height; } set { m_Height = value; } }
+
+		internal NDrawingDocumentSettings m_Settings = new NDrawingDocumentSettings();
+		internal float m_Width = 800;
+		internal float m_Height = 600;
+	}
+
+	/// <summary>The steps the commands change a drawing by, and its page settings.</summary>
+	[Serializable]
+	[System.ComponentModel.TypeConverter(typeof(System.ComponentModel.ExpandableObjectConverter))]
+	public class NDrawingDocumentSettings
+	{
+		public float HorizontalSpacingStep { get; set; } = 10;
+		public float VerticalSpacingStep { get; set; } = 10;
+		public float RotationStep { get; set; } = 90;
+		public float NudgeLeft { get; set; } = 1;
+		public float NudgeRight { get; set; } = 1;
+		public float NudgeTop { get; set; } = 1;
+		public float NudgeBottom { get; set; } = 1;
+		public NPageSettings PageSettings { get; set; } = new NPageSettings();
+	}
+
+	/// <summary>Page settings: orientation and margins in hundredths of an inch.</summary>
+	[Serializable]
+	[System.ComponentModel.TypeConverter(typeof(System.ComponentModel.ExpandableObjectConverter))]
+	public class NPageSettings
+	{
+		public bool Landscape { get; set; }
+		public int MarginLeft { get; set; } = 100;
+		public int MarginTop { get; set; } = 100;
+		public int MarginRight { get; set; } = 100;
+		public int MarginBottom { get; set; } = 100;
+
+		public NPageSettings()
+		{
+		}
+
+		public NPageSettings(System.Drawing.Printing.PageSettings pageSettings)
+		{
+			Landscape = pageSettings.Landscape;
+			MarginLeft = pageSettings.Margins.Left;
+			MarginTop = pageSettings.Margins.Top;
+			MarginRight = pageSettings.Margins.Right;
+			MarginBottom = pageSettings.Margins.Bottom;
+		}
+
+		/// <summary>Writes these settings to the printing page settings.</summary>
+		public void Apply(System.Drawing.Printing.PageSettings pageSettings)
+		{
+			pageSettings.Landscape = Landscape;
+			pageSettings.Margins = new System.Drawing.Printing.Margins(MarginLeft, MarginRight, MarginTop, MarginBottom);
+		}
+
+		/// <summary>Takes the values of other settings.</summary>
+		public void InitFromPageSettings(NPageSettings other)
+		{
+			Landscape = other.Landscape;
+			MarginLeft = other.MarginLeft;
+			MarginTop = other.MarginTop;
+			MarginRight = other.MarginRight;
+			MarginBottom = other.MarginBottom;
+		}
+	}
+
+	/// <summary>The information about a document.</summary>
+	[Serializable]
+	[System.ComponentModel.TypeConverter(typeof(System.ComponentModel.ExpandableObjectConverter))]
+	public class NDocumentInfo
+	{
+		[NonSerialized]
+		internal NDocument m_Document;
+		internal string m_Title = "";
+
+		public string Title
+		{
+			get { return m_Title; }
+			set
+			{
+				m_Title = value;
+				if(m_Document != null)
+				{
+					m_Document.m_bModified = true;
+					m_Document.EventSinkService.RaiseNodeEvent("NodeAttributePropertyChanged", m_Document, new NNodeAttributePropertyEventArgs(m_Document, NDR.AttributeInfo + ".Title"));
+				}
+			}
+		}
+	}
+
+	/// <summary>A library: a document of master shapes with a title.</summary>
+	[Serializable]
+	public class NLibraryDocument : NDocument
+	{
+		internal NDocumentInfo m_Info = new NDocumentInfo();
+		internal NLayer m_Masters = new NLayer();
+
+		public NLibraryDocument()
+		{
+			m_Info.m_Document = this;
+			m_Masters.m_Parent = this;
+		}
+
+		public NDocumentInfo Info { get { return m_Info; } }
+
+		/// <summary>The master shapes.</summary>
+		public NLayer Masters { get { return m_Masters; } }
 	}
 
 	/// <summary>Limits the undo history.</summary>
@@ -442,9 +710,15 @@ namespace Nevron.Diagram
 
 		public bool IsPaused { get { return m_PauseCount > 0; } }
 
-		public bool CanUndo { get { return m_Undo.Count > 0 && m_Current == null; } }
+		public bool CanUndo()
+		{
+			return m_Undo.Count > 0 && m_Current == null;
+		}
 
-		public bool CanRedo { get { return m_Redo.Count > 0 && m_Current == null; } }
+		public bool CanRedo()
+		{
+			return m_Redo.Count > 0 && m_Current == null;
+		}
 
 		/// <summary>The descriptions of the undoable steps, the latest last.</summary>
 		public string[] UndoDescriptions
@@ -472,7 +746,7 @@ namespace Nevron.Diagram
 
 		public void Undo()
 		{
-			if(!CanUndo)
+			if(!CanUndo())
 				return;
 
 			NHistoryTransaction transaction = (NHistoryTransaction)m_Undo[m_Undo.Count - 1];
@@ -480,12 +754,13 @@ namespace Nevron.Diagram
 			transaction.Undo();
 			m_Redo.Add(transaction);
 			m_Document.m_bModified = true;
+			m_Document.m_EventSinkService.OnDocumentModified();
 			m_Document.SmartRefreshAllViews();
 		}
 
 		public void Redo()
 		{
-			if(!CanRedo)
+			if(!CanRedo())
 				return;
 
 			NHistoryTransaction transaction = (NHistoryTransaction)m_Redo[m_Redo.Count - 1];
@@ -493,6 +768,7 @@ namespace Nevron.Diagram
 			transaction.Redo();
 			m_Undo.Add(transaction);
 			m_Document.m_bModified = true;
+			m_Document.m_EventSinkService.OnDocumentModified();
 			m_Document.SmartRefreshAllViews();
 		}
 
@@ -516,6 +792,7 @@ namespace Nevron.Diagram
 
 			transaction.CaptureNewValues();
 			m_Undo.Add(transaction);
+			m_Document.m_EventSinkService.OnDocumentModified();
 			while(m_Undo.Count > m_MaxUndoLevels && m_Undo.Count > 0)
 				m_Undo.RemoveAt(0);
 			m_Redo.Clear();
@@ -634,6 +911,108 @@ namespace Nevron.Diagram
 			if(m_PauseCount > 0)
 				m_PauseCount--;
 		}
+
+		/// <summary>Raised when a change to the document is committed, undone or redone.</summary>
+		public event DocumentEventHandler DocumentModified;
+
+		/// <summary>Calls the handler when the named event happens to the node.</summary>
+		public void AddNodeEventListener(string eventName, INNode node, Delegate handler)
+		{
+			m_Listeners.Add(new object[] { eventName, node, handler });
+		}
+
+		public void RemoveNodeEventListener(string eventName, INNode node, Delegate handler)
+		{
+			for(int i = m_Listeners.Count - 1; i >= 0; i--)
+			{
+				object[] listener = (object[])m_Listeners[i];
+				if((string)listener[0] == eventName && listener[1] == node && Equals(listener[2], handler))
+					m_Listeners.RemoveAt(i);
+			}
+		}
+
+		internal void RaiseNodeEvent(string eventName, INNode node, EventArgs args)
+		{
+			if(IsPaused)
+				return;
+			foreach(object[] listener in m_Listeners.ToArray())
+			{
+				if((string)listener[0] == eventName && listener[1] == node)
+					((Delegate)listener[2]).DynamicInvoke(args);
+			}
+		}
+
+		internal void OnDocumentModified()
+		{
+			if(!IsPaused && DocumentModified != null)
+				DocumentModified(new NDocumentEventArgs(m_Document));
+		}
+
+		private readonly ArrayList m_Listeners = new ArrayList();
+	}
+
+	/// <summary>Data of a document event.</summary>
+	public class NDocumentEventArgs : EventArgs
+	{
+		private readonly NDocument m_Document;
+
+		public NDocumentEventArgs(NDocument document)
+		{
+			m_Document = document;
+		}
+
+		public NDocument Document { get { return m_Document; } }
+	}
+
+	/// <summary>Data of a document event that can be cancelled.</summary>
+	public class NDocumentCancelEventArgs : NDocumentEventArgs
+	{
+		public NDocumentCancelEventArgs(NDocument document) : base(document)
+		{
+		}
+
+		public bool Cancel { get; set; }
+	}
+
+	public delegate void DocumentEventHandler(NDocumentEventArgs args);
+	public delegate void DocumentCancelEventHandler(NDocumentCancelEventArgs args);
+
+	/// <summary>Data of an event about a node attribute.</summary>
+	public class NNodeAttributeEventArgs : EventArgs
+	{
+		private readonly INNode m_Node;
+		private readonly string m_AttributeName;
+
+		public NNodeAttributeEventArgs(INNode node, string attributeName)
+		{
+			m_Node = node;
+			m_AttributeName = attributeName;
+		}
+
+		public INNode Node { get { return m_Node; } }
+		public string AttributeName { get { return m_AttributeName; } }
+	}
+
+	/// <summary>Data of an event about a property of a node attribute.</summary>
+	public class NNodeAttributePropertyEventArgs : NNodeAttributeEventArgs
+	{
+		public NNodeAttributePropertyEventArgs(INNode node, string attributeName) : base(node, attributeName)
+		{
+		}
+	}
+
+	public delegate void NodeAttributeEventHandler(NNodeAttributeEventArgs args);
+	public delegate void NodeAttributePropertyEventHandler(NNodeAttributePropertyEventArgs args);
+
+	/// <summary>Attribute names.</summary>
+	public sealed class NDR
+	{
+		public const string AttributeInfo = "Info";
+	}
+
+	/// <summary>Type used to load the diagram assembly.</summary>
+	public class NDiagramLoadAssemblyType
+	{
 	}
 }
 

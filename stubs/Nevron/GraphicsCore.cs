@@ -207,6 +207,19 @@ namespace Nevron.GraphicsCore
 		void ConvertMeasurementUnit(NMeasurementUnitConverter converter, NMeasurementUnit from, NMeasurementUnit to);
 	}
 
+	/// <summary>A direction; Up, Right, Down and Left name N, E, S and W too.</summary>
+	public enum CompassDirection
+	{
+		N,
+		E,
+		S,
+		W,
+		Up = N,
+		Right = E,
+		Down = S,
+		Left = W
+	}
+
 	/// <summary>An object with a resolution.</summary>
 	public interface INResolution
 	{

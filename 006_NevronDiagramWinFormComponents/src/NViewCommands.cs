@@ -1,0 +1,548 @@
+using System;
+using System.Windows.Forms;
+
+using Nevron.Dom;
+using Nevron.GraphicsCore;
+using Nevron.Diagram;
+using Nevron.Diagram.Batches;
+using Nevron.Diagram.Extensions;
+using Nevron.Diagram.WinForm;
+using Nevron.UI.WinForm.Controls;
+using Nevron.UI.WinForm.Docking;
+
+namespace Nevron.Diagram.WinForm.Components
+{
+	public class NToggleGridCommand : NDiagramCheckButtonCommand
+	{
+		public NToggleGridCommand() : base((int)DiagramCommandRange.View, (int)DiagramCommand.ToggleGrid, "Grid", "Grid") { }
+		public override bool Enabled
+		{
+			get
+			{
+				if (m_Commander == null || m_Commander.m_View == null)
+					return false;
+				return true;
+			}
+		}
+		public override bool Checked
+		{
+			get
+			{
+				if (m_Commander == null)
+					return false;
+				NDrawingView view = m_Commander.m_View;
+				if (view == null)
+					return false;
+				return view.Grid.Visible;
+			}
+		}
+		public override void Execute()
+		{
+			if (m_Commander == null)
+				return;
+			NDrawingView view = m_Commander.m_View;
+			if (view == null)
+				return;
+			view.Grid.Visible = !view.Grid.Visible;
+			view.Refresh();
+		}
+	}
+
+	public class NToggleShadowsCommand : NDiagramCheckButtonCommand
+	{
+		public NToggleShadowsCommand() : base((int)DiagramCommandRange.View, (int)DiagramCommand.ToggleShadows, "Shadows", "Shadows") { }
+		public override bool Enabled
+		{
+			get
+			{
+				if (m_Commander == null || m_Commander.m_View == null)
+					return false;
+				return true;
+			}
+		}
+		public override bool Checked
+		{
+			get
+			{
+				if (m_Commander == null)
+					return false;
+				NDrawingView view = m_Commander.m_View;
+				if (view == null)
+					return false;
+				return view.GlobalVisibility.ShowShadows;
+			}
+		}
+		public override void Execute()
+		{
+			if (m_Commander == null)
+				return;
+			NDrawingView view = m_Commander.m_View;
+			if (view == null)
+				return;
+			view.GlobalVisibility.ShowShadows = !view.GlobalVisibility.ShowShadows;
+			view.Refresh();
+		}
+	}
+
+	public class NToggleArrowheadsCommand : NDiagramCheckButtonCommand
+	{
+		public NToggleArrowheadsCommand() : base((int)DiagramCommandRange.View, (int)DiagramCommand.ToggleArrowheads, "Arrowheads", "Arrowheads") { }
+		public override bool Enabled
+		{
+			get
+			{
+				if (m_Commander == null || m_Commander.m_View == null)
+					return false;
+				return true;
+			}
+		}
+		public override bool Checked
+		{
+			get
+			{
+				if (m_Commander == null)
+					return false;
+				NDrawingView view = m_Commander.m_View;
+				if (view == null)
+					return false;
+				return view.GlobalVisibility.ShowArrowheads;
+			}
+		}
+		public override void Execute()
+		{
+			if (m_Commander == null)
+				return;
+			NDrawingView view = m_Commander.m_View;
+			if (view == null)
+				return;
+			view.GlobalVisibility.ShowArrowheads = !view.GlobalVisibility.ShowArrowheads;
+			view.Refresh();
+		}
+	}
+
+	public class NTogglePropertyBrowserCommand : NDiagramCheckButtonCommand
+	{
+		public NTogglePropertyBrowserCommand() : base((int)DiagramCommandRange.View, (int)DiagramCommand.TogglePropertyBrowser, "Property browser", "Property browser") { }
+		public override bool Enabled
+		{
+			get
+			{
+				if (m_Commander == null || m_Commander.m_PropertyBrowser == null)
+					return false;
+				return true;
+			}
+		}
+		public override bool Checked
+		{
+			get
+			{
+				if (m_Commander == null)
+					return false;
+				Control control = m_Commander.m_PropertyBrowser;
+				if (control == null)
+					return false;
+				NDockingPanel dockingPanel = NControlHelper.GetParentOfType(control, typeof(NDockingPanel)) as NDockingPanel;
+				if (dockingPanel == null)
+					return control.Visible;
+				else
+					return dockingPanel.DockState != DockState.Unknown;
+			}
+		}
+		public override void Execute()
+		{
+			if (m_Commander == null)
+				return;
+			Control control = m_Commander.m_PropertyBrowser;
+			if (control == null)
+				return;
+			bool checkedState = Checked;
+			NDockingPanel dockingPanel = NControlHelper.GetParentOfType(control, typeof(NDockingPanel)) as NDockingPanel;
+			if (dockingPanel != null)
+			{
+				if (checkedState)
+					dockingPanel.Close();
+				else
+					dockingPanel.Display();
+			}
+			else
+				control.Visible = !checkedState;
+		}
+	}
+
+	public class NTogglePanAndZoomCommand : NDiagramCheckButtonCommand
+	{
+		public NTogglePanAndZoomCommand() : base((int)DiagramCommandRange.View, (int)DiagramCommand.TogglePanAndZoom, "Pan and zoom", "Pan and zoom") { }
+		public override bool Enabled
+		{
+			get
+			{
+				if (m_Commander == null || m_Commander.m_PanAndZoomControl == null)
+					return false;
+				return true;
+			}
+		}
+		public override bool Checked
+		{
+			get
+			{
+				if (m_Commander == null)
+					return false;
+				Control control = m_Commander.m_PanAndZoomControl;
+				if (control == null)
+					return false;
+				NDockingPanel dockingPanel = NControlHelper.GetParentOfType(control, typeof(NDockingPanel)) as NDockingPanel;
+				if (dockingPanel == null)
+					return control.Visible;
+				else
+					return dockingPanel.DockState != DockState.Unknown;
+			}
+		}
+		public override void Execute()
+		{
+			if (m_Commander == null)
+				return;
+			Control control = m_Commander.m_PanAndZoomControl;
+			if (control == null)
+				return;
+			bool checkedState = Checked;
+			NDockingPanel dockingPanel = NControlHelper.GetParentOfType(control, typeof(NDockingPanel)) as NDockingPanel;
+			if (dockingPanel != null)
+			{
+				if (checkedState)
+					dockingPanel.Close();
+				else
+					dockingPanel.Display();
+			}
+			else
+				control.Visible = !checkedState;
+		}
+	}
+
+	public class NToggleSnapToRulersCommand : NDiagramCheckButtonCommand
+	{
+		public NToggleSnapToRulersCommand() : base((int)DiagramCommandRange.View, (int)DiagramCommand.ToggleSnapToRulers, "Snap to rulers", "Snap to rulers") { }
+		public override bool Enabled
+		{
+			get
+			{
+				if (m_Commander == null || m_Commander.m_View == null)
+					return false;
+				return true;
+			}
+		}
+		public override bool Checked
+		{
+			get
+			{
+				if (m_Commander == null)
+					return false;
+				NDrawingView view = m_Commander.m_View;
+				if (view == null)
+					return false;
+				return view.SnapManager.SnapTo.Rulers;
+			}
+		}
+		public override void Execute()
+		{
+			if (m_Commander == null)
+				return;
+			NDrawingView view = m_Commander.m_View;
+			if (view == null)
+				return;
+			view.SnapManager.SnapTo.Rulers = !view.SnapManager.SnapTo.Rulers;
+		}
+	}
+
+	public class NToggleSnapRotationCommand : NDiagramCheckButtonCommand
+	{
+		public NToggleSnapRotationCommand() : base((int)DiagramCommandRange.View, (int)DiagramCommand.ToggleSnapRotation, "Snap rotation", "Snap rotation") { }
+		public override bool Enabled
+		{
+			get
+			{
+				if (m_Commander == null || m_Commander.m_View == null)
+					return false;
+				return true;
+			}
+		}
+		public override bool Checked
+		{
+			get
+			{
+				if (m_Commander == null)
+					return false;
+				NDrawingView view = m_Commander.m_View;
+				if (view == null)
+					return false;
+				return view.SnapManager.SnapTo.Rotation;
+			}
+		}
+		public override void Execute()
+		{
+			if (m_Commander == null)
+				return;
+			NDrawingView view = m_Commander.m_View;
+			if (view == null)
+				return;
+			view.SnapManager.SnapTo.Rotation = !view.SnapManager.SnapTo.Rotation;
+		}
+	}
+
+	public class NSetGridStyleToMajorDotsCommand : NDiagramCheckButtonCommand
+	{
+		public NSetGridStyleToMajorDotsCommand() : base((int)DiagramCommandRange.View, (int)DiagramCommand.SetGridStyleToMajorDots, "Major dots", "Major dots") { }
+		public override bool Enabled
+		{
+			get
+			{
+				if (m_Commander == null || m_Commander.m_View == null)
+					return false;
+				return true;
+			}
+		}
+		public override bool Checked
+		{
+			get
+			{
+				if (m_Commander == null)
+					return false;
+				NDrawingView view = m_Commander.m_View;
+				if (view == null)
+					return false;
+				return view.Grid.GridStyle == GridStyle.MajorDots;
+			}
+		}
+		public override void Execute()
+		{
+			if (m_Commander == null)
+				return;
+			NDrawingView view = m_Commander.m_View;
+			if (view == null)
+				return;
+			view.Grid.GridStyle = GridStyle.MajorDots;
+			view.SmartRefresh();
+		}
+	}
+
+	public class NSetGridStyleToInterlacedHorizontallyCommand : NDiagramCheckButtonCommand
+	{
+		public NSetGridStyleToInterlacedHorizontallyCommand() : base((int)DiagramCommandRange.View, (int)DiagramCommand.SetGridStyleToInterlacedHorizontally, "Interlaced horizontally", "Interlaced horizontally") { }
+		public override bool Enabled
+		{
+			get
+			{
+				if (m_Commander == null || m_Commander.m_View == null)
+					return false;
+				return true;
+			}
+		}
+		public override bool Checked
+		{
+			get
+			{
+				if (m_Commander == null)
+					return false;
+				NDrawingView view = m_Commander.m_View;
+				if (view == null)
+					return false;
+				return view.Grid.GridStyle == GridStyle.InterlacedHorizontally;
+			}
+		}
+		public override void Execute()
+		{
+			if (m_Commander == null)
+				return;
+			NDrawingView view = m_Commander.m_View;
+			if (view == null)
+				return;
+			view.Grid.GridStyle = GridStyle.InterlacedHorizontally;
+			view.SmartRefresh();
+		}
+	}
+
+	public class NSetViewLayoutToNormalCommand : NDiagramCheckButtonCommand
+	{
+		public NSetViewLayoutToNormalCommand() : base((int)DiagramCommandRange.ViewLayout, (int)DiagramCommand.SetViewLayoutToNormal, "Normal", "Normal") { }
+		public override bool Enabled
+		{
+			get
+			{
+				if (m_Commander == null || m_Commander.m_View == null)
+					return false;
+				return true;
+			}
+		}
+		public override bool Checked
+		{
+			get
+			{
+				if (m_Commander == null)
+					return false;
+				NDrawingView view = m_Commander.m_View;
+				if (view == null)
+					return false;
+				return view.ViewLayout == ViewLayout.Normal;
+			}
+		}
+		public override void Execute()
+		{
+			if (m_Commander == null)
+				return;
+			NDrawingView view = m_Commander.m_View;
+			if (view == null)
+				return;
+			view.ViewLayout = ViewLayout.Normal;
+			view.SmartRefresh();
+		}
+	}
+
+	public class NSetViewLayoutToFitCommand : NDiagramCheckButtonCommand
+	{
+		public NSetViewLayoutToFitCommand() : base((int)DiagramCommandRange.ViewLayout, (int)DiagramCommand.SetViewLayoutToFit, "Fit", "Fit") { }
+		public override bool Enabled
+		{
+			get
+			{
+				if (m_Commander == null || m_Commander.m_View == null)
+					return false;
+				return true;
+			}
+		}
+		public override bool Checked
+		{
+			get
+			{
+				if (m_Commander == null)
+					return false;
+				NDrawingView view = m_Commander.m_View;
+				if (view == null)
+					return false;
+				return view.ViewLayout == ViewLayout.Fit;
+			}
+		}
+		public override void Execute()
+		{
+			if (m_Commander == null)
+				return;
+			NDrawingView view = m_Commander.m_View;
+			if (view == null)
+				return;
+			view.ViewLayout = ViewLayout.Fit;
+			view.SmartRefresh();
+		}
+	}
+
+	public class NSetViewLayoutToStretchCommand : NDiagramCheckButtonCommand
+	{
+		public NSetViewLayoutToStretchCommand() : base((int)DiagramCommandRange.ViewLayout, (int)DiagramCommand.SetViewLayoutToStretch, "Stretch", "Stretch") { }
+		public override bool Enabled
+		{
+			get
+			{
+				if (m_Commander == null || m_Commander.m_View == null)
+					return false;
+				return true;
+			}
+		}
+		public override bool Checked
+		{
+			get
+			{
+				if (m_Commander == null)
+					return false;
+				NDrawingView view = m_Commander.m_View;
+				if (view == null)
+					return false;
+				return view.ViewLayout == ViewLayout.Stretch;
+			}
+		}
+		public override void Execute()
+		{
+			if (m_Commander == null)
+				return;
+			NDrawingView view = m_Commander.m_View;
+			if (view == null)
+				return;
+			view.ViewLayout = ViewLayout.Stretch;
+			view.SmartRefresh();
+		}
+	}
+
+	public class NChangeGridStyleCommand : NDiagramOptionMenuCommand
+	{
+		public NChangeGridStyleCommand() : base((int)DiagramCommandRange.View, (int)DiagramCommand.ChangeGridStyle, "Grid style", "Grid style")
+		{
+			m_Items = new int[] { (int)DiagramCommand.SetGridStyleToMajorLines, (int)DiagramCommand.SetGridStyleToMajorMinorLines, (int)DiagramCommand.SetGridStyleToMajorDots, (int)DiagramCommand.SetGridStyleToInterlaced, (int)DiagramCommand.SetGridStyleToInterlacedHorizontally, (int)DiagramCommand.SetGridStyleToInterlacedVertically };
+		}
+		public override bool Enabled
+		{
+			get
+			{
+				if (m_Commander == null || m_Commander.m_View == null)
+					return false;
+				return true;
+			}
+		}
+		public override bool GetSelectedItemImageInfo(out ImageList imageList, out int imageIndex)
+		{
+			imageList = null;
+			imageIndex = -1;
+			if (m_Commander == null || m_Commander.m_View == null)
+				return false;
+			switch (m_Commander.m_View.Grid.GridStyle)
+			{
+				case GridStyle.MajorLines:
+					return NDWFCR.GetCommandImageInfo(DiagramCommand.SetGridStyleToMajorLines, out imageList, out imageIndex);
+				case GridStyle.MajorMinorLines:
+					return NDWFCR.GetCommandImageInfo(DiagramCommand.SetGridStyleToMajorMinorLines, out imageList, out imageIndex);
+				case GridStyle.MajorDots:
+					return NDWFCR.GetCommandImageInfo(DiagramCommand.SetGridStyleToMajorDots, out imageList, out imageIndex);
+				case GridStyle.Interlaced:
+					return NDWFCR.GetCommandImageInfo(DiagramCommand.SetGridStyleToInterlaced, out imageList, out imageIndex);
+				case GridStyle.InterlacedHorizontally:
+					return NDWFCR.GetCommandImageInfo(DiagramCommand.SetGridStyleToInterlacedHorizontally, out imageList, out imageIndex);
+				case GridStyle.InterlacedVertically:
+					return NDWFCR.GetCommandImageInfo(DiagramCommand.SetGridStyleToInterlacedVertically, out imageList, out imageIndex);
+			}
+			return false;
+		}
+	}
+
+	public class NChangeViewLayoutCommand : NDiagramOptionMenuCommand
+	{
+		public NChangeViewLayoutCommand() : base((int)DiagramCommandRange.ViewLayout, (int)DiagramCommand.ChangeViewLayout, "View layout", "View layout")
+		{
+			m_Items = new int[] { (int)DiagramCommand.SetViewLayoutToNormal, (int)DiagramCommand.SetViewLayoutToFit, (int)DiagramCommand.SetViewLayoutToStretch, (int)DiagramCommand.SetViewLayoutToStretchToWidth, (int)DiagramCommand.SetViewLayoutToStretchToHeight };
+		}
+		public override bool Enabled
+		{
+			get
+			{
+				if (m_Commander == null || m_Commander.m_View == null)
+					return false;
+				return true;
+			}
+		}
+		public override bool GetSelectedItemImageInfo(out ImageList imageList, out int imageIndex)
+		{
+			imageList = null;
+			imageIndex = -1;
+			if (m_Commander == null || m_Commander.m_View == null)
+				return false;
+			switch (m_Commander.m_View.ViewLayout)
+			{
+				case ViewLayout.Normal:
+					return NDWFCR.GetCommandImageInfo(DiagramCommand.SetViewLayoutToNormal, out imageList, out imageIndex);
+				case ViewLayout.Fit:
+					return NDWFCR.GetCommandImageInfo(DiagramCommand.SetViewLayoutToFit, out imageList, out imageIndex);
+				case ViewLayout.Stretch:
+					return NDWFCR.GetCommandImageInfo(DiagramCommand.SetViewLayoutToStretch, out imageList, out imageIndex);
+				case ViewLayout.StretchToWidth:
+					return NDWFCR.GetCommandImageInfo(DiagramCommand.SetViewLayoutToStretchToWidth, out imageList, out imageIndex);
+				case ViewLayout.StretchToHeight:
+					return NDWFCR.GetCommandImageInfo(DiagramCommand.SetViewLayoutToStretchToHeight, out imageList, out imageIndex);
+			}
+			return false;
+		}
+	}
+}
