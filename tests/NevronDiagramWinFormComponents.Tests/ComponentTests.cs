@@ -58,6 +58,19 @@ namespace NevronDiagramWinFormComponents.Tests
 		}
 
 		[Fact]
+		public void AboutDialogLoadsItsPicture()
+		{
+			using(NAboutDialog dialog = new NAboutDialog())
+			{
+				System.Windows.Forms.PictureBox picture = null;
+				foreach(System.Windows.Forms.Control control in dialog.Controls)
+					picture = control as System.Windows.Forms.PictureBox ?? picture;
+
+				Assert.NotNull(picture.Image);
+			}
+		}
+
+		[Fact]
 		public void OptionsCategoryWritesMaxUndoLevelsBack()
 		{
 			Program p = new Program();
