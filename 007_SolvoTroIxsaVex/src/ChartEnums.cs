@@ -19,7 +19,9 @@ namespace SolvoTro.IxsaVex.Charting
 	{
 		Between0and180 = 0,
 		Between180and360 = 1,
-		AllBetween0and360 = 2
+		AllBetween0and360 = 2,
+		// other names for the values above, and values only the callers name
+		Startto180 = Between0and180
 	}
 
 	public enum AngularUnits
@@ -33,7 +35,15 @@ namespace SolvoTro.IxsaVex.Charting
 		Category = 0,
 		Date = 1,
 		ValueLinear = 2,
-		ValueLog = 3
+		ValueLog = 3,
+		// other names for the values above, and values only the callers name
+		Integer = Category,
+		Simple = Category,
+		Data = Category,
+		Value = ValueLinear,
+		Numeric = ValueLinear,
+		None = ValueLinear,
+		TimeSpan = Date
 	}
 
 	public enum AxisPositionType
@@ -42,7 +52,10 @@ namespace SolvoTro.IxsaVex.Charting
 		Left = 1,
 		Right = 2,
 		Top = 3,
-		Bottom = 4
+		Bottom = 4,
+		// other names for the values above, and values only the callers name
+		Auto = Variable,
+		NearAxis = Variable
 	}
 
 	public enum AxisScaleType
@@ -89,7 +102,10 @@ namespace SolvoTro.IxsaVex.Charting
 	{
 		NoBorder = 0,
 		Simple = 1,
-		Texture = 2
+		Texture = 2,
+		// other names for the values above, and values only the callers name
+		Solid = Simple,
+		SingleLine = Simple
 	}
 
 	public enum ButtonState
@@ -163,7 +179,20 @@ namespace SolvoTro.IxsaVex.Charting
 		Scatter2D = 350,
 		Scatter3D = 360,
 		Surface3D = 370,
-		Volume2D = 380
+		Volume2D = 380,
+		// other names for the values above, and values only the callers name
+		Pie = Pie2D,
+		Bubble = Bubble2D,
+		Polar = Polar2D,
+		Candle = CandleStick2D,
+		CandlePick = CandleStick2D,
+		Radar = Radar2D,
+		Stacked100 = BarStackedPercent2D,
+		VerticalBar = Bar2D,
+		Bar3D = BarSimple3D,
+		Line = Line2D,
+		Gantt3D = 276,
+		Cylinder = 385
 	}
 
 	public enum ClipShape
@@ -198,7 +227,9 @@ namespace SolvoTro.IxsaVex.Charting
 		None = 0,
 		ChartTitle = 1,
 		Grid = 2,
-		Legend = 3
+		Legend = 3,
+		// other names for the values above, and values only the callers name
+		Location = None
 	}
 
 	internal enum DecorType
@@ -206,7 +237,9 @@ namespace SolvoTro.IxsaVex.Charting
 		MajorTick = 0,
 		MinorTick = 1,
 		GridLine = 2,
-		Label = 3
+		Label = 3,
+		// other names for the values above, and values only the callers name
+		Axis = 4
 	}
 
 	public enum DeleteASPNetTempFileMode
@@ -239,7 +272,12 @@ namespace SolvoTro.IxsaVex.Charting
 		Percent = 2,
 		Standard = 3,
 		StandardDeviation = 4,
-		UserDefined = 5
+		UserDefined = 5,
+		// other names for the values above, and values only the callers name
+		None = Off,
+		FixedValue = Fixed,
+		StError = Standard,
+		StdDev = StandardDeviation
 	}
 
 	public enum EventType
@@ -288,7 +326,9 @@ namespace SolvoTro.IxsaVex.Charting
 		LeftTopRight = 13,
 		BottomTopRight = 11,
 		BottomLeftRight = 14,
-		BottomLeftTopRight = 15
+		BottomLeftTopRight = 15,
+		// other names for the values above, and values only the callers name
+		All = BottomLeftTopRight
 	}
 
 	public enum GifColorPalette
@@ -323,7 +363,9 @@ namespace SolvoTro.IxsaVex.Charting
 		CornerFromBottomLeft = 19,
 		RadiallyCenterOut = 20,
 		RadiallyEdgesIn = 21,
-		ThreeDBubble = 22
+		ThreeDBubble = 22,
+		// other names for the values above, and values only the callers name
+		FromCenter = RadiallyCenterOut
 	}
 
 	public enum GridLineType
@@ -335,7 +377,9 @@ namespace SolvoTro.IxsaVex.Charting
 	public enum ImageFileMode
 	{
 		WriteToDisk = 0,
-		ByteStream = 1
+		ByteStream = 1,
+		// other names for the values above, and values only the callers name
+		Buffer = ByteStream
 	}
 
 	[CLSCompliant(true)]
@@ -356,7 +400,12 @@ namespace SolvoTro.IxsaVex.Charting
 	{
 		IconsOn = 0,
 		BoxesOn = 1,
-		Off = 2
+		Off = 2,
+		// other names for the values above, and values only the callers name
+		BoxesDefault = BoxesOn,
+		SeriesIcons = IconsOn,
+		None = Off,
+		AutoFill = IconsOn
 	}
 
 	public enum LimitFillMode
@@ -399,7 +448,12 @@ namespace SolvoTro.IxsaVex.Charting
 		Polar = 11,
 		Radar = 12,
 		Gantt = 13,
-		Funnel = 14
+		Funnel = 14,
+		// other names for the values above, and values only the callers name
+		None = CurChartType,
+		Rectangle = Bar,
+		Cube3D = Bar,
+		Sphere3D = Scatter
 	}
 
 	/// <summary>
@@ -444,14 +498,69 @@ namespace SolvoTro.IxsaVex.Charting
 		StoneWashed = 460,
 		Vibrant = 467,
 		Warm = 474,
-		WebSafe = 480
+		WebSafe = 480,
+		// other names for the values above, and values only the callers name
+		NativeAutumn = Autumn,
+		NativeBeach = Beach,
+		NativeBlueSkys = BlueSkys,
+		NativeCool = Cool,
+		NativeDefault = Default,
+		NativeDivergeBrownBlue = DivergeBrownBlue,
+		NativeDivergePinkGreen = DivergePinkGreen,
+		NativeDivergeRedViolet = DivergeRedViolet,
+		NativeDivergeRustBlue = DivergeRustBlue,
+		NativeDivergeVioletGreen = DivergeVioletGreen,
+		NativeEarthtones = Earthtones,
+		NativeGarden = Garden,
+		NativeSolvoTro = SolvoTro,
+		NativeGrayscale1 = Grayscale1,
+		NativeGrayscale2 = Grayscale2,
+		NativeGrayscale3 = Grayscale3,
+		NativeMetals = Metals,
+		NativeNeon = Neon,
+		NativeOcean = Ocean,
+		NativePastel = Pastel,
+		NativePrimary = Primary,
+		NativeProduce = Produce,
+		NativeRainbow = Rainbow,
+		NativeRich = Rich,
+		NativeSequentialBlue = SequentialBlue,
+		NativeSequentialBlueViolet = SequentialBlueViolet,
+		NativeSequentialGreen = SequentialGreen,
+		NativeSequentialPinkViolet = SequentialPinkViolet,
+		NativeSequentialRed = SequentialRed,
+		NativeSequentialYellowGreen = SequentialYellowGreen,
+		NativeSequentialYellowRed = SequentialYellowRed,
+		NativeSpicey = Spicey,
+		NativeStoneWashed = StoneWashed,
+		NativeVibrant = Vibrant,
+		NativeWarm = Warm,
+		NativeWebSafe = WebSafe,
+		BuiltIn = Default,
+		EarthTones = Earthtones,
+		Pastels = Pastel,
+		Custom = 10,
+		BandedAutumn = 500,
+		Fire = 510,
+		Fresh = 520,
+		Hills = 530,
+		Meadows = 540,
+		NewspaperInk = 550,
+		Oasis = 560,
+		RedPurples = 570,
+		SandyBeach = 580,
+		Valencia = 590
 	}
 
 	public enum PieLabelLocation
 	{
 		Inside = 0,
 		Outside = 1,
-		SmartLabels = 2
+		SmartLabels = 2,
+		// other names for the values above, and values only the callers name
+		External = Outside,
+		Horizontal = 3,
+		Tangential = 4
 	}
 
 	internal enum PieQuadrant

@@ -78,7 +78,7 @@ namespace SolvoTro.IxsaVex.Charting
 			{
 				AccessChartLayoutDesigner testGS = (AccessChartLayoutDesigner)value;
 
-				Designer.ChartLayoutDesigner form = new Designer.ChartLayoutDesigner(testGS.Chart);
+				SolvoTro.IxsaVex.Designer.ChartLayoutDesigner form = new SolvoTro.IxsaVex.Designer.ChartLayoutDesigner(testGS.Chart);
 
 				System.Windows.Forms.DialogResult dlgRes = edSvc.ShowDialog(form);
 

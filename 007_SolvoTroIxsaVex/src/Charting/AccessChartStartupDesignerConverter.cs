@@ -78,7 +78,7 @@ namespace SolvoTro.IxsaVex.Charting
 			{
 				AccessChartStartupDesigner testGS = (AccessChartStartupDesigner)value;
 
-				Designer.ChartStartupDesigner form = new Designer.ChartStartupDesigner(testGS.Chart);
+				SolvoTro.IxsaVex.Designer.ChartStartupDesigner form = new SolvoTro.IxsaVex.Designer.ChartStartupDesigner(testGS.Chart);
 
 				System.Windows.Forms.DialogResult dlgRes = edSvc.ShowDialog(form);
 

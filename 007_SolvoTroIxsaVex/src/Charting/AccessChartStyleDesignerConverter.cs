@@ -77,7 +77,7 @@ namespace SolvoTro.IxsaVex.Charting
 			{
 				AccessChartStyleDesigner testGS = (AccessChartStyleDesigner)value;
 
-				Designer.ChartStyleDesigner form = new Designer.ChartStyleDesigner(testGS.Chart);
+				SolvoTro.IxsaVex.Designer.ChartStyleDesigner form = new SolvoTro.IxsaVex.Designer.ChartStyleDesigner(testGS.Chart);
 
 				System.Windows.Forms.DialogResult dlgRes = edSvc.ShowDialog(form);
 

@@ -79,7 +79,7 @@ namespace SolvoTro.IxsaVex.Charting
 				AccessChartTemplateSelector testGS = (AccessChartTemplateSelector)value;
 
 				// The selector form works on the chart held by the entry.
-				Designer.ChartTemplateSelector form = new Designer.ChartTemplateSelector(testGS.Chart);
+				SolvoTro.IxsaVex.Designer.ChartTemplateSelector form = new SolvoTro.IxsaVex.Designer.ChartTemplateSelector(testGS.Chart);
 
 				System.Windows.Forms.DialogResult dlgRes = edSvc.ShowDialog(form);
 

@@ -73,7 +73,7 @@ namespace SolvoTro.IxsaVex.Charting
 				{
 					AccessWizardDesigner testGS = (AccessWizardDesigner)value;
 
-					Designer.VBChartWizard form = new Designer.VBChartWizard(testGS.Chart);
+					SolvoTro.IxsaVex.Designer.VBChartWizard form = new SolvoTro.IxsaVex.Designer.VBChartWizard(testGS.Chart);
 					System.Windows.Forms.DialogResult dlgRes = edSvc.ShowDialog(form);
 
 					if (dlgRes == System.Windows.Forms.DialogResult.OK)

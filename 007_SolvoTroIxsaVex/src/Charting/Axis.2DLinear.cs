@@ -922,11 +922,11 @@ namespace SolvoTro.IxsaVex.Charting
 				RectangleF boundaries;
 				if (this.isHorizontal)
 				{
-					boundaries = new RectangleF( start.X, start.Y - this.GetHitTestOffset(), stop.X, stop.Y + this.GetHitTestOffset());
+					boundaries = new RectangleF( start.X, start.Y - this.GetHitTestOffset(), stop.X - start.X, 2 * this.GetHitTestOffset());
 				}
 				else
 				{
-					boundaries = new RectangleF( start.X - this.GetHitTestOffset(), start.Y, stop.X + this.GetHitTestOffset(), stop.Y);
+					boundaries = new RectangleF( start.X - this.GetHitTestOffset(), start.Y, 2 * this.GetHitTestOffset(), stop.Y - start.Y);
 				}
 
 				// Create our axis visual and grid objects

@@ -14,7 +14,7 @@ namespace SolvoTro.IxsaVex.Charting
   /// Axis that is drawn radially about the center of the chart
   /// </summary>
   [TypeConverterAttribute(typeof(AxisConverter)), BrowsableAttribute(true), DescriptionAttribute("Expand to see Axis properties")]
-  public class AxisAngular : AxisBase
+  public partial class AxisAngular : AxisBase
   {
     /// <summary>
     /// The method to use when determining the maxAxisValue.  AutoRound

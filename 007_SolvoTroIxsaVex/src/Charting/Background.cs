@@ -21,7 +21,7 @@ namespace SolvoTro.IxsaVex.Charting
 	[Browsable(true)]
 	[Description("Expand to see the Background Options")]
 	[TypeConverter(typeof(Charting.Design.BackgroundConverter))]
-	public class Background : PropertyObject
+	public partial class Background : PropertyObject
 	{
 		private BackgroundType	propType					= BackgroundType.Simple;
 		private int				propTransparency			= 0;
@@ -617,7 +617,7 @@ namespace SolvoTro.IxsaVex.Charting
 		Category("Background"),
 		Description("Specifies the effects that will apply to the background."),
 		Browsable(true),
-		Editor(typeof(Charting.Design.SpecialEffectListEditor), typeof(UITypeEditor)),
+		Editor(typeof(SpecialEffectListEditor), typeof(UITypeEditor)),
 		PersistenceMode(PersistenceMode.InnerProperty),
 		DesignerSerializationVisibility(DesignerSerializationVisibility.Content),
 		NotifyParentProperty(true),

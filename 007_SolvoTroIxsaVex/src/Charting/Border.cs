@@ -542,7 +542,7 @@ namespace SolvoTro.IxsaVex.Charting
 		Browsable(true), 
 		ReadOnly(true), 
 		NotifyParentProperty(true), 
-		Editor(typeof(SolvoTro.IxsaVex.Charting.Design.SpecialEffectListEditor),typeof(UITypeEditor)),
+		Editor(typeof(SpecialEffectListEditor),typeof(UITypeEditor)),
 		DesignerSerializationVisibility(DesignerSerializationVisibility.Content),
 		PersistenceMode(PersistenceMode.InnerProperty)
 		]

@@ -7,7 +7,6 @@ using System.Windows.Forms;
 using System.Windows.Forms.Design;
 
 using System.Xml;
-using PowerWEB;
 
 namespace SolvoTro.IxsaVex.Charting
 {
@@ -327,7 +326,7 @@ namespace SolvoTro.IxsaVex.Charting
 		}
     } 
 
-	public class BaseMouseEventArgs : EventArgs
+	public partial class BaseMouseEventArgs : EventArgs
 	{
 		EventType
 		propEventType;
@@ -482,7 +481,7 @@ namespace SolvoTro.IxsaVex.Charting
 
 	public class ChartMouseEventArgs : BaseMouseEventArgs
 	{
-		public PowerWEB.PropertyObject Sender
+		public PropertyObject Sender
 		{
 			get
 			{
@@ -509,7 +508,7 @@ namespace SolvoTro.IxsaVex.Charting
 		/// <summary>
 		/// Both start null. ToString prints SenderType only, not Sender.
 		/// </summary>
-		private PowerWEB.PropertyObject
+		private PropertyObject
 		propSender = null;
 
 		private Type
@@ -539,7 +538,7 @@ namespace SolvoTro.IxsaVex.Charting
 		}
 	}
 
-	public class MarkerMouseEventArgs : BaseMouseEventArgs
+	public partial class MarkerMouseEventArgs : BaseMouseEventArgs
 	{
 		Point
 		propChartSymbolPt;
@@ -635,7 +634,7 @@ namespace SolvoTro.IxsaVex.Charting
 	Description("Expand to see possible Chart events."),
 	TypeConverter(typeof(ChartEventWrapperConverter))
 	]
-	public class ChartEventWrapper : PowerWEB.PropertyObject
+	public class ChartEventWrapper : PropertyObject
 	{
 		/// <summary>
 		/// NotifyParentProperty makes the grid refresh the parent entry when this flag changes.

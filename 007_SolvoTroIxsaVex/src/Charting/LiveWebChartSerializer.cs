@@ -2,7 +2,6 @@ using System;
 using System.Drawing.Design;
 using System.ComponentModel.Design.Serialization;
 using System.CodeDom;
-using Dart.PowerWeb.UI;
 using SolvoTro.IxsaVex;
 using SolvoTro.IxsaVex.SeriesData;
 using SolvoTro.IxsaVex.DataMaps;

@@ -13,7 +13,7 @@ namespace SolvoTro.IxsaVex.Charting {
     /// Encapsulates a two dimensional pie marker point drawn on a grid.
     /// </summary>
 
-    public class Marker2DPie : MarkerPieBase {
+    public partial class Marker2DPie : MarkerPieBase {
 
         #region Private instance variables
         private float markerValue;

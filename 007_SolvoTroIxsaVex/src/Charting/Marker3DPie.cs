@@ -14,7 +14,7 @@ namespace SolvoTro.IxsaVex.Charting {
     /// Encapsulates a three dimensional pie marker point drawn on a grid.
     /// </summary>
 
-    public class Marker3DPie : MarkerPieBase {
+    public partial class Marker3DPie : MarkerPieBase {
 
         #region Private instance variables
         private float m_markerValue;

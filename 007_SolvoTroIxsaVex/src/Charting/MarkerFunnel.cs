@@ -12,7 +12,7 @@ namespace SolvoTro.IxsaVex.Charting {
     /// <summary>
     /// This type represents a funnel marker.
     /// </summary>
-    public class MarkerFunnel : MarkerBase {
+    public partial class MarkerFunnel : MarkerBase {
 				
 		#region Private and Protected Members
 		internal GraphicsPath markerPath;

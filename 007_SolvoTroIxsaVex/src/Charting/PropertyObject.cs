@@ -18,7 +18,7 @@ namespace SolvoTro.IxsaVex.Charting
 	/// 		A property with no nested properties does not need this class
 	/// 	</para>
 	/// </remarks>    
-    [CLSComplianceAttribute(true)]	 
+    [CLSCompliant(true)]	 
     public class PropertyObject
 	{
 		#region "Public / protected methods"

@@ -37,9 +37,7 @@ namespace SolvoTro.IxsaVex.Charting
                 }
                 else
                 {
-                    // When legendObject is not a LegendObjectFunnel, legendObjFunnel is null here,
-                    // so this throws and the catch leaves the icon unpainted.
-                    Background a = new Background(0, legendObjFunnel.GetColor());
+                    Background a = new Background(0, legendObject.GetColor());
                     a.FillRect(e, loc, size);
                 }
 

@@ -14,7 +14,7 @@ namespace SolvoTro.IxsaVex.Charting
 	/// <summary>
 	/// One Layout per annotation, in the same order as the annotation collection.
 	/// </summary>
-	internal class LayoutData : ArrayList
+	internal partial class LayoutData : ArrayList
 	{
 		public LayoutData()
 		{

@@ -18,7 +18,7 @@ namespace SolvoTro.IxsaVex.Charting
 	[ToolboxBitmap(typeof(SolvoTro.IxsaVex.Charting.VBChartWin), "IxsaVexWinChart.bmp"),
 	Designer(typeof(SolvoTro.IxsaVex.Charting.WinChartDesigner)),
 	DefaultProperty("Chart"), 
-	License(typeof(GSTLicenseProvider)), 
+	LicenseProvider(typeof(GSTLicenseProvider)), 
 	System.ComponentModel.Design.Serialization.DesignerSerializer
 		(typeof(SolvoTro.IxsaVex.Charting.WinChartSerializer),typeof(System.ComponentModel.Design.Serialization.CodeDomSerializer))
 	]
@@ -75,7 +75,7 @@ namespace SolvoTro.IxsaVex.Charting
 						// then throws.
 						this.ContextMenu = FindForm().ContextMenu;
 						break;
-					case SolvoTro.IxsaVex.ContextMenuItem.None:
+					case SolvoTro.IxsaVex.Charting.ContextMenuItem.None:
 						break;
 					default:
 						break;
@@ -858,10 +858,10 @@ namespace SolvoTro.IxsaVex.Charting
 			{
 				switch(theChart.RunTimeProperties.ContextMenuItems)
 				{
-					case SolvoTro.IxsaVex.ContextMenuItem.EnableFormContextMenu:
+					case SolvoTro.IxsaVex.Charting.ContextMenuItem.EnableFormContextMenu:
 						this.ContextMenu = FindForm().ContextMenu;
 						break;
-					case SolvoTro.IxsaVex.ContextMenuItem.AlternateContextMenu:
+					case SolvoTro.IxsaVex.Charting.ContextMenuItem.AlternateContextMenu:
 						this.ContextMenu = AlternateContextMenu;
 						break;
 					default:

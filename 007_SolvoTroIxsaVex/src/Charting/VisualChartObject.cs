@@ -12,7 +12,7 @@ namespace SolvoTro.IxsaVex.Charting
     [System.CLSCompliant(true),
         System.ComponentModel.Browsable(true),
         Serializable()]
-    public class VisualChartObject : VisualObject
+    public partial class VisualChartObject : VisualObject
     {
         private GSAnchorStyles propAnchor = GSAnchorStyles.TopLeft;
         private Background propBackground;
@@ -618,7 +618,7 @@ namespace SolvoTro.IxsaVex.Charting
         /// them in sequence. Any exception is swallowed, so output may end part way.
         /// </summary>
         protected override void SerializeToElement(XmlTextWriter writer,
-            SolvoTro.TemplateFlags flags)
+            TemplateFlags flags)
         {
             try
             {
@@ -641,7 +641,7 @@ namespace SolvoTro.IxsaVex.Charting
         /// so far keep their new values and the rest keep their old ones.
         /// </summary>
         protected override void SerializeFromElement(XmlTextReader reader,
-            SolvoTro.TemplateFlags flags)
+            TemplateFlags flags)
         {
             try
             {
@@ -660,12 +660,12 @@ namespace SolvoTro.IxsaVex.Charting
             }
         }
 
-        protected override void ReadFromXmlNode(XmlNode node, SolvoTro.TemplateFlags flags)
+        protected override void ReadFromXmlNode(XmlNode node, TemplateFlags flags)
         {
         }
 
         protected override void WriteToXmlNode(System.Xml.XmlDocument doc,
-            SolvoTro.TemplateFlags flags, XmlElement element)
+            TemplateFlags flags, XmlElement element)
         {
         }
 
@@ -673,7 +673,7 @@ namespace SolvoTro.IxsaVex.Charting
         /// Elements that still hold their default values can be left out, as decided by the flags.
         /// Background and border are appended only when they return a node.
         /// </summary>
-        protected override void WriteToXmlNodeWithIgnore(System.Xml.XmlDocument doc, SolvoTro.TemplateFlags flags,
+        protected override void WriteToXmlNodeWithIgnore(System.Xml.XmlDocument doc, TemplateFlags flags,
 		XmlElement element, bool ignoreSize, bool ignoreLocation)
         {
             try
@@ -708,7 +708,7 @@ namespace SolvoTro.IxsaVex.Charting
         /// Each element is optional. A missing one leaves the current value in place. The anchor
         /// name is parsed without regard to case.
         /// </summary>
-        protected override void ReadFromXmlNodeWithIgnore(XmlNode node, SolvoTro.TemplateFlags flags,
+        protected override void ReadFromXmlNodeWithIgnore(XmlNode node, TemplateFlags flags,
             bool ignoreSize, bool ignoreLocation)
         {
             try

@@ -16,7 +16,7 @@ namespace SolvoTro.IxsaVex.Widgets
     [CLSCompliant(true)]
     [Description("Expand to see the Needle Options")]
     [Browsable(true)]
-    public class Bulb : PropertyObject
+    public partial class Bulb : PropertyObject
     {
         private string propImageMapUrl = "";
 

@@ -13,7 +13,7 @@ namespace SolvoTro.IxsaVex.Widgets
 	/// DeviceBase is the base class for all widgets.
 	/// </summary>
 	[CLSCompliant(true), System.ComponentModel.Browsable(true)]
-    public abstract class DeviceBase : SolvoTro.IxsaVex.Charting.VisualChartObject
+    public abstract partial class DeviceBase : SolvoTro.IxsaVex.Charting.VisualChartObject
     {
         internal string propTooltipText;
         string propDeviceName;

@@ -17,7 +17,7 @@ namespace SolvoTro.IxsaVex.Widgets
 	[TypeConverterAttribute(typeof(SliderConverter)),
 			DescriptionAttribute("Expand to see the Slider Options"),
 	CLSCompliant(true)]
-	public class Slider :LinearScaleDevice
+	public partial class Slider :LinearScaleDevice
 	{
 		private Background propSliderBackground;
 		private Background propNeedleFill;

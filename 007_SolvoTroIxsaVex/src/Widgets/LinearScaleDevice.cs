@@ -118,7 +118,7 @@ namespace SolvoTro.IxsaVex.Widgets
 			{
 			}
 		}
-		private void OriginalReSizing()
+		protected void OriginalReSizing()
 		{
 			CalculateScaleRect();
 

@@ -17,7 +17,7 @@ namespace SolvoTro.IxsaVex.Widgets
 	[DescriptionAttribute("Expand to see the MeterZone Options")]
 	[System.CLSCompliant(true)] 
 	[Browsable(true), TypeConverter(typeof(MeterZoneConverter))]
-	public class MeterZone : Charting.PropertyObject
+	public partial class MeterZone : Charting.PropertyObject
 	{
 		// ImageMapUrl when <vbc:ImageMap> link specified for widget
 		private string		propImageMapUrl	= "";

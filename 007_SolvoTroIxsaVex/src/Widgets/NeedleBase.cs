@@ -9,7 +9,7 @@ using SolvoTro.IxsaVex.Charting;
 namespace SolvoTro.IxsaVex.Widgets
 {
 	[Browsable(true), CLSCompliant(true)]
-	public abstract class NeedleBase : PropertyObject
+	public abstract partial class NeedleBase : PropertyObject
 	{
 		#region properties
 
@@ -17,7 +17,7 @@ namespace SolvoTro.IxsaVex.Widgets
 		private string             propImageMapExtraString = "";
 		internal string			   propTooltipText         = "";
 
-		private int				   propNeedleOffset        = 10;
+		internal int				   propNeedleOffset        = 10;
 		private double             propValue				   = 0;
 		private string			   propNeedleName          = "needle";
 

@@ -16,7 +16,7 @@ namespace SolvoTro.IxsaVex.Widgets
 	[DescriptionAttribute("Expand to see the scale Options")]
 	[BrowsableAttribute(true)]
 	[CLSCompliant(true)]
-	public abstract class ScaleDeviceBase : DeviceBase
+	public abstract partial class ScaleDeviceBase : DeviceBase
 	{
 		// *************************************************************************************************
 		// 

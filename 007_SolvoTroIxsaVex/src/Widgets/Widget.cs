@@ -45,7 +45,7 @@ namespace SolvoTro.IxsaVex.Widgets
 	[TypeConverter(typeof(WidgetConverter))]
 	[Browsable(true), DescriptionAttribute("This is the master Widget object.")]
 	[CLSCompliant(true)]
-	public class Widget : IAnnotationListConsumer
+	public partial class Widget : IAnnotationListConsumer
 	{
         #region DragOp
         /// <summary>

@@ -83,12 +83,12 @@ namespace SolvoTro.IxsaVex.Designer
 			{
 				// The key is opened writable when it exists and created otherwise. The value is
 				// stored as the text "True" or "False".
-				RegistryKey key = rk.OpenSubKey(this.WIZARD_REGKEY_AUTORUN,true);
+				RegistryKey key = rk.OpenSubKey(WIZARD_REGKEY_AUTORUN,true);
 				if(key!=null)
 					key.SetValue("AutoRun",chkAutoRun.Checked.ToString());
 				else
 				{
-					key = rk.CreateSubKey(this.WIZARD_REGKEY_AUTORUN);
+					key = rk.CreateSubKey(WIZARD_REGKEY_AUTORUN);
 					key.SetValue("AutoRun",chkAutoRun.Checked.ToString());
 				}
 			}
@@ -112,7 +112,7 @@ namespace SolvoTro.IxsaVex.Designer
 					RegistryKey rk = Registry.LocalMachine;
 					// CreateSubKey opens the key or creates it. If that throws, the outer catch
 					// leaves the chart unchanged.
-					RegistryKey key = rk.CreateSubKey(this.WIZARD_REGKEY_TEMPLATES);
+					RegistryKey key = rk.CreateSubKey(WIZARD_REGKEY_TEMPLATES);
 					// The template path is the registry directory, then "//", then the item text,
 					// then ".xml". For example, directory "C:\T" and item "Default" give
 					// "C:\T//Default.xml", which GetFullPath normalises.
@@ -551,7 +551,7 @@ namespace SolvoTro.IxsaVex.Designer
 					{
 					
 						RegistryKey rk = Registry.LocalMachine;
-						RegistryKey key = rk.CreateSubKey(this.WIZARD_REGKEY_TEMPLATES);
+						RegistryKey key = rk.CreateSubKey(WIZARD_REGKEY_TEMPLATES);
 						// The path is built the same way as in cboTemplates_SelectedIndexChanged.
 						string file = Path.GetFullPath(key.GetValue("templateDirectory") +"//"+ cboTemplates.SelectedItem.ToString()+".xml");
 						TemplateFlags flags = new TemplateFlags();

@@ -161,12 +161,12 @@ namespace SolvoTro.IxsaVex.Designer {
 		/// ChartWizard to become its own subkey. The trailing backslash here lets callers append a
 		/// value or subkey name without adding a separator.
 		/// </summary>
-		private static string WIZARD_REGKEY_AUTORUN = Wizard.GlobalConstants.RegistryHKLMProductName + @"ChartWizard\";
+		private static string WIZARD_REGKEY_AUTORUN = Charting.GlobalConstants.RegistryHKLMProductName + @"ChartWizard\";
 		/// <summary>
 		/// Template settings live under a different subpath of the same prefix from the auto-run
 		/// key. Each group can therefore be read or removed without touching the other. Both fields
 		/// are static and are evaluated once per AppDomain.
 		/// </summary>
-		private static string WIZARD_REGKEY_TEMPLATES = Wizard.GlobalConstants.RegistryHKLMProductName + @"Designers\ChartTemplateSelector\";
+		private static string WIZARD_REGKEY_TEMPLATES = Charting.GlobalConstants.RegistryHKLMProductName + @"Designers\ChartTemplateSelector\";
 	}
 }

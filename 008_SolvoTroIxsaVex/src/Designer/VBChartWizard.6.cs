@@ -15,7 +15,7 @@ namespace SolvoTro.IxsaVex.Designer
 			// Each settings group below is enabled or disabled on every click, never only enabled,
 			// so switching to a chart type outside the category turns off controls a previous type
 			// had turned on.
-			if (VBChartWizard.IsAxisCategory(this.gsWizardChart.Chart.ChartType.ToString()))
+			if (IsAxisCategory(this.gsWizardChart.Chart.ChartType.ToString()))
 			{		
 				this.gbXMajorTick.Enabled = true;
 				this.chkXAxisGridLine.Enabled = true;
@@ -35,7 +35,7 @@ namespace SolvoTro.IxsaVex.Designer
 			}
 			// Minor tick counts use a separate category test from major ticks and grid lines, so a
 			// chart type can offer one group without the other.
-			if (VBChartWizard.IsAxisMinorTickCountCategory(this.gsWizardChart.Chart.ChartType.ToString()))
+			if (IsAxisMinorTickCountCategory(this.gsWizardChart.Chart.ChartType.ToString()))
 			{
 				this.txtXMinorTick.Enabled = true;
 				this.txtYMinorTick.Enabled = true;
@@ -53,7 +53,7 @@ namespace SolvoTro.IxsaVex.Designer
 		}
 		private void picBoxMarkersWhite_Click(object sender, EventArgs e)
 		{
-			if (VBChartWizard.IsMarkerLineThicknessCategory(this.gsWizardChart.Chart.ChartType.ToString()))
+			if (IsMarkerLineThicknessCategory(this.gsWizardChart.Chart.ChartType.ToString()))
 			{
 				this.sliderMarkerLineThickness.Enabled = true;
 				this.txtMarkerLineThickness.Enabled = true;
@@ -65,7 +65,7 @@ namespace SolvoTro.IxsaVex.Designer
 				this.txtMarkerLineThickness.Enabled = false;
 				this.lblMarkerLineThickness.Enabled = false;
 			}
-			if (VBChartWizard.IsMarkerLabelsOnCategory(this.gsWizardChart.Chart.ChartType.ToString()))
+			if (IsMarkerLabelsOnCategory(this.gsWizardChart.Chart.ChartType.ToString()))
 			{
 				this.chkMarkerLabelsOn.Enabled = true;
 			}
@@ -73,7 +73,7 @@ namespace SolvoTro.IxsaVex.Designer
 			{
 				this.chkMarkerLabelsOn.Enabled = false;
 			}
-			if (VBChartWizard.IsMarkerOutlineCategory(this.gsWizardChart.Chart.ChartType.ToString()))
+			if (IsMarkerOutlineCategory(this.gsWizardChart.Chart.ChartType.ToString()))
 			{
 				this.sliderMarkerOutlineThickness.Enabled = true;
 				this.txtMarkerOutlineThickness.Enabled = true;
@@ -87,7 +87,7 @@ namespace SolvoTro.IxsaVex.Designer
 				this.chkMarkersOutlineOn.Enabled = false;				
 				this.panelMarkerOutlineThickness.Enabled= false;
 			}
-			if (VBChartWizard.IsPatternSymbolCategory(this.gsWizardChart.Chart.ChartType.ToString()))
+			if (IsPatternSymbolCategory(this.gsWizardChart.Chart.ChartType.ToString()))
 			{
 				this.chkSymbolOn.Enabled = true;
 			}
@@ -97,7 +97,7 @@ namespace SolvoTro.IxsaVex.Designer
 			}
 			// Repeats the same category test as the block above, so the symbol checkbox and the
 			// pattern/symbol controls are always enabled or disabled together.
-			if (VBChartWizard.IsPatternSymbolCategory(this.gsWizardChart.Chart.ChartType.ToString()))
+			if (IsPatternSymbolCategory(this.gsWizardChart.Chart.ChartType.ToString()))
 			{
 				this.radioButtonPattern.Enabled = true;
 				this.radioButtonSymbol.Enabled = true;
@@ -151,7 +151,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.LoadStatistics();
 			// The statistics settings are loaded even when the panel is then disabled, so the tab
 			// still shows the chart's current values, read-only.
-			if (VBChartWizard.IsStatisticsCategory(this.gsWizardChart.Chart.ChartType.ToString()))
+			if (IsStatisticsCategory(this.gsWizardChart.Chart.ChartType.ToString()))
 			{
                 this.panelStatistics.Enabled = true;
 			}

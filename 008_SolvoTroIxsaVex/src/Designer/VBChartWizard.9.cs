@@ -10,7 +10,6 @@ using WSData = SolvoTro.IxsaVex.SeriesData;
 using WCharting = SolvoTro.IxsaVex.Charting;
 using SolvoTro.IxsaVex.Designer.Wizard;
 using SolvoTro.IxsaVex.Charting.Designer;
-using SolvoTro.IxsaVex.UITypeEditor;
 namespace SolvoTro.IxsaVex.Designer
 {
 	/// <summary>
