@@ -512,6 +512,7 @@ namespace Nevron.Diagram.WinForm.Components
 			m_Commander.StatusBar       = m_StatusBar;
 			m_Commander.PropertyBrowser = m_PropertyBrowser;
 			m_Commander.LibraryBrowser  = m_LibraryBrowser;
+			m_Commander.PanAndZoomControl = m_PanAndZoomControl;
 		}
 
 		/// <summary>
@@ -527,6 +528,7 @@ namespace Nevron.Diagram.WinForm.Components
 			m_Commander.StatusBar       = null;
 			m_Commander.PropertyBrowser = null;
 			m_Commander.LibraryBrowser  = null;
+			m_Commander.PanAndZoomControl = null;
 		}
 		
 		/// <summary>

@@ -12,80 +12,44 @@ using Nevron.UI.WinForm.Docking;
 
 namespace Nevron.Diagram.WinForm.Components
 {
-	public class NCopyCommand : NDiagramButtonCommand
+	public class NCopyCommand : NFocusedViewCommand
 	{
-		public NCopyCommand() : base((int)DiagramCommandRange.EditCut, (int)DiagramCommand.EditCopy, "Copy", "Copy", new NShortcut(Keys.C, Keys.Control)) { }
-		public override bool Enabled
+		public NCopyCommand() : base((int)DiagramCommand.EditCopy, "Copy", new NShortcut(Keys.C, Keys.Control)) { }
+
+		protected override bool CanRun(NView view)
 		{
-			get
-			{
-				if (m_Commander == null)
-					return false;
-				NView view = m_Commander.GetFocusedView();
-				if (view == null)
-					return false;
-				return view.CanCopy(view.Selection.Nodes);
-			}
+			return view.CanCopy(view.Selection.Nodes);
 		}
-		public override void Execute()
+		protected override void Run(NView view)
 		{
-			if (m_Commander == null)
-				return;
-			NView view = m_Commander.GetFocusedView();
-			if (view == null)
-				return;
 			view.Copy(view.Selection.Nodes);
 		}
 	}
 
-	public class NPasteCommand : NDiagramButtonCommand
+	public class NPasteCommand : NFocusedViewCommand
 	{
-		public NPasteCommand() : base((int)DiagramCommandRange.EditCut, (int)DiagramCommand.EditPaste, "Paste", "Paste", new NShortcut(Keys.V, Keys.Control)) { }
-		public override bool Enabled
+		public NPasteCommand() : base((int)DiagramCommand.EditPaste, "Paste", new NShortcut(Keys.V, Keys.Control)) { }
+
+		protected override bool CanRun(NView view)
 		{
-			get
-			{
-				if (m_Commander == null)
-					return false;
-				NView view = m_Commander.GetFocusedView();
-				if (view == null)
-					return false;
-				return view.CanPaste();
-			}
+			return view.CanPaste();
 		}
-		public override void Execute()
+		protected override void Run(NView view)
 		{
-			if (m_Commander == null)
-				return;
-			NView view = m_Commander.GetFocusedView();
-			if (view == null)
-				return;
 			view.Paste();
 		}
 	}
 
-	public class NDeleteCommand : NDiagramButtonCommand
+	public class NDeleteCommand : NFocusedViewCommand
 	{
-		public NDeleteCommand() : base((int)DiagramCommandRange.EditCut, (int)DiagramCommand.EditDelete, "Delete", "Delete", new NShortcut(Keys.Delete, Keys.None)) { }
-		public override bool Enabled
+		public NDeleteCommand() : base((int)DiagramCommand.EditDelete, "Delete", new NShortcut(Keys.Delete, Keys.None)) { }
+
+		protected override bool CanRun(NView view)
 		{
-			get
-			{
-				if (m_Commander == null)
-					return false;
-				NView view = m_Commander.GetFocusedView();
-				if (view == null)
-					return false;
-				return view.CanDelete(view.Selection.Nodes);
-			}
+			return view.CanDelete(view.Selection.Nodes);
 		}
-		public override void Execute()
+		protected override void Run(NView view)
 		{
-			if (m_Commander == null)
-				return;
-			NView view = m_Commander.GetFocusedView();
-			if (view == null)
-				return;
 			view.Delete(view.Selection.Nodes);
 		}
 	}

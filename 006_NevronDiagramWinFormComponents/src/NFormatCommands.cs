@@ -12,343 +12,143 @@ using Nevron.UI.WinForm.Docking;
 
 namespace Nevron.Diagram.WinForm.Components
 {
-	public class NMakeUnderlineTextCommand : NDiagramCheckButtonCommand
+	public class NMakeUnderlineTextCommand : NTextFormatCommand
 	{
-		public NMakeUnderlineTextCommand() : base((int)DiagramCommandRange.BatchFormat, (int)DiagramCommand.MakeUnderlineText, "Underline", "Underline") { }
-		public override bool Enabled
+		public NMakeUnderlineTextCommand() : base((int)DiagramCommand.MakeUnderlineText, "Underline") { }
+
+		protected override bool IsChecked(NTextStyle textStyle)
 		{
-			get
-			{
-				if (m_Commander == null || m_Commander.Document == null)
-					return false;
-				return true;
-			}
+			return (textStyle.FontStyle.Style & System.Drawing.FontStyle.Underline) != System.Drawing.FontStyle.Regular;
 		}
-		public override bool Checked
+		protected override NTransactionResult Format(NBatchFormat batchFormat)
 		{
-			get
-			{
-				if (m_Commander == null)
-					return false;
-				INStyleable styleable = m_Commander.GetAnchorStyleable();
-				if (styleable == null)
-					return false;
-				NTextStyle textStyle = styleable.ComposeTextStyle();
-				if (textStyle == null)
-					return false;
-				return (textStyle.FontStyle.Style & System.Drawing.FontStyle.Underline) != System.Drawing.FontStyle.Regular;
-			}
-		}
-		public override void Execute()
-		{
-			if (m_Commander == null)
-				return;
-			INStyleable styleable = null;
-			NBatchFormat batchFormat = null;
-			if (!m_Commander.GetAnchorStyleableAndBatchFormat(out styleable, out batchFormat))
-				return;
-			NTransactionResult result = batchFormat.MakeUnderlineText(!this.Checked, false);
-			m_Commander.m_View.ProcessTransactionResult(result);
+			return batchFormat.MakeUnderlineText(!this.Checked, false);
 		}
 	}
 
-	public class NAlignTextLeftCommand : NDiagramCheckButtonCommand
+	public class NAlignTextLeftCommand : NTextFormatCommand
 	{
-		public NAlignTextLeftCommand() : base((int)DiagramCommandRange.BatchFormat, (int)DiagramCommand.AlignTextLeft, "Align text left", "Align text left") { }
-		public override bool Enabled
+		public NAlignTextLeftCommand() : base((int)DiagramCommand.AlignTextLeft, "Align text left") { }
+
+		protected override bool IsChecked(NTextStyle textStyle)
 		{
-			get
-			{
-				if (m_Commander == null || m_Commander.Document == null)
-					return false;
-				return true;
-			}
+			return textStyle.StringFormatStyle.HorzAlign == HorzAlign.Left;
 		}
-		public override bool Checked
+		protected override NTransactionResult Format(NBatchFormat batchFormat)
 		{
-			get
-			{
-				if (m_Commander == null)
-					return false;
-				INStyleable styleable = m_Commander.GetAnchorStyleable();
-				if (styleable == null)
-					return false;
-				NTextStyle textStyle = styleable.ComposeTextStyle();
-				if (textStyle == null)
-					return false;
-				return textStyle.StringFormatStyle.HorzAlign == HorzAlign.Left;
-			}
-		}
-		public override void Execute()
-		{
-			if (m_Commander == null)
-				return;
-			INStyleable styleable = null;
-			NBatchFormat batchFormat = null;
-			if (!m_Commander.GetAnchorStyleableAndBatchFormat(out styleable, out batchFormat))
-				return;
-			NTransactionResult result = batchFormat.AlignTextHorizontally(HorzAlign.Left, false);
-			m_Commander.m_View.ProcessTransactionResult(result);
+			return batchFormat.AlignTextHorizontally(HorzAlign.Left, false);
 		}
 	}
 
-	public class NAlignTextCenterCommand : NDiagramCheckButtonCommand
+	public class NAlignTextCenterCommand : NTextFormatCommand
 	{
-		public NAlignTextCenterCommand() : base((int)DiagramCommandRange.BatchFormat, (int)DiagramCommand.AlignTextCenter, "Align text center", "Align text center") { }
-		public override bool Enabled
+		public NAlignTextCenterCommand() : base((int)DiagramCommand.AlignTextCenter, "Align text center") { }
+
+		protected override bool IsChecked(NTextStyle textStyle)
 		{
-			get
-			{
-				if (m_Commander == null || m_Commander.Document == null)
-					return false;
-				return true;
-			}
+			return textStyle.StringFormatStyle.HorzAlign == HorzAlign.Center;
 		}
-		public override bool Checked
+		protected override NTransactionResult Format(NBatchFormat batchFormat)
 		{
-			get
-			{
-				if (m_Commander == null)
-					return false;
-				INStyleable styleable = m_Commander.GetAnchorStyleable();
-				if (styleable == null)
-					return false;
-				NTextStyle textStyle = styleable.ComposeTextStyle();
-				if (textStyle == null)
-					return false;
-				return textStyle.StringFormatStyle.HorzAlign == HorzAlign.Center;
-			}
-		}
-		public override void Execute()
-		{
-			if (m_Commander == null)
-				return;
-			INStyleable styleable = null;
-			NBatchFormat batchFormat = null;
-			if (!m_Commander.GetAnchorStyleableAndBatchFormat(out styleable, out batchFormat))
-				return;
-			NTransactionResult result = batchFormat.AlignTextHorizontally(HorzAlign.Center, false);
-			m_Commander.m_View.ProcessTransactionResult(result);
+			return batchFormat.AlignTextHorizontally(HorzAlign.Center, false);
 		}
 	}
 
-	public class NAlignTextMiddleCommand : NDiagramCheckButtonCommand
+	public class NAlignTextMiddleCommand : NTextFormatCommand
 	{
-		public NAlignTextMiddleCommand() : base((int)DiagramCommandRange.BatchFormat, (int)DiagramCommand.AlignTextMiddle, "Align text middle", "Align text middle") { }
-		public override bool Enabled
+		public NAlignTextMiddleCommand() : base((int)DiagramCommand.AlignTextMiddle, "Align text middle") { }
+
+		protected override bool IsChecked(NTextStyle textStyle)
 		{
-			get
-			{
-				if (m_Commander == null || m_Commander.Document == null)
-					return false;
-				return true;
-			}
+			return textStyle.StringFormatStyle.VertAlign == VertAlign.Center;
 		}
-		public override bool Checked
+		protected override NTransactionResult Format(NBatchFormat batchFormat)
 		{
-			get
-			{
-				if (m_Commander == null)
-					return false;
-				INStyleable styleable = m_Commander.GetAnchorStyleable();
-				if (styleable == null)
-					return false;
-				NTextStyle textStyle = styleable.ComposeTextStyle();
-				if (textStyle == null)
-					return false;
-				return textStyle.StringFormatStyle.VertAlign == VertAlign.Center;
-			}
-		}
-		public override void Execute()
-		{
-			if (m_Commander == null)
-				return;
-			INStyleable styleable = null;
-			NBatchFormat batchFormat = null;
-			if (!m_Commander.GetAnchorStyleableAndBatchFormat(out styleable, out batchFormat))
-				return;
-			NTransactionResult result = batchFormat.AlignTextVertically(VertAlign.Center, false);
-			m_Commander.m_View.ProcessTransactionResult(result);
+			return batchFormat.AlignTextVertically(VertAlign.Center, false);
 		}
 	}
 
-	public class NChangeTextStyleCommand : NDiagramButtonCommand
+	public class NChangeTextStyleCommand : NChangeStyleCommand<NTextStyle>
 	{
-		public NChangeTextStyleCommand() : base((int)DiagramCommandRange.BatchFormat, (int)DiagramCommand.ChangeTextStyle, "Text style...", "Text style") { }
-		public override bool Enabled
+		public NChangeTextStyleCommand() : base((int)DiagramCommand.ChangeTextStyle, "Text style...") { }
+
+		protected override NTextStyle Compose(INStyleable styleable)
 		{
-			get
-			{
-				if (m_Commander == null || m_Commander.Document == null)
-					return false;
-				return true;
-			}
+			return styleable.ComposeTextStyle();
 		}
-		public override void Execute()
+		protected override NTransactionResult Change(NBatchFormat batchFormat, NTextStyle style)
 		{
-			if (m_Commander == null)
-				return;
-			INStyleable styleable = null;
-			NBatchFormat batchFormat = null;
-			if (!m_Commander.GetAnchorStyleableAndBatchFormat(out styleable, out batchFormat))
-				return;
-			// the style is edited on a copy of the one the anchor shows
-			NTextStyle initialStyle = (NTextStyle)styleable.ComposeTextStyle().Clone();
-			NTextStyle style = null;
-			if (!Nevron.Editors.NObjectTypeEditor.Edit(initialStyle, out style))
-				return;
-			NTransactionResult result = batchFormat.ChangeTextStyle(style, false);
-			m_Commander.m_View.ProcessTransactionResult(result);
+			return batchFormat.ChangeTextStyle(style, false);
 		}
 	}
 
-	public class NChangeShadowStyleCommand : NDiagramButtonCommand
+	public class NChangeShadowStyleCommand : NChangeStyleCommand<NShadowStyle>
 	{
-		public NChangeShadowStyleCommand() : base((int)DiagramCommandRange.BatchFormat, (int)DiagramCommand.ChangeShadowStyle, "Shadow style...", "Shadow style") { }
-		public override bool Enabled
+		public NChangeShadowStyleCommand() : base((int)DiagramCommand.ChangeShadowStyle, "Shadow style...") { }
+
+		protected override NShadowStyle Compose(INStyleable styleable)
 		{
-			get
-			{
-				if (m_Commander == null || m_Commander.Document == null)
-					return false;
-				return true;
-			}
+			return styleable.ComposeShadowStyle();
 		}
-		public override void Execute()
+		protected override NTransactionResult Change(NBatchFormat batchFormat, NShadowStyle style)
 		{
-			if (m_Commander == null)
-				return;
-			INStyleable styleable = null;
-			NBatchFormat batchFormat = null;
-			if (!m_Commander.GetAnchorStyleableAndBatchFormat(out styleable, out batchFormat))
-				return;
-			// the style is edited on a copy of the one the anchor shows
-			NShadowStyle initialStyle = (NShadowStyle)styleable.ComposeShadowStyle().Clone();
-			NShadowStyle style = null;
-			if (!Nevron.Editors.NObjectTypeEditor.Edit(initialStyle, out style))
-				return;
-			NTransactionResult result = batchFormat.ChangeShadowStyle(style, false);
-			m_Commander.m_View.ProcessTransactionResult(result);
+			return batchFormat.ChangeShadowStyle(style, false);
 		}
 	}
 
-	public class NChangeStartArrowheadStyleCommand : NDiagramButtonCommand
+	public class NChangeStartArrowheadStyleCommand : NChangeStyleCommand<NArrowheadStyle>
 	{
-		public NChangeStartArrowheadStyleCommand() : base((int)DiagramCommandRange.BatchFormat, (int)DiagramCommand.ChangeStartArrowheadStyle, "Start arrowhead style...", "Start arrowhead style") { }
-		public override bool Enabled
+		public NChangeStartArrowheadStyleCommand() : base((int)DiagramCommand.ChangeStartArrowheadStyle, "Start arrowhead style...") { }
+
+		protected override NArrowheadStyle Compose(INStyleable styleable)
 		{
-			get
-			{
-				if (m_Commander == null || m_Commander.Document == null)
-					return false;
-				return true;
-			}
+			return styleable.ComposeStartArrowheadStyle();
 		}
-		public override void Execute()
+		protected override NTransactionResult Change(NBatchFormat batchFormat, NArrowheadStyle style)
 		{
-			if (m_Commander == null)
-				return;
-			INStyleable styleable = null;
-			NBatchFormat batchFormat = null;
-			if (!m_Commander.GetAnchorStyleableAndBatchFormat(out styleable, out batchFormat))
-				return;
-			// the style is edited on a copy of the one the anchor shows
-			NArrowheadStyle initialStyle = (NArrowheadStyle)styleable.ComposeStartArrowheadStyle().Clone();
-			NArrowheadStyle style = null;
-			if (!Nevron.Editors.NObjectTypeEditor.Edit(initialStyle, out style))
-				return;
-			NTransactionResult result = batchFormat.ChangeStartArrowheadStyle(style, false);
-			m_Commander.m_View.ProcessTransactionResult(result);
+			return batchFormat.ChangeStartArrowheadStyle(style, false);
 		}
 	}
 
-	public class NChangeEndArrowheadStyleCommand : NDiagramButtonCommand
+	public class NChangeEndArrowheadStyleCommand : NChangeStyleCommand<NArrowheadStyle>
 	{
-		public NChangeEndArrowheadStyleCommand() : base((int)DiagramCommandRange.BatchFormat, (int)DiagramCommand.ChangeEndArrowheadStyle, "End arrowhead style...", "End arrowhead style") { }
-		public override bool Enabled
+		public NChangeEndArrowheadStyleCommand() : base((int)DiagramCommand.ChangeEndArrowheadStyle, "End arrowhead style...") { }
+
+		protected override NArrowheadStyle Compose(INStyleable styleable)
 		{
-			get
-			{
-				if (m_Commander == null || m_Commander.Document == null)
-					return false;
-				return true;
-			}
+			return styleable.ComposeEndArrowheadStyle();
 		}
-		public override void Execute()
+		protected override NTransactionResult Change(NBatchFormat batchFormat, NArrowheadStyle style)
 		{
-			if (m_Commander == null)
-				return;
-			INStyleable styleable = null;
-			NBatchFormat batchFormat = null;
-			if (!m_Commander.GetAnchorStyleableAndBatchFormat(out styleable, out batchFormat))
-				return;
-			// the style is edited on a copy of the one the anchor shows
-			NArrowheadStyle initialStyle = (NArrowheadStyle)styleable.ComposeEndArrowheadStyle().Clone();
-			NArrowheadStyle style = null;
-			if (!Nevron.Editors.NObjectTypeEditor.Edit(initialStyle, out style))
-				return;
-			NTransactionResult result = batchFormat.ChangeEndArrowheadStyle(style, false);
-			m_Commander.m_View.ProcessTransactionResult(result);
+			return batchFormat.ChangeEndArrowheadStyle(style, false);
 		}
 	}
 
-	public class NChangeBridgeStyleCommand : NDiagramButtonCommand
+	public class NChangeBridgeStyleCommand : NChangeStyleCommand<NBridgeStyle>
 	{
-		public NChangeBridgeStyleCommand() : base((int)DiagramCommandRange.BatchFormat, (int)DiagramCommand.ChangeBridgeStyle, "Bridge style...", "Bridge style") { }
-		public override bool Enabled
+		public NChangeBridgeStyleCommand() : base((int)DiagramCommand.ChangeBridgeStyle, "Bridge style...") { }
+
+		protected override NBridgeStyle Compose(INStyleable styleable)
 		{
-			get
-			{
-				if (m_Commander == null || m_Commander.Document == null)
-					return false;
-				return true;
-			}
+			return styleable.ComposeBridgeStyle();
 		}
-		public override void Execute()
+		protected override NTransactionResult Change(NBatchFormat batchFormat, NBridgeStyle style)
 		{
-			if (m_Commander == null)
-				return;
-			INStyleable styleable = null;
-			NBatchFormat batchFormat = null;
-			if (!m_Commander.GetAnchorStyleableAndBatchFormat(out styleable, out batchFormat))
-				return;
-			// the style is edited on a copy of the one the anchor shows
-			NBridgeStyle initialStyle = (NBridgeStyle)styleable.ComposeBridgeStyle().Clone();
-			NBridgeStyle style = null;
-			if (!Nevron.Editors.NObjectTypeEditor.Edit(initialStyle, out style))
-				return;
-			NTransactionResult result = batchFormat.ChangeBridgeStyle(style, false);
-			m_Commander.m_View.ProcessTransactionResult(result);
+			return batchFormat.ChangeBridgeStyle(style, false);
 		}
 	}
 
-	public class NChangeInteractivityStyleCommand : NDiagramButtonCommand
+	public class NChangeInteractivityStyleCommand : NChangeStyleCommand<NInteractivityStyle>
 	{
-		public NChangeInteractivityStyleCommand() : base((int)DiagramCommandRange.BatchFormat, (int)DiagramCommand.ChangeInteractivityStyle, "Interactivity style...", "Interactivity style") { }
-		public override bool Enabled
+		public NChangeInteractivityStyleCommand() : base((int)DiagramCommand.ChangeInteractivityStyle, "Interactivity style...") { }
+
+		protected override NInteractivityStyle Compose(INStyleable styleable)
 		{
-			get
-			{
-				if (m_Commander == null || m_Commander.Document == null)
-					return false;
-				return true;
-			}
+			return styleable.ComposeInteractivityStyle();
 		}
-		public override void Execute()
+		protected override NTransactionResult Change(NBatchFormat batchFormat, NInteractivityStyle style)
 		{
-			if (m_Commander == null)
-				return;
-			INStyleable styleable = null;
-			NBatchFormat batchFormat = null;
-			if (!m_Commander.GetAnchorStyleableAndBatchFormat(out styleable, out batchFormat))
-				return;
-			// the style is edited on a copy of the one the anchor shows
-			NInteractivityStyle initialStyle = (NInteractivityStyle)styleable.ComposeInteractivityStyle().Clone();
-			NInteractivityStyle style = null;
-			if (!Nevron.Editors.NObjectTypeEditor.Edit(initialStyle, out style))
-				return;
-			NTransactionResult result = batchFormat.ChangeInteractivityStyle(style, false);
-			m_Commander.m_View.ProcessTransactionResult(result);
+			return batchFormat.ChangeInteractivityStyle(style, false);
 		}
 	}
 

@@ -12,112 +12,72 @@ using Nevron.UI.WinForm.Docking;
 
 namespace Nevron.Diagram.WinForm.Components
 {
-	public class NFlipVerticalCommand : NBatchButtonCommand
+	public class NFlipVerticalCommand : NSelectionBatchCommand
 	{
-		public NFlipVerticalCommand() : base((int)DiagramCommandRange.Modify, (int)DiagramCommand.ShapeFlipVertically, "Flip vertical", "Flip vertical", new NShortcut(Keys.J, Keys.Control)) { }
-		public override void Execute()
+		public NFlipVerticalCommand() : base((int)DiagramCommandRange.Modify, (int)DiagramCommand.ShapeFlipVertically, "Flip vertical", new NShortcut(Keys.J, Keys.Control)) { }
+
+		protected override NTransactionResult Run(NDrawingView view, NDrawingDocument document)
 		{
-			if (m_Commander == null)
-				return;
-			NDrawingDocument document = m_Commander.Document;
-			NDrawingView view = m_Commander.m_View;
-			if (document == null || view == null)
-				return;
-			NTransactionResult result = view.Selection.BatchTransform.FlipVertical(false);
-			view.ProcessTransactionResult(result);
+			return view.Selection.BatchTransform.FlipVertical(false);
 		}
-		protected override bool IsEnabled()
+		protected override bool CanRun(NDrawingView view, NDrawingDocument document)
 		{
-			NDrawingView view = m_Commander.m_View;
-			NDrawingDocument document = m_Commander.Document;
 			return view.Selection.BatchTransform.CanFlip(false);
 		}
 	}
 
-	public class NRotateLeftCommand : NBatchButtonCommand
+	public class NRotateLeftCommand : NSelectionBatchCommand
 	{
-		public NRotateLeftCommand() : base((int)DiagramCommandRange.Modify, (int)DiagramCommand.ShapeRotateLeft, "Rotate left", "Rotate left", new NShortcut(Keys.L, Keys.Control)) { }
-		public override void Execute()
+		public NRotateLeftCommand() : base((int)DiagramCommandRange.Modify, (int)DiagramCommand.ShapeRotateLeft, "Rotate left", new NShortcut(Keys.L, Keys.Control)) { }
+
+		protected override NTransactionResult Run(NDrawingView view, NDrawingDocument document)
 		{
-			if (m_Commander == null)
-				return;
-			NDrawingDocument document = m_Commander.Document;
-			NDrawingView view = m_Commander.m_View;
-			if (document == null || view == null)
-				return;
-			NTransactionResult result = view.Selection.BatchTransform.Rotate(-document.Settings.RotationStep, false);
-			view.ProcessTransactionResult(result);
+			return view.Selection.BatchTransform.Rotate(-document.Settings.RotationStep, false);
 		}
-		protected override bool IsEnabled()
+		protected override bool CanRun(NDrawingView view, NDrawingDocument document)
 		{
-			NDrawingView view = m_Commander.m_View;
-			NDrawingDocument document = m_Commander.Document;
 			return view.Selection.BatchTransform.CanRotate(-document.Settings.RotationStep, false);
 		}
 	}
 
-	public class NSendToBackCommand : NBatchButtonCommand
+	public class NSendToBackCommand : NSelectionBatchCommand
 	{
-		public NSendToBackCommand() : base((int)DiagramCommandRange.Modify, (int)DiagramCommand.ShapeSendToBack, "Send to back", "Send to back") { }
-		public override void Execute()
+		public NSendToBackCommand() : base((int)DiagramCommandRange.Modify, (int)DiagramCommand.ShapeSendToBack, "Send to back") { }
+
+		protected override NTransactionResult Run(NDrawingView view, NDrawingDocument document)
 		{
-			if (m_Commander == null)
-				return;
-			NDrawingDocument document = m_Commander.Document;
-			NDrawingView view = m_Commander.m_View;
-			if (document == null || view == null)
-				return;
-			NTransactionResult result = view.Selection.BatchReorder.SendToBack(false);
-			view.ProcessTransactionResult(result);
+			return view.Selection.BatchReorder.SendToBack(false);
 		}
-		protected override bool IsEnabled()
+		protected override bool CanRun(NDrawingView view, NDrawingDocument document)
 		{
-			NDrawingView view = m_Commander.m_View;
-			NDrawingDocument document = m_Commander.Document;
 			return view.Selection.BatchReorder.CanSendToBack(false);
 		}
 	}
 
-	public class NBringForwardCommand : NBatchButtonCommand
+	public class NBringForwardCommand : NSelectionBatchCommand
 	{
-		public NBringForwardCommand() : base((int)DiagramCommandRange.Modify, (int)DiagramCommand.ShapeBringForward, "Bring forward", "Bring forward") { }
-		public override void Execute()
+		public NBringForwardCommand() : base((int)DiagramCommandRange.Modify, (int)DiagramCommand.ShapeBringForward, "Bring forward") { }
+
+		protected override NTransactionResult Run(NDrawingView view, NDrawingDocument document)
 		{
-			if (m_Commander == null)
-				return;
-			NDrawingDocument document = m_Commander.Document;
-			NDrawingView view = m_Commander.m_View;
-			if (document == null || view == null)
-				return;
-			NTransactionResult result = view.Selection.BatchReorder.BringForward(false);
-			view.ProcessTransactionResult(result);
+			return view.Selection.BatchReorder.BringForward(false);
 		}
-		protected override bool IsEnabled()
+		protected override bool CanRun(NDrawingView view, NDrawingDocument document)
 		{
-			NDrawingView view = m_Commander.m_View;
-			NDrawingDocument document = m_Commander.Document;
 			return view.Selection.BatchReorder.CanBringForward(false);
 		}
 	}
 
-	public class NSendBackwardCommand : NBatchButtonCommand
+	public class NSendBackwardCommand : NSelectionBatchCommand
 	{
-		public NSendBackwardCommand() : base((int)DiagramCommandRange.Modify, (int)DiagramCommand.ShapeSendBackward, "Send backward", "Send backward") { }
-		public override void Execute()
+		public NSendBackwardCommand() : base((int)DiagramCommandRange.Modify, (int)DiagramCommand.ShapeSendBackward, "Send backward") { }
+
+		protected override NTransactionResult Run(NDrawingView view, NDrawingDocument document)
 		{
-			if (m_Commander == null)
-				return;
-			NDrawingDocument document = m_Commander.Document;
-			NDrawingView view = m_Commander.m_View;
-			if (document == null || view == null)
-				return;
-			NTransactionResult result = view.Selection.BatchReorder.SendBackward(false);
-			view.ProcessTransactionResult(result);
+			return view.Selection.BatchReorder.SendBackward(false);
 		}
-		protected override bool IsEnabled()
+		protected override bool CanRun(NDrawingView view, NDrawingDocument document)
 		{
-			NDrawingView view = m_Commander.m_View;
-			NDrawingDocument document = m_Commander.Document;
 			return view.Selection.BatchReorder.CanSendBackward(false);
 		}
 	}

@@ -12,424 +12,59 @@ using Nevron.UI.WinForm.Docking;
 
 namespace Nevron.Diagram.WinForm.Components
 {
-	public class NEnableCreateEllipseToolCommand : NDiagramCheckButtonCommand
+	public class NEnableCreateEllipseToolCommand : NEnableToolCommand
 	{
-		public NEnableCreateEllipseToolCommand() : base((int)DiagramCommandRange.Tools, (int)DiagramCommand.EnableCreateEllipseTool, "Ellipse tool", "Ellipse tool") { }
-		public override bool Enabled
-		{
-			get
-			{
-				if (m_Commander == null || m_Commander.m_View == null)
-					return false;
-				return true;
-			}
-		}
-		public override bool Checked
-		{
-			get
-			{
-				if (m_Commander == null)
-					return false;
-				NDrawingView view = m_Commander.m_View;
-				if (view == null)
-					return false;
-				return view.Controller.Tools.IsToolEnabled(NDWFR.ToolCreateEllipse);
-			}
-		}
-		public override void Execute()
-		{
-			if (m_Commander == null)
-				return;
-			NDrawingView view = m_Commander.m_View;
-			if (view == null)
-				return;
-			view.Controller.Tools.SingleEnableTool(NDWFR.ToolCreateEllipse);
-		}
+		public NEnableCreateEllipseToolCommand() : base((int)DiagramCommand.EnableCreateEllipseTool, "Ellipse tool", NDWFR.ToolCreateEllipse) { }
 	}
 
-	public class NEnableCreateCircularArcToolCommand : NDiagramCheckButtonCommand
+	public class NEnableCreateCircularArcToolCommand : NEnableToolCommand
 	{
-		public NEnableCreateCircularArcToolCommand() : base((int)DiagramCommandRange.Tools, (int)DiagramCommand.EnableCreateCircularArcTool, "Circular arc tool", "Circular arc tool") { }
-		public override bool Enabled
-		{
-			get
-			{
-				if (m_Commander == null || m_Commander.m_View == null)
-					return false;
-				return true;
-			}
-		}
-		public override bool Checked
-		{
-			get
-			{
-				if (m_Commander == null)
-					return false;
-				NDrawingView view = m_Commander.m_View;
-				if (view == null)
-					return false;
-				return view.Controller.Tools.IsToolEnabled(NDWFR.ToolCreateCircularArc);
-			}
-		}
-		public override void Execute()
-		{
-			if (m_Commander == null)
-				return;
-			NDrawingView view = m_Commander.m_View;
-			if (view == null)
-				return;
-			view.Controller.Tools.SingleEnableTool(NDWFR.ToolCreateCircularArc);
-		}
+		public NEnableCreateCircularArcToolCommand() : base((int)DiagramCommand.EnableCreateCircularArcTool, "Circular arc tool", NDWFR.ToolCreateCircularArc) { }
 	}
 
-	public class NEnableCreatePolylineToolCommand : NDiagramCheckButtonCommand
+	public class NEnableCreatePolylineToolCommand : NEnableToolCommand
 	{
-		public NEnableCreatePolylineToolCommand() : base((int)DiagramCommandRange.Tools, (int)DiagramCommand.EnableCreatePolylineTool, "Polyline tool", "Polyline tool") { }
-		public override bool Enabled
-		{
-			get
-			{
-				if (m_Commander == null || m_Commander.m_View == null)
-					return false;
-				return true;
-			}
-		}
-		public override bool Checked
-		{
-			get
-			{
-				if (m_Commander == null)
-					return false;
-				NDrawingView view = m_Commander.m_View;
-				if (view == null)
-					return false;
-				return view.Controller.Tools.IsToolEnabled(NDWFR.ToolCreatePolyline);
-			}
-		}
-		public override void Execute()
-		{
-			if (m_Commander == null)
-				return;
-			NDrawingView view = m_Commander.m_View;
-			if (view == null)
-				return;
-			view.Controller.Tools.SingleEnableTool(NDWFR.ToolCreatePolyline);
-		}
+		public NEnableCreatePolylineToolCommand() : base((int)DiagramCommand.EnableCreatePolylineTool, "Polyline tool", NDWFR.ToolCreatePolyline) { }
 	}
 
-	public class NEnableCreateClosedCurveToolCommand : NDiagramCheckButtonCommand
+	public class NEnableCreateClosedCurveToolCommand : NEnableToolCommand
 	{
-		public NEnableCreateClosedCurveToolCommand() : base((int)DiagramCommandRange.Tools, (int)DiagramCommand.EnableCreateClosedCurveTool, "Closed curve tool", "Closed curve tool") { }
-		public override bool Enabled
-		{
-			get
-			{
-				if (m_Commander == null || m_Commander.m_View == null)
-					return false;
-				return true;
-			}
-		}
-		public override bool Checked
-		{
-			get
-			{
-				if (m_Commander == null)
-					return false;
-				NDrawingView view = m_Commander.m_View;
-				if (view == null)
-					return false;
-				return view.Controller.Tools.IsToolEnabled(NDWFR.ToolCreateClosedCurve);
-			}
-		}
-		public override void Execute()
-		{
-			if (m_Commander == null)
-				return;
-			NDrawingView view = m_Commander.m_View;
-			if (view == null)
-				return;
-			view.Controller.Tools.SingleEnableTool(NDWFR.ToolCreateClosedCurve);
-		}
+		public NEnableCreateClosedCurveToolCommand() : base((int)DiagramCommand.EnableCreateClosedCurveTool, "Closed curve tool", NDWFR.ToolCreateClosedCurve) { }
 	}
 
-	public class NEnableCreateTextToolCommand : NDiagramCheckButtonCommand
+	public class NEnableCreateTextToolCommand : NEnableToolCommand
 	{
-		public NEnableCreateTextToolCommand() : base((int)DiagramCommandRange.Tools, (int)DiagramCommand.EnableCreateTextTool, "Text tool", "Text tool") { }
-		public override bool Enabled
-		{
-			get
-			{
-				if (m_Commander == null || m_Commander.m_View == null)
-					return false;
-				return true;
-			}
-		}
-		public override bool Checked
-		{
-			get
-			{
-				if (m_Commander == null)
-					return false;
-				NDrawingView view = m_Commander.m_View;
-				if (view == null)
-					return false;
-				return view.Controller.Tools.IsToolEnabled(NDWFR.ToolCreateText);
-			}
-		}
-		public override void Execute()
-		{
-			if (m_Commander == null)
-				return;
-			NDrawingView view = m_Commander.m_View;
-			if (view == null)
-				return;
-			view.Controller.Tools.SingleEnableTool(NDWFR.ToolCreateText);
-		}
+		public NEnableCreateTextToolCommand() : base((int)DiagramCommand.EnableCreateTextTool, "Text tool", NDWFR.ToolCreateText) { }
 	}
 
-	public class NEnablePanToolCommand : NDiagramCheckButtonCommand
+	public class NEnablePanToolCommand : NEnableToolCommand
 	{
-		public NEnablePanToolCommand() : base((int)DiagramCommandRange.Tools, (int)DiagramCommand.EnablePanTool, "Pan tool", "Pan tool") { }
-		public override bool Enabled
-		{
-			get
-			{
-				if (m_Commander == null || m_Commander.m_View == null)
-					return false;
-				return true;
-			}
-		}
-		public override bool Checked
-		{
-			get
-			{
-				if (m_Commander == null)
-					return false;
-				NDrawingView view = m_Commander.m_View;
-				if (view == null)
-					return false;
-				return view.Controller.Tools.IsToolEnabled(NDWFR.ToolPan);
-			}
-		}
-		public override void Execute()
-		{
-			if (m_Commander == null)
-				return;
-			NDrawingView view = m_Commander.m_View;
-			if (view == null)
-				return;
-			view.Controller.Tools.SingleEnableTool(NDWFR.ToolPan);
-		}
+		public NEnablePanToolCommand() : base((int)DiagramCommand.EnablePanTool, "Pan tool", NDWFR.ToolPan) { }
 	}
 
-	public class NSetNewConnectorToLineCommand : NDiagramCheckButtonCommand
+	public class NSetNewConnectorToLineCommand : NSetNewConnectorTypeCommand
 	{
-		public NSetNewConnectorToLineCommand() : base((int)DiagramCommandRange.Tools, (int)DiagramCommand.SetNewConnectorToLine, "Line", "Line") { }
-		public override bool Enabled
-		{
-			get
-			{
-				if (m_Commander == null || m_Commander.m_View == null)
-					return false;
-				return true;
-			}
-		}
-		public override bool Checked
-		{
-			get
-			{
-				if (m_Commander == null)
-					return false;
-				NDrawingView view = m_Commander.m_View;
-				if (view == null)
-					return false;
-				NCreateConnectorTool tool = view.Controller.Tools.GetToolByName(NDWFR.ToolCreateConnector) as NCreateConnectorTool;
-				if (tool == null)
-					return false;
-				return tool.ConnectorType == ConnectorType.Line;
-			}
-		}
-		public override void Execute()
-		{
-			if (m_Commander == null)
-				return;
-			NDrawingView view = m_Commander.m_View;
-			if (view == null)
-				return;
-			NCreateConnectorTool tool = view.Controller.Tools.GetToolByName(NDWFR.ToolCreateConnector) as NCreateConnectorTool;
-			if (tool == null)
-				return;
-			tool.ConnectorType = ConnectorType.Line;
-			view.Controller.Tools.SingleEnableTool(NDWFR.ToolCreateConnector);
-		}
+		public NSetNewConnectorToLineCommand() : base((int)DiagramCommand.SetNewConnectorToLine, "Line", ConnectorType.Line) { }
 	}
 
-	public class NSetNewConnectorToSingleArrowCommand : NDiagramCheckButtonCommand
+	public class NSetNewConnectorToSingleArrowCommand : NSetNewConnectorTypeCommand
 	{
-		public NSetNewConnectorToSingleArrowCommand() : base((int)DiagramCommandRange.Tools, (int)DiagramCommand.SetNewConnectorToSingleArrow, "Single Arrow", "Single Arrow") { }
-		public override bool Enabled
-		{
-			get
-			{
-				if (m_Commander == null || m_Commander.m_View == null)
-					return false;
-				return true;
-			}
-		}
-		public override bool Checked
-		{
-			get
-			{
-				if (m_Commander == null)
-					return false;
-				NDrawingView view = m_Commander.m_View;
-				if (view == null)
-					return false;
-				NCreateConnectorTool tool = view.Controller.Tools.GetToolByName(NDWFR.ToolCreateConnector) as NCreateConnectorTool;
-				if (tool == null)
-					return false;
-				return tool.ConnectorType == ConnectorType.SingleArrow;
-			}
-		}
-		public override void Execute()
-		{
-			if (m_Commander == null)
-				return;
-			NDrawingView view = m_Commander.m_View;
-			if (view == null)
-				return;
-			NCreateConnectorTool tool = view.Controller.Tools.GetToolByName(NDWFR.ToolCreateConnector) as NCreateConnectorTool;
-			if (tool == null)
-				return;
-			tool.ConnectorType = ConnectorType.SingleArrow;
-			view.Controller.Tools.SingleEnableTool(NDWFR.ToolCreateConnector);
-		}
+		public NSetNewConnectorToSingleArrowCommand() : base((int)DiagramCommand.SetNewConnectorToSingleArrow, "Single Arrow", ConnectorType.SingleArrow) { }
 	}
 
-	public class NSetNewConnectorToStep2FirstHorizontalCommand : NDiagramCheckButtonCommand
+	public class NSetNewConnectorToStep2FirstHorizontalCommand : NSetNewConnectorTypeCommand
 	{
-		public NSetNewConnectorToStep2FirstHorizontalCommand() : base((int)DiagramCommandRange.Tools, (int)DiagramCommand.SetNewConnectorToStep2FirstHorizontal, "Side to Top/Bottom", "Side to Top/Bottom") { }
-		public override bool Enabled
-		{
-			get
-			{
-				if (m_Commander == null || m_Commander.m_View == null)
-					return false;
-				return true;
-			}
-		}
-		public override bool Checked
-		{
-			get
-			{
-				if (m_Commander == null)
-					return false;
-				NDrawingView view = m_Commander.m_View;
-				if (view == null)
-					return false;
-				NCreateConnectorTool tool = view.Controller.Tools.GetToolByName(NDWFR.ToolCreateConnector) as NCreateConnectorTool;
-				if (tool == null)
-					return false;
-				return tool.ConnectorType == ConnectorType.Step2FirstHorizontal;
-			}
-		}
-		public override void Execute()
-		{
-			if (m_Commander == null)
-				return;
-			NDrawingView view = m_Commander.m_View;
-			if (view == null)
-				return;
-			NCreateConnectorTool tool = view.Controller.Tools.GetToolByName(NDWFR.ToolCreateConnector) as NCreateConnectorTool;
-			if (tool == null)
-				return;
-			tool.ConnectorType = ConnectorType.Step2FirstHorizontal;
-			view.Controller.Tools.SingleEnableTool(NDWFR.ToolCreateConnector);
-		}
+		public NSetNewConnectorToStep2FirstHorizontalCommand() : base((int)DiagramCommand.SetNewConnectorToStep2FirstHorizontal, "Side to Top/Bottom", ConnectorType.Step2FirstHorizontal) { }
 	}
 
-	public class NSetNewConnectorToDynamicHVCommand : NDiagramCheckButtonCommand
+	public class NSetNewConnectorToDynamicHVCommand : NSetNewConnectorTypeCommand
 	{
-		public NSetNewConnectorToDynamicHVCommand() : base((int)DiagramCommandRange.Tools, (int)DiagramCommand.SetNewConnectorToDynamicHV, "Dynamic HV", "Dynamic HV") { }
-		public override bool Enabled
-		{
-			get
-			{
-				if (m_Commander == null || m_Commander.m_View == null)
-					return false;
-				return true;
-			}
-		}
-		public override bool Checked
-		{
-			get
-			{
-				if (m_Commander == null)
-					return false;
-				NDrawingView view = m_Commander.m_View;
-				if (view == null)
-					return false;
-				NCreateConnectorTool tool = view.Controller.Tools.GetToolByName(NDWFR.ToolCreateConnector) as NCreateConnectorTool;
-				if (tool == null)
-					return false;
-				return tool.ConnectorType == ConnectorType.DynamicHV;
-			}
-		}
-		public override void Execute()
-		{
-			if (m_Commander == null)
-				return;
-			NDrawingView view = m_Commander.m_View;
-			if (view == null)
-				return;
-			NCreateConnectorTool tool = view.Controller.Tools.GetToolByName(NDWFR.ToolCreateConnector) as NCreateConnectorTool;
-			if (tool == null)
-				return;
-			tool.ConnectorType = ConnectorType.DynamicHV;
-			view.Controller.Tools.SingleEnableTool(NDWFR.ToolCreateConnector);
-		}
+		public NSetNewConnectorToDynamicHVCommand() : base((int)DiagramCommand.SetNewConnectorToDynamicHV, "Dynamic HV", ConnectorType.DynamicHV) { }
 	}
 
-	public class NSetNewConnectorToDynamicPolylineCommand : NDiagramCheckButtonCommand
+	public class NSetNewConnectorToDynamicPolylineCommand : NSetNewConnectorTypeCommand
 	{
-		public NSetNewConnectorToDynamicPolylineCommand() : base((int)DiagramCommandRange.Tools, (int)DiagramCommand.SetNewConnectorToDynamicPolyline, "Dynamic Polyline", "Dynamic Polyline") { }
-		public override bool Enabled
-		{
-			get
-			{
-				if (m_Commander == null || m_Commander.m_View == null)
-					return false;
-				return true;
-			}
-		}
-		public override bool Checked
-		{
-			get
-			{
-				if (m_Commander == null)
-					return false;
-				NDrawingView view = m_Commander.m_View;
-				if (view == null)
-					return false;
-				NCreateConnectorTool tool = view.Controller.Tools.GetToolByName(NDWFR.ToolCreateConnector) as NCreateConnectorTool;
-				if (tool == null)
-					return false;
-				return tool.ConnectorType == ConnectorType.DynamicPolyline;
-			}
-		}
-		public override void Execute()
-		{
-			if (m_Commander == null)
-				return;
-			NDrawingView view = m_Commander.m_View;
-			if (view == null)
-				return;
-			NCreateConnectorTool tool = view.Controller.Tools.GetToolByName(NDWFR.ToolCreateConnector) as NCreateConnectorTool;
-			if (tool == null)
-				return;
-			tool.ConnectorType = ConnectorType.DynamicPolyline;
-			view.Controller.Tools.SingleEnableTool(NDWFR.ToolCreateConnector);
-		}
+		public NSetNewConnectorToDynamicPolylineCommand() : base((int)DiagramCommand.SetNewConnectorToDynamicPolyline, "Dynamic Polyline", ConnectorType.DynamicPolyline) { }
 	}
 
 	public class NCustomizeCommand : NDiagramButtonCommand

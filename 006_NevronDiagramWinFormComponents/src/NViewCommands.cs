@@ -12,109 +12,46 @@ using Nevron.UI.WinForm.Docking;
 
 namespace Nevron.Diagram.WinForm.Components
 {
-	public class NToggleGridCommand : NDiagramCheckButtonCommand
+	public class NToggleGridCommand : NViewStateCommand
 	{
-		public NToggleGridCommand() : base((int)DiagramCommandRange.View, (int)DiagramCommand.ToggleGrid, "Grid", "Grid") { }
-		public override bool Enabled
+		public NToggleGridCommand() : base((int)DiagramCommandRange.View, (int)DiagramCommand.ToggleGrid, "Grid") { }
+
+		protected override bool IsChecked(NDrawingView view)
 		{
-			get
-			{
-				if (m_Commander == null || m_Commander.m_View == null)
-					return false;
-				return true;
-			}
+			return view.Grid.Visible;
 		}
-		public override bool Checked
+		protected override void Apply(NDrawingView view)
 		{
-			get
-			{
-				if (m_Commander == null)
-					return false;
-				NDrawingView view = m_Commander.m_View;
-				if (view == null)
-					return false;
-				return view.Grid.Visible;
-			}
-		}
-		public override void Execute()
-		{
-			if (m_Commander == null)
-				return;
-			NDrawingView view = m_Commander.m_View;
-			if (view == null)
-				return;
 			view.Grid.Visible = !view.Grid.Visible;
 			view.Refresh();
 		}
 	}
 
-	public class NToggleShadowsCommand : NDiagramCheckButtonCommand
+	public class NToggleShadowsCommand : NViewStateCommand
 	{
-		public NToggleShadowsCommand() : base((int)DiagramCommandRange.View, (int)DiagramCommand.ToggleShadows, "Shadows", "Shadows") { }
-		public override bool Enabled
+		public NToggleShadowsCommand() : base((int)DiagramCommandRange.View, (int)DiagramCommand.ToggleShadows, "Shadows") { }
+
+		protected override bool IsChecked(NDrawingView view)
 		{
-			get
-			{
-				if (m_Commander == null || m_Commander.m_View == null)
-					return false;
-				return true;
-			}
+			return view.GlobalVisibility.ShowShadows;
 		}
-		public override bool Checked
+		protected override void Apply(NDrawingView view)
 		{
-			get
-			{
-				if (m_Commander == null)
-					return false;
-				NDrawingView view = m_Commander.m_View;
-				if (view == null)
-					return false;
-				return view.GlobalVisibility.ShowShadows;
-			}
-		}
-		public override void Execute()
-		{
-			if (m_Commander == null)
-				return;
-			NDrawingView view = m_Commander.m_View;
-			if (view == null)
-				return;
 			view.GlobalVisibility.ShowShadows = !view.GlobalVisibility.ShowShadows;
 			view.Refresh();
 		}
 	}
 
-	public class NToggleArrowheadsCommand : NDiagramCheckButtonCommand
+	public class NToggleArrowheadsCommand : NViewStateCommand
 	{
-		public NToggleArrowheadsCommand() : base((int)DiagramCommandRange.View, (int)DiagramCommand.ToggleArrowheads, "Arrowheads", "Arrowheads") { }
-		public override bool Enabled
+		public NToggleArrowheadsCommand() : base((int)DiagramCommandRange.View, (int)DiagramCommand.ToggleArrowheads, "Arrowheads") { }
+
+		protected override bool IsChecked(NDrawingView view)
 		{
-			get
-			{
-				if (m_Commander == null || m_Commander.m_View == null)
-					return false;
-				return true;
-			}
+			return view.GlobalVisibility.ShowArrowheads;
 		}
-		public override bool Checked
+		protected override void Apply(NDrawingView view)
 		{
-			get
-			{
-				if (m_Commander == null)
-					return false;
-				NDrawingView view = m_Commander.m_View;
-				if (view == null)
-					return false;
-				return view.GlobalVisibility.ShowArrowheads;
-			}
-		}
-		public override void Execute()
-		{
-			if (m_Commander == null)
-				return;
-			NDrawingView view = m_Commander.m_View;
-			if (view == null)
-				return;
 			view.GlobalVisibility.ShowArrowheads = !view.GlobalVisibility.ShowArrowheads;
 			view.Refresh();
 		}
@@ -218,251 +155,104 @@ namespace Nevron.Diagram.WinForm.Components
 		}
 	}
 
-	public class NToggleSnapToRulersCommand : NDiagramCheckButtonCommand
+	public class NToggleSnapToRulersCommand : NViewStateCommand
 	{
-		public NToggleSnapToRulersCommand() : base((int)DiagramCommandRange.View, (int)DiagramCommand.ToggleSnapToRulers, "Snap to rulers", "Snap to rulers") { }
-		public override bool Enabled
+		public NToggleSnapToRulersCommand() : base((int)DiagramCommandRange.View, (int)DiagramCommand.ToggleSnapToRulers, "Snap to rulers") { }
+
+		protected override bool IsChecked(NDrawingView view)
 		{
-			get
-			{
-				if (m_Commander == null || m_Commander.m_View == null)
-					return false;
-				return true;
-			}
+			return view.SnapManager.SnapTo.Rulers;
 		}
-		public override bool Checked
+		protected override void Apply(NDrawingView view)
 		{
-			get
-			{
-				if (m_Commander == null)
-					return false;
-				NDrawingView view = m_Commander.m_View;
-				if (view == null)
-					return false;
-				return view.SnapManager.SnapTo.Rulers;
-			}
-		}
-		public override void Execute()
-		{
-			if (m_Commander == null)
-				return;
-			NDrawingView view = m_Commander.m_View;
-			if (view == null)
-				return;
 			view.SnapManager.SnapTo.Rulers = !view.SnapManager.SnapTo.Rulers;
 		}
 	}
 
-	public class NToggleSnapRotationCommand : NDiagramCheckButtonCommand
+	public class NToggleSnapRotationCommand : NViewStateCommand
 	{
-		public NToggleSnapRotationCommand() : base((int)DiagramCommandRange.View, (int)DiagramCommand.ToggleSnapRotation, "Snap rotation", "Snap rotation") { }
-		public override bool Enabled
+		public NToggleSnapRotationCommand() : base((int)DiagramCommandRange.View, (int)DiagramCommand.ToggleSnapRotation, "Snap rotation") { }
+
+		protected override bool IsChecked(NDrawingView view)
 		{
-			get
-			{
-				if (m_Commander == null || m_Commander.m_View == null)
-					return false;
-				return true;
-			}
+			return view.SnapManager.SnapTo.Rotation;
 		}
-		public override bool Checked
+		protected override void Apply(NDrawingView view)
 		{
-			get
-			{
-				if (m_Commander == null)
-					return false;
-				NDrawingView view = m_Commander.m_View;
-				if (view == null)
-					return false;
-				return view.SnapManager.SnapTo.Rotation;
-			}
-		}
-		public override void Execute()
-		{
-			if (m_Commander == null)
-				return;
-			NDrawingView view = m_Commander.m_View;
-			if (view == null)
-				return;
 			view.SnapManager.SnapTo.Rotation = !view.SnapManager.SnapTo.Rotation;
 		}
 	}
 
-	public class NSetGridStyleToMajorDotsCommand : NDiagramCheckButtonCommand
+	public class NSetGridStyleToMajorDotsCommand : NViewStateCommand
 	{
-		public NSetGridStyleToMajorDotsCommand() : base((int)DiagramCommandRange.View, (int)DiagramCommand.SetGridStyleToMajorDots, "Major dots", "Major dots") { }
-		public override bool Enabled
+		public NSetGridStyleToMajorDotsCommand() : base((int)DiagramCommandRange.View, (int)DiagramCommand.SetGridStyleToMajorDots, "Major dots") { }
+
+		protected override bool IsChecked(NDrawingView view)
 		{
-			get
-			{
-				if (m_Commander == null || m_Commander.m_View == null)
-					return false;
-				return true;
-			}
+			return view.Grid.GridStyle == GridStyle.MajorDots;
 		}
-		public override bool Checked
+		protected override void Apply(NDrawingView view)
 		{
-			get
-			{
-				if (m_Commander == null)
-					return false;
-				NDrawingView view = m_Commander.m_View;
-				if (view == null)
-					return false;
-				return view.Grid.GridStyle == GridStyle.MajorDots;
-			}
-		}
-		public override void Execute()
-		{
-			if (m_Commander == null)
-				return;
-			NDrawingView view = m_Commander.m_View;
-			if (view == null)
-				return;
 			view.Grid.GridStyle = GridStyle.MajorDots;
 			view.SmartRefresh();
 		}
 	}
 
-	public class NSetGridStyleToInterlacedHorizontallyCommand : NDiagramCheckButtonCommand
+	public class NSetGridStyleToInterlacedHorizontallyCommand : NViewStateCommand
 	{
-		public NSetGridStyleToInterlacedHorizontallyCommand() : base((int)DiagramCommandRange.View, (int)DiagramCommand.SetGridStyleToInterlacedHorizontally, "Interlaced horizontally", "Interlaced horizontally") { }
-		public override bool Enabled
+		public NSetGridStyleToInterlacedHorizontallyCommand() : base((int)DiagramCommandRange.View, (int)DiagramCommand.SetGridStyleToInterlacedHorizontally, "Interlaced horizontally") { }
+
+		protected override bool IsChecked(NDrawingView view)
 		{
-			get
-			{
-				if (m_Commander == null || m_Commander.m_View == null)
-					return false;
-				return true;
-			}
+			return view.Grid.GridStyle == GridStyle.InterlacedHorizontally;
 		}
-		public override bool Checked
+		protected override void Apply(NDrawingView view)
 		{
-			get
-			{
-				if (m_Commander == null)
-					return false;
-				NDrawingView view = m_Commander.m_View;
-				if (view == null)
-					return false;
-				return view.Grid.GridStyle == GridStyle.InterlacedHorizontally;
-			}
-		}
-		public override void Execute()
-		{
-			if (m_Commander == null)
-				return;
-			NDrawingView view = m_Commander.m_View;
-			if (view == null)
-				return;
 			view.Grid.GridStyle = GridStyle.InterlacedHorizontally;
 			view.SmartRefresh();
 		}
 	}
 
-	public class NSetViewLayoutToNormalCommand : NDiagramCheckButtonCommand
+	public class NSetViewLayoutToNormalCommand : NViewStateCommand
 	{
-		public NSetViewLayoutToNormalCommand() : base((int)DiagramCommandRange.ViewLayout, (int)DiagramCommand.SetViewLayoutToNormal, "Normal", "Normal") { }
-		public override bool Enabled
+		public NSetViewLayoutToNormalCommand() : base((int)DiagramCommandRange.ViewLayout, (int)DiagramCommand.SetViewLayoutToNormal, "Normal") { }
+
+		protected override bool IsChecked(NDrawingView view)
 		{
-			get
-			{
-				if (m_Commander == null || m_Commander.m_View == null)
-					return false;
-				return true;
-			}
+			return view.ViewLayout == ViewLayout.Normal;
 		}
-		public override bool Checked
+		protected override void Apply(NDrawingView view)
 		{
-			get
-			{
-				if (m_Commander == null)
-					return false;
-				NDrawingView view = m_Commander.m_View;
-				if (view == null)
-					return false;
-				return view.ViewLayout == ViewLayout.Normal;
-			}
-		}
-		public override void Execute()
-		{
-			if (m_Commander == null)
-				return;
-			NDrawingView view = m_Commander.m_View;
-			if (view == null)
-				return;
 			view.ViewLayout = ViewLayout.Normal;
 			view.SmartRefresh();
 		}
 	}
 
-	public class NSetViewLayoutToFitCommand : NDiagramCheckButtonCommand
+	public class NSetViewLayoutToFitCommand : NViewStateCommand
 	{
-		public NSetViewLayoutToFitCommand() : base((int)DiagramCommandRange.ViewLayout, (int)DiagramCommand.SetViewLayoutToFit, "Fit", "Fit") { }
-		public override bool Enabled
+		public NSetViewLayoutToFitCommand() : base((int)DiagramCommandRange.ViewLayout, (int)DiagramCommand.SetViewLayoutToFit, "Fit") { }
+
+		protected override bool IsChecked(NDrawingView view)
 		{
-			get
-			{
-				if (m_Commander == null || m_Commander.m_View == null)
-					return false;
-				return true;
-			}
+			return view.ViewLayout == ViewLayout.Fit;
 		}
-		public override bool Checked
+		protected override void Apply(NDrawingView view)
 		{
-			get
-			{
-				if (m_Commander == null)
-					return false;
-				NDrawingView view = m_Commander.m_View;
-				if (view == null)
-					return false;
-				return view.ViewLayout == ViewLayout.Fit;
-			}
-		}
-		public override void Execute()
-		{
-			if (m_Commander == null)
-				return;
-			NDrawingView view = m_Commander.m_View;
-			if (view == null)
-				return;
 			view.ViewLayout = ViewLayout.Fit;
 			view.SmartRefresh();
 		}
 	}
 
-	public class NSetViewLayoutToStretchCommand : NDiagramCheckButtonCommand
+	public class NSetViewLayoutToStretchCommand : NViewStateCommand
 	{
-		public NSetViewLayoutToStretchCommand() : base((int)DiagramCommandRange.ViewLayout, (int)DiagramCommand.SetViewLayoutToStretch, "Stretch", "Stretch") { }
-		public override bool Enabled
+		public NSetViewLayoutToStretchCommand() : base((int)DiagramCommandRange.ViewLayout, (int)DiagramCommand.SetViewLayoutToStretch, "Stretch") { }
+
+		protected override bool IsChecked(NDrawingView view)
 		{
-			get
-			{
-				if (m_Commander == null || m_Commander.m_View == null)
-					return false;
-				return true;
-			}
+			return view.ViewLayout == ViewLayout.Stretch;
 		}
-		public override bool Checked
+		protected override void Apply(NDrawingView view)
 		{
-			get
-			{
-				if (m_Commander == null)
-					return false;
-				NDrawingView view = m_Commander.m_View;
-				if (view == null)
-					return false;
-				return view.ViewLayout == ViewLayout.Stretch;
-			}
-		}
-		public override void Execute()
-		{
-			if (m_Commander == null)
-				return;
-			NDrawingView view = m_Commander.m_View;
-			if (view == null)
-				return;
 			view.ViewLayout = ViewLayout.Stretch;
 			view.SmartRefresh();
 		}
