@@ -53,7 +53,6 @@ namespace Nevron.GraphicsCore
 	{
 		internal NFontStyle m_FontStyle = new NFontStyle();
 		internal NStringFormatStyle m_StringFormatStyle = new NStringFormatStyle();
-		internal bool m_bUnderline;
 
 		public NFontStyle FontStyle { get { return m_FontStyle; } set { m_FontStyle = value; } }
 		public NStringFormatStyle StringFormatStyle { get { return m_StringFormatStyle; } set { m_StringFormatStyle = value; } }
