@@ -71,7 +71,7 @@ namespace SolvoTro.IxsaVex.Charting
 	Description("What type of description needs to go here?")
 
 	]
-	public class Chart : IAnnotationListConsumer
+	public partial class Chart : IAnnotationListConsumer
 
 	{
 

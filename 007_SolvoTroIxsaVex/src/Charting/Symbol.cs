@@ -17,7 +17,7 @@ namespace SolvoTro.IxsaVex.Charting
     Description("Expand to see Symbol properties."), 
 	CLSCompliant(true)]  
 
-	public class Symbol : PropertyObject
+	public partial class Symbol : PropertyObject
 	{
 		#region Fields
 		

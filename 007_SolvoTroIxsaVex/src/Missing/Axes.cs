@@ -23,6 +23,8 @@ namespace SolvoTro.IxsaVex.Charting
 			LabelProperties.HorizontalAlignment = StringAlignment.Center;
 			LabelProperties.VerticalAlignment = StringAlignment.Near;
 			isHorizontal = true;
+			// as the 3D X axis, the horizontal axis counts data points unless it is set to values
+			AxisMode = AxisMode.Category;
 		}
 
 		/// <summary>The gap between bar groups, in percent of one interval.</summary>

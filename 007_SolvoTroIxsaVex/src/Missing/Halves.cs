@@ -73,7 +73,7 @@ namespace SolvoTro.IxsaVex.Charting
 		private void CommonConstructorDefaults()
 		{
 			legendObjects = new ArrayList();
-			textPainter = TextFormat;
+			textPainter = new TextPainter();
 		}
 
 		/// <summary>Places the legend entries in rows (or columns) inside the legend and sizes the text and box
@@ -212,6 +212,29 @@ namespace SolvoTro.IxsaVex.Charting
 		{
 			get { return (Layout)base[index]; }
 			set { base[index] = value; }
+		}
+	}
+}
+
+namespace SolvoTro.IxsaVex.Charting
+{
+	public partial class Symbol
+	{
+		/// <summary>A square shape symbol of 8 pixels, white with a black outline (the property defaults).</summary>
+		public Symbol()
+		{
+			propOutline = new Line(Color.Black, 1);
+			propOutline.PropertyChangedEvent += new PropertyChangedEventHandler(this.PropertyChangedHandler);
+			propOutlineEnabled = true;
+			propBackground = new Background(0, Color.White);
+			propBackground.PropertyChangedEvent += new PropertyChangedEventHandler(this.PropertyChanged);
+			propSymbolType = SymbolType.Shape;
+			propSymbolShape = SymbolShape.Square;
+			propSymbolPattern = SymbolPattern.PlusSign;
+			propSymbolSize = 8;
+			propPatternLineThickness = 1;
+			propPatternLineColor = Color.Black;
+			RecalcBoundingRect();
 		}
 	}
 }
