@@ -241,6 +241,17 @@ namespace SolvoTro.IxsaVex.Charting
 		{
 			return CoupleToObject.ChartTitle;
 		}
+
+		/// <summary>The title writes its text properties with its size and location.</summary>
+		protected override void WriteToXmlNode(XmlDocument doc, TemplateFlags flags, XmlElement element)
+		{
+			WriteToXmlNodeWithIgnore(doc, flags, element, false, false);
+		}
+
+		protected override void ReadFromXmlNode(XmlNode node, TemplateFlags flags)
+		{
+			ReadFromXmlNodeWithIgnore(node, flags, false, false);
+		}
 	}
 
 	/// <summary>The text painter of axis and border labels.</summary>
