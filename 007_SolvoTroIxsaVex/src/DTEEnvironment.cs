@@ -30,9 +30,8 @@ namespace SolvoTro.IxsaVex
 			ver = EnvDTEVersion.None;
 			try
 			{
-				asmEnvDTE = Assembly.Load("EnvDTE, Version=7.0.3300.0, Culture=neutral, PublicKeyToken=b03f5f7f11d50a3a");
-				// A failed load throws into the catch, so the result stays null and ver stays
-				// None.
+				// A failed load throws, so it is caught here and the 8.0 version is tried next.
+				try { asmEnvDTE = Assembly.Load("EnvDTE, Version=7.0.3300.0, Culture=neutral, PublicKeyToken=b03f5f7f11d50a3a"); } catch (Exception) { }
 				if (asmEnvDTE == null)
 				{
 					asmEnvDTE = Assembly.Load("EnvDTE, Version=8.0.0.0, Culture=neutral, PublicKeyToken=b03f5f7f11d50a3a");

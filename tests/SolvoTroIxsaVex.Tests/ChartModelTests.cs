@@ -187,5 +187,19 @@ namespace SolvoTroIxsaVex.Tests
 			third.ReadChartProperties(new MemoryStream(Encoding.UTF8.GetBytes(again)), Chart.GetAllChartPropertyFlags());
 			Assert.Equal(again, Properties(third));
 		}
+
+		[Fact]
+		public void ExtraAxisIsReplacedByName()
+		{
+			Chart chart = NewChart();
+			AxisY first = new AxisY();
+			first.Name = "Temperature";
+			chart.Grid.AxisYList.Add(first);
+			AxisY second = new AxisY();
+			second.Name = "Pressure";
+			chart.Grid.AxisYList["Temperature"] = second;
+			Assert.Same(second, chart.Grid.AxisYList.GetAxis(0));
+			Assert.Null(chart.Grid.AxisYList.GetAxis("Temperature"));
+		}
 	}
 }

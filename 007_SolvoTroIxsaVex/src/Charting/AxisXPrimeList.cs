@@ -104,11 +104,9 @@ namespace SolvoTro.IxsaVex.Charting {
     public virtual AxisXPrime this[string name] {
         get { return GetAxis(name); }
         set {
-          // Assigning to the local leaves the collection unchanged, so writes through this indexer
-          // have no effect on the list.
           AxisXPrime axis = GetAxis(name);
           if (axis != null) {
-            axis = value;
+            base[IndexOf(axis)] = value;
           }
         }
     }

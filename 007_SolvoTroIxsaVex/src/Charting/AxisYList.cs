@@ -96,11 +96,9 @@ namespace SolvoTro.IxsaVex.Charting {
 		public virtual AxisY this[string name] {
 			get { return GetAxis(name); }
             set {
-              // Assigning the local does not replace the item, so the setter has no effect on the
-              // list.
               AxisY axis = GetAxis(name);
                 if(axis!=null) {
-                    axis = value;
+                    base[IndexOf(axis)] = value;
                 }
             }
         }

@@ -99,11 +99,9 @@ namespace SolvoTro.IxsaVex.Charting {
 		public virtual AxisYPrime this[string name] {
 			get { return GetAxis(name); }
             set {
-              // Assigning to the local never reaches the collection, so this setter changes
-              // nothing.
               AxisYPrime axis = GetAxis(name);
               if (axis != null) {
-                axis = value;
+                base[IndexOf(axis)] = value;
               }
             }
         }

@@ -1148,11 +1148,10 @@ namespace SolvoTro.IxsaVex.Charting
 
 			set 
 			{
-				// Only the local variable is reassigned, so this setter never changes the list.
 				AxisBase axis = GetAxis(name);
 				if (null != axis) 
 				{
-					axis = value;
+					base[IndexOf(axis)] = value;
 				}
 			}
 		}
