@@ -105,6 +105,7 @@ namespace SolvoTroIxsaVex.Tests
 			chart.GetSeriesDrawing(0).SeriesName = "Errors";
 			chart.GetSeriesDrawing(0).MarkerLine.Thickness = 3f;
 			chart.SeriesDefaults.PaletteType = PaletteType.Ocean;
+			chart.SeriesDefaults.MarkerColorList.Clear();
 			chart.SeriesDefaults.MarkerColorList.Add(Color.FromArgb(10, 20, 30));
 			chart.Grid.ErrorBarY.ErrorBarType = ErrorBarType.Percent;
 			return chart;

@@ -44,6 +44,7 @@ namespace SolvoTroIxsaVex.Tests
 			for (int i = 0; i < 5; i++)
 				series.SetValue(SeriesComponent.Y, i, 10.0 * (i + 1));
 			chart.AddSeries(series);
+			chart.SeriesDefaults.MarkerColorList.Clear();
 			chart.SeriesDefaults.MarkerColorList.Add(Color.FromArgb(0, 0, 255));
 			chart.ApplySeriesDefaultsToAllSeries();
 			chart.RecalcLayout();

@@ -27,7 +27,15 @@ namespace SolvoTro.IxsaVex.Charting
 			propAnimatedGif = new AnimatedGif();
 			dataCustomList = new CustomDataList();
 			customXLabelList = new CustomXLabelDataList();
+			// ChartConstruction sets these last, after the cursor, which needs a display; a web
+			// server has none, so they are set here as well.
+			propTemplate.Chart = this;
+			propGridTitles.Chart = this;
+			propWizardDesigner.Chart = this;
+			imageExporter = new ImageExporter(this);
 			ChartConstruction();
+			if (propDesigners == null)
+				propDesigners = new ChartDesigners(this);
 			reconcileRecalcEnabled = true;
 		}
 	}

@@ -119,6 +119,11 @@ namespace SolvoTro.IxsaVex.Charting
 
 		private DefaultColors() { }
 
+		public static int Count
+		{
+			get { return colors.Length; }
+		}
+
 		public static Color GetColor(int index)
 		{
 			return colors[Math.Abs(index) % colors.Length];
@@ -172,6 +177,13 @@ namespace SolvoTro.IxsaVex.Charting
 		private bool propSticksOn;
 
 		public event SeriesDefaultChangedHandler SeriesDefaultChangedEvent;
+
+		/// <summary>Defaults whose colour list holds the default colours.</summary>
+		public SeriesDefaults()
+		{
+			for (int i = 0; i < DefaultColors.Count; i++)
+				propMarkerColorList.Add(DefaultColors.GetColor(i));
+		}
 
 		public delegate void SeriesDefaultChangedHandler(object sender, SeriesDefaultChangedEventArgs e);
 
@@ -275,6 +287,13 @@ namespace SolvoTro.IxsaVex.Charting
 						sd.MarkerFill.BackgroundType = BackgroundType.Simple;
 						break;
 				}
+			}
+			// pie and funnel charts colour each data point (slice) from the list
+			if ((item == null || item == "PaletteType") && (chartType == ChartType.Pie2D || chartType == ChartType.Pie3D || chartType == ChartType.Funnel))
+			{
+				int points = sd.GetSeries() == null ? 0 : sd.GetSeries().DataPointCount(SeriesComponent.Y);
+				for (int i = 0; i < points; i++)
+					sd.SetDataPointMarkerFill(i, new Background(0, GetSeriesColor(i)));
 			}
 			if (item == null || item == "SymbolsOn") sd.SymbolsOn = propSymbolsOn;
 			if (item == null || item == "SymbolSize") sd.Symbol.Size = propSymbolSize;
