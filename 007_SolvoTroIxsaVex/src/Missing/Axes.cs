@@ -312,10 +312,16 @@ namespace SolvoTro.IxsaVex.Charting
 			Clear();
 			foreach (XmlNode child in node.SelectNodes("borderLabel"))
 			{
-				BorderLabel label = new BorderLabel();
+				BorderLabel label = CreateBorderLabel();
 				label.ReadProperties(child, flags);
 				Add(label);
 			}
+		}
+
+		/// <summary>The kind of label the list reads from XML.</summary>
+		protected virtual BorderLabel CreateBorderLabel()
+		{
+			return new BorderLabel();
 		}
 	}
 }

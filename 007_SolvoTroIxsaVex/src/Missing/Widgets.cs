@@ -218,50 +218,11 @@ namespace SolvoTro.IxsaVex.Widgets
 	}
 
 	/// <summary>The border labels of a device.</summary>
-	public class WidgetBorderLabelList : ArrayList
+	public class WidgetBorderLabelList : BorderLabelList
 	{
-		internal VisualChartObject owner;
-
-		public override int Add(object value)
+		protected override BorderLabel CreateBorderLabel()
 		{
-			if (owner != null)
-				((BorderLabel)value).VisualChartObject = owner;
-			return base.Add(value);
-		}
-
-		public BorderLabel GetBorderLabel(string name)
-		{
-			foreach (BorderLabel label in this)
-			{
-				if (label.Name == name)
-					return label;
-			}
-			return null;
-		}
-
-		public XmlElement WriteProperties(XmlDocument doc, TemplateFlags flags, string nodeName)
-		{
-			XmlElement element = doc.CreateElement(nodeName);
-			foreach (BorderLabel label in this)
-			{
-				XmlNode node = label.WriteProperties(doc, flags, "borderLabel");
-				if (node != null)
-					element.AppendChild(node);
-			}
-			return element.HasChildNodes ? element : null;
-		}
-
-		public void ReadProperties(XmlNode node, TemplateFlags flags)
-		{
-			if (node == null)
-				return;
-			Clear();
-			foreach (XmlNode child in node.SelectNodes("borderLabel"))
-			{
-				WidgetBorderLabel label = new WidgetBorderLabel();
-				label.ReadProperties(child, flags);
-				Add(label);
-			}
+			return new WidgetBorderLabel();
 		}
 	}
 
@@ -455,7 +416,7 @@ namespace SolvoTro.IxsaVex.Widgets
 			propMarginLeft = propMarginRight = propMarginTop = propMarginBottom = 40;
 			propTooltipText = "";
 			propBorderLabelList = new WidgetBorderLabelList();
-			propBorderLabelList.owner = this;
+			propBorderLabelList.SetVisualChartObjectBackPointer(this);
 			Size = new Size(200, 200);
 		}
 
