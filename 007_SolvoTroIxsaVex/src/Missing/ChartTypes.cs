@@ -359,16 +359,21 @@ namespace SolvoTro.IxsaVex.Charting
 				sd.SetChartTypeHelper(this);
 				if (sd.IsReconciled)
 					ReconcileSeriesDrawingProperties(sd);
+				ReconcileMarkerConditions(sd);
+				ReconcileLineConditions(sd);
 			}
 		}
 
-		/// <summary>Marker and line conditions apply to every chart type as they are.</summary>
+		/// <summary>Finds again the points whose marker conditions hold, for the marker type drawn.</summary>
 		public void ReconcileMarkerConditions(SeriesDrawing sd)
 		{
+			sd.CheckMarkerConditions(GetDefaultMarkerType());
 		}
 
+		/// <summary>Finds again the points whose line conditions hold.</summary>
 		public void ReconcileLineConditions(SeriesDrawing sd)
 		{
+			sd.CheckLineConditions();
 		}
 
 		/// <summary>Builds the series markers of every reconciled series and adds them to the list.</summary>
