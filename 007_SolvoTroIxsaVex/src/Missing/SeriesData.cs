@@ -133,34 +133,28 @@ namespace SolvoTro.IxsaVex.SeriesData
 			set { propSeriesName = value; }
 		}
 
-		private static SeriesComponent Key(SeriesComponent comp)
-		{
-			// the wizard and 004 use several names for the same component
-			return comp;
-		}
-
 		private ArrayList GetList(SeriesComponent comp, bool create)
 		{
-			ArrayList list = (ArrayList)components[Key(comp)];
+			ArrayList list = (ArrayList)components[comp];
 			if (list == null && create)
 			{
 				list = new ArrayList();
-				components[Key(comp)] = list;
+				components[comp] = list;
 			}
 			return list;
 		}
 
 		public bool HasComponent(SeriesComponent comp)
 		{
-			return components.ContainsKey(Key(comp));
+			return components.ContainsKey(comp);
 		}
 
 		public void RemoveComponent(SeriesComponent comp)
 		{
-			components.Remove(Key(comp));
-			fieldSources.Remove(Key(comp));
+			components.Remove(comp);
+			fieldSources.Remove(comp);
 			if (providers != null)
-				providers.Remove(Key(comp));
+				providers.Remove(comp);
 		}
 
 		public int DataPointCount(SeriesComponent comp)
@@ -256,13 +250,13 @@ namespace SolvoTro.IxsaVex.SeriesData
 		/// random values, "@userdata" keeps the values the user sets.</summary>
 		public void BindComponent(SeriesComponent comp, IDataProvider provider, string field)
 		{
-			fieldSources[Key(comp)] = field;
+			fieldSources[comp] = field;
 			if (providers == null)
 				providers = new Hashtable();
 			if (provider == null)
-				providers.Remove(Key(comp));
+				providers.Remove(comp);
 			else
-				providers[Key(comp)] = provider;
+				providers[comp] = provider;
 			if (field == null)
 				return;
 			string lower = field.ToLower(CultureInfo.InvariantCulture);
@@ -280,8 +274,8 @@ namespace SolvoTro.IxsaVex.SeriesData
 		/// <summary>Reads the bound field's values again from its provider.</summary>
 		public void RefreshComponent(SeriesComponent comp)
 		{
-			IDataProvider provider = providers == null ? null : (IDataProvider)providers[Key(comp)];
-			string field = (string)fieldSources[Key(comp)];
+			IDataProvider provider = providers == null ? null : (IDataProvider)providers[comp];
+			string field = (string)fieldSources[comp];
 			if (provider == null || field == null || field.StartsWith("@"))
 				return;
 			object[] values = provider.GetFieldValues(field);
@@ -293,12 +287,12 @@ namespace SolvoTro.IxsaVex.SeriesData
 
 		public string GetComponentFieldSource(SeriesComponent comp)
 		{
-			return (string)fieldSources[Key(comp)];
+			return (string)fieldSources[comp];
 		}
 
 		public IDataProvider GetComponentDataProvider(SeriesComponent comp)
 		{
-			return providers == null ? null : (IDataProvider)providers[Key(comp)];
+			return providers == null ? null : (IDataProvider)providers[comp];
 		}
 
 		/// <summary>A copy with its own value lists and the same bindings.</summary>
