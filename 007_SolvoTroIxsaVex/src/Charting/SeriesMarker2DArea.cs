@@ -25,6 +25,7 @@ namespace SolvoTro.IxsaVex.Charting
 			{
 				// The fill is done on a copy so that the fill routine cannot change seriesArea,
 				// which is later used for outlining and hit testing.
+				if(seriesArea.PointCount > 0)
 				using(GraphicsPath path = new GraphicsPath())
 				{
 					path.AddPath(seriesArea, false);

@@ -10,7 +10,7 @@ using SolvoTro.IxsaVex.SeriesData;
 
 namespace SolvoTro.IxsaVex.Charting
 {
-	public class ChartTypeBase
+	public partial class ChartTypeBase
 	{
 		internal enum Family { Linear, Pie, Polar, Radar, Funnel }
 
@@ -140,6 +140,12 @@ namespace SolvoTro.IxsaVex.Charting
 				case Family.Funnel: grid.AxisFunnel.IsActive = true; break;
 				default: grid.AxisX.IsActive = true; grid.AxisY.IsActive = true; break;
 			}
+			// the horizontal bar types and Gantt lay the X axis upright and the Y axis across
+			bool across = IsHorizontal();
+			grid.AxisX.SetAxisHorizontal(!across);
+			grid.AxisXPrime.SetAxisHorizontal(!across);
+			grid.AxisY.SetAxisHorizontal(across);
+			grid.AxisYPrime.SetAxisHorizontal(across);
 			ActivateOptionalAxis(list, grid);
 		}
 
@@ -161,6 +167,21 @@ namespace SolvoTro.IxsaVex.Charting
 			}
 			grid.AxisXPrime.IsActive = xPrime;
 			grid.AxisYPrime.IsActive = yPrime;
+		}
+
+		private bool IsHorizontal()
+		{
+			switch (chartType)
+			{
+				case ChartType.Bar2DHorizontal: case ChartType.BarSimple3DHorizontal: case ChartType.BarZCluster3DHorizontal:
+				case ChartType.BarStacked2DHorizontal: case ChartType.BarStacked3DHorizontal:
+				case ChartType.BarStackedFloating2DHorizontal: case ChartType.BarStackedFloating3DHorizontal:
+				case ChartType.BarStackedPercent2DHorizontal: case ChartType.BarStackedPercent3DHorizontal:
+				case ChartType.Gantt2D: case ChartType.Gantt3D:
+					return true;
+				default:
+					return false;
+			}
 		}
 
 		private bool IsStacked()
@@ -227,7 +248,7 @@ namespace SolvoTro.IxsaVex.Charting
 					continue;
 				Series series = sd.GetSeries();
 				MarkerType markerType = GetEffectiveMarkerType(sd);
-				int points = Math.Max(series.DataPointCount(comp), series.DataPointCount(SeriesComponent.Y));
+				int points = Math.Max(sd.MaxDataPoints, Math.Max(series.DataPointCount(comp), series.DataPointCount(SeriesComponent.Y)));
 				count = Math.Max(count, points);
 				int first, last, total;
 				CalcDataPointRange(startDataPoint, endDataPoint, points, out first, out last, out total);
@@ -269,9 +290,9 @@ namespace SolvoTro.IxsaVex.Charting
 			}
 			else if (valueAxis && IsStacked())
 			{
+				min = max = 0;
 				foreach (double v in positive.Values) max = Math.Max(max, v);
 				foreach (double v in negative.Values) min = Math.Min(min, v);
-				includeZero = true;
 			}
 			if (min > max)
 			{
@@ -288,12 +309,12 @@ namespace SolvoTro.IxsaVex.Charting
 		/// <summary>True when bars of several series stand side by side on the axis.</summary>
 		public bool DoesContainSideBySideBars(AxisBase axis, SeriesDrawingCollection list)
 		{
-			if (GetFamily() != Family.Linear || IsStacked() || IsPercent())
+			if (GetFamily() != Family.Linear)
 				return false;
 			foreach (SeriesDrawing sd in list)
 			{
 				MarkerType markerType = GetEffectiveMarkerType(sd);
-				if (markerType == MarkerType.Bar || markerType == MarkerType.Gantt || markerType == MarkerType.CandleStick)
+				if (markerType == MarkerType.Bar || markerType == MarkerType.Gantt || markerType == MarkerType.CandleStick || markerType == MarkerType.HighLow || markerType == MarkerType.Range)
 					return true;
 			}
 			return false;
@@ -350,13 +371,17 @@ namespace SolvoTro.IxsaVex.Charting
 		{
 			if (GetEffectiveMarkerType(sd) == MarkerType.Scatter && !sd.SymbolsOn)
 				sd.SymbolsOn = true;
+			if (GetEffectiveMarkerType(sd) == MarkerType.Stick && !sd.SticksOn)
+				sd.SticksOn = true;
 		}
 
 		public void ReconcileSeriesDrawingList(SeriesDrawingCollection list)
 		{
-			foreach (SeriesDrawing sd in list)
+			for (int i = 0; i < list.Count; i++)
 			{
+				SeriesDrawing sd = list.GetSeriesDrawing(i);
 				sd.SetChartTypeHelper(this);
+				sd.IsReconciled = ReconcileSeriesDataWithCheck(sd, i);
 				if (sd.IsReconciled)
 					ReconcileSeriesDrawingProperties(sd);
 				ReconcileMarkerConditions(sd);
@@ -388,6 +413,7 @@ namespace SolvoTro.IxsaVex.Charting
 				if (markerType == MarkerType.Area) areaTotal++;
 			}
 			int barIndex = 0, ganttIndex = 0, areaIndex = 0;
+			ArrayList seriesMarkers = new ArrayList();
 			foreach (SeriesDrawing sd in list)
 			{
 				if (!sd.IsReconciled)
@@ -395,9 +421,9 @@ namespace SolvoTro.IxsaVex.Charting
 				SeriesMarkerBase marker = null;
 				switch (GetEffectiveMarkerType(sd))
 				{
-					case MarkerType.Bar: marker = CreateBarMarker(grid, sd, axisMap, barIndex++, barTotal); break;
-					case MarkerType.Area: marker = CreateAreaMarker(grid, sd, axisMap, areaIndex++, areaTotal); break;
-					case MarkerType.Gantt: marker = new SeriesMarker2DGantt(grid, sd, axisMap, ganttIndex++, ganttTotal); break;
+					case MarkerType.Bar: marker = CreateBarMarker(grid, sd, axisMap, ++barIndex, barTotal); break;
+					case MarkerType.Area: marker = CreateAreaMarker(grid, sd, axisMap, ++areaIndex, areaTotal); break;
+					case MarkerType.Gantt: marker = new SeriesMarker2DGantt(grid, sd, axisMap, ++ganttIndex, ganttTotal); break;
 					case MarkerType.Line: marker = new SeriesMarker2DLine(grid, sd, axisMap); break;
 					case MarkerType.Scatter: marker = new SeriesMarker2DScatter(grid, sd, axisMap); break;
 					case MarkerType.Stick: marker = new SeriesMarker2DStick(grid, sd, axisMap); break;
@@ -405,7 +431,8 @@ namespace SolvoTro.IxsaVex.Charting
 					case MarkerType.HighLow: marker = new SeriesMarker2DHighLow(grid, sd, axisMap); break;
 					case MarkerType.CandleStick: marker = new SeriesMarker2DCandleStick(grid, sd, axisMap); break;
 					case MarkerType.Bubble: marker = new SeriesMarker2DBubble(grid, sd, axisMap); break;
-					case MarkerType.Pie: marker = new SeriesMarker2DPie(grid, sd, axisMap); break;
+					case MarkerType.Pie: marker = chartType == ChartType.Pie3D ? new SeriesMarker3DPie(grid, sd, axisMap) : new SeriesMarker2DPie(grid, sd, axisMap); break;
+					case MarkerType.Funnel: marker = new SeriesMarkerFunnel(grid, sd, axisMap); break;
 					case MarkerType.Polar: marker = new SeriesMarker2DPolar(grid, sd, axisMap); break;
 					case MarkerType.Radar: marker = new SeriesMarker2DRadar(grid, sd, axisMap); break;
 				}
@@ -413,9 +440,11 @@ namespace SolvoTro.IxsaVex.Charting
 					continue;
 				marker.GenerateDrawingObjects(startDataPoint, endDataPoint);
 				visualGridObjList.Add(marker);
-				if (GetFamily() == Family.Pie)
+				seriesMarkers.Add(marker);
+				if (GetFamily() == Family.Pie || GetFamily() == Family.Funnel)
 					break;
 			}
+			GenerateDependentGeometry(seriesMarkers, startDataPoint, endDataPoint);
 		}
 
 		private SeriesMarkerBase CreateBarMarker(Grid grid, SeriesDrawing sd, Hashtable axisMap, int n, int total)

@@ -8,12 +8,25 @@ namespace SolvoTro.IxsaVex.Charting
 {
 	public partial class AxisAngular
 	{
+		/// <summary>A full turn of 360 degrees, counter-clockwise from the right (the property defaults).</summary>
 		public AxisAngular()
 		{
+			propAxisScale = AxisScaleType.ZeroOrigin;
+			propAxisStartLocation = PolarAxisPositionType.Right;
+			propRotationDirection = RotationDirection.CounterClockwise;
+			propAngularUnits = AngularUnits.Degrees;
+			propDegreesPerRevolution = 360f;
+			propTickDrawStyle = TickDrawStyle.ThroughAxis;
+			propTickMode = TickMode.OnStartAtMinValue;
+			propTickSize = 4;
+			propLabelUnitsOn = true;
+			propGridLineStartRadius = -1;
+			propGridLineEndRadius = -1;
 		}
 
 		/// <summary>An angular axis that takes its centre and radius from the radial axis.</summary>
 		public AxisAngular(AxisRadial axisRadial)
+			: this()
 		{
 			axisRadialHelper = axisRadial;
 		}
@@ -74,6 +87,7 @@ namespace SolvoTro.IxsaVex.Charting
 		{
 			legendObjects = new ArrayList();
 			textPainter = new TextPainter();
+			textPainter.VerticalAlignment = StringAlignment.Center;
 		}
 
 		/// <summary>Places the legend entries in rows (or columns) inside the legend and sizes the text and box

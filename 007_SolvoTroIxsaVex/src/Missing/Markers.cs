@@ -477,7 +477,7 @@ namespace SolvoTro.IxsaVex.Charting
 	}
 
 	/// <summary>The base of the pie slices: the slice geometry, its label and the points on its rim.</summary>
-	public class MarkerPieBase : MarkerBase
+	public partial class MarkerPieBase : MarkerBase
 	{
 		internal PieLabel PieLabel = new PieLabel();
 		protected RectangleF m_pieRect;
@@ -493,6 +493,8 @@ namespace SolvoTro.IxsaVex.Charting
 		protected PointF propPeripheralLabelPoint;
 		protected RectangleF m_pieRectMaxExplode;
 		protected float m_percentage;
+		/// <summary>The largest explode of the pie's slices, in percent of the radius.</summary>
+		internal float m_maxExplode;
 
 		protected MarkerPieBase()
 		{
@@ -506,6 +508,7 @@ namespace SolvoTro.IxsaVex.Charting
 			m_startAngle = startAngle;
 			m_angleSpan = angleSpan;
 			m_percentage = percentage;
+			m_maxExplode = maxExplode;
 			m_centerAngleCircle = startAngle + angleSpan / 2f;
 			m_centerAngle = m_centerAngleCircle * Math.PI / 180.0;
 			m_explodeDistance = radius * seriesDrawing.GetDataPointExplode(dataPoint) / 100f;

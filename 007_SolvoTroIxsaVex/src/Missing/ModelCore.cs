@@ -269,6 +269,7 @@ namespace SolvoTro.IxsaVex.Charting
 				sd.MarkerLine.Color = color;
 				sd.Symbol.Background.Color = color;
 				sd.Symbol.PatternColor = color;
+				sd.GanttCompletionFill.Color = DefaultColors.GetShadowColor(color);
 				switch (propMarkerFillType)
 				{
 					case MarkerFillType.Gradient:

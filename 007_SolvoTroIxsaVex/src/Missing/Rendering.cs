@@ -223,7 +223,7 @@ namespace SolvoTro.IxsaVex.Charting
 	}
 
 	/// <summary>The line, ticks and labels of a linear axis.</summary>
-	public class AxisVisualLinear : VisualGridObject
+	public class AxisVisualLinear : AxisVisualBase
 	{
 		private Axis2DLinear axis;
 		private PointF start, stop;
@@ -234,6 +234,7 @@ namespace SolvoTro.IxsaVex.Charting
 		private PointF originStart, originStop;
 
 		public AxisVisualLinear(Axis2DLinear axis, PointF start, PointF stop, RectangleF boundaries, int offset, bool lineVisible)
+			: base(axis)
 		{
 			this.axis = axis;
 			this.start = start;
@@ -354,13 +355,14 @@ namespace SolvoTro.IxsaVex.Charting
 	}
 
 	/// <summary>The circle of the angular axis with its labels.</summary>
-	public class AxisVisual2DAngular : VisualGridObject
+	public class AxisVisual2DAngular : AxisVisualBase
 	{
 		private AxisAngular axis;
 		private Rectangle worldExtent;
 		private Region clipRegion;
 
 		public AxisVisual2DAngular(AxisAngular axis, Rectangle worldExtent, Region clipRegion)
+			: base(axis)
 		{
 			this.axis = axis;
 			this.worldExtent = worldExtent;
@@ -415,13 +417,14 @@ namespace SolvoTro.IxsaVex.Charting
 	}
 
 	/// <summary>The line of the radial axis from the centre with its value labels.</summary>
-	public class AxisVisual2DRadial : VisualGridObject
+	public class AxisVisual2DRadial : AxisVisualBase
 	{
 		private AxisRadial axis;
 		private PointF p1, p2;
 		private RectangleF area;
 
 		public AxisVisual2DRadial(AxisRadial axis, PointF p1, PointF p2, RectangleF area)
+			: base(axis)
 		{
 			this.axis = axis;
 			this.p1 = p1;
@@ -488,12 +491,13 @@ namespace SolvoTro.IxsaVex.Charting
 	}
 
 	/// <summary>The spokes of the radar axis with their labels.</summary>
-	public class AxisVisual2DRadar : VisualGridObject
+	public class AxisVisual2DRadar : AxisVisualBase
 	{
 		private AxisRadar axis;
 		private PointF origin;
 
 		public AxisVisual2DRadar(AxisRadar axis, PointF origin)
+			: base(axis)
 		{
 			this.axis = axis;
 			this.origin = origin;
