@@ -65,7 +65,7 @@ namespace SolvoTro.IxsaVex.Charting
 					} 
 					else 
 					{
-						double x = seriesDrawing.GetSeries().GetValue(SeriesData.SeriesComponent.X, i+startAt);
+						double x = seriesDrawing.GetSeries().GetValue(SeriesData.SeriesComponent.X, axisX.GetSortedDataPoint(i+startAt));
 						tempElem.Y = axisX.TransformPoint(x);
 						this.CreateMarkerLabel(x, seriesDrawing, axisX, markerLabelData);
 					}

@@ -83,9 +83,7 @@ namespace SolvoTro.IxsaVex.Charting {
 					}
 					else	// x-values are actual x-values
 					{
-				    // X is read at the loop index, but Y below is read at the sorted index, so the
-				    // two only match when the sort keeps the order.
-				    dx = seriesDrawing.GetSeries ().GetValue (SeriesData.SeriesComponent.X, i + startValue);
+				    dx = seriesDrawing.GetSeries ().GetValue (SeriesData.SeriesComponent.X, axisX.GetSortedDataPoint (i + startValue));
 				    pos.X = axisX.TransformPoint (dx);
 				  
 				    CreateMarkerLabel (dx, seriesDrawing, axisX, labelsList);

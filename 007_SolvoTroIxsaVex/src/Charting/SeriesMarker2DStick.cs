@@ -72,9 +72,7 @@ namespace SolvoTro.IxsaVex.Charting {
 				    // take effect of any axis x offset into account
 				    pos.X = axisX.TransformPoint ((float)(i + startValue));
 				  } else {
-				    // X is read at the loop index, but Y below is read at the sorted index, so the
-				    // two only match when the sort keeps the order.
-				    double dx = seriesDrawing.GetSeries ().GetValue (SeriesData.SeriesComponent.X, i + startValue);
+				    double dx = seriesDrawing.GetSeries ().GetValue (SeriesData.SeriesComponent.X, axisX.GetSortedDataPoint (i + startValue));
 				    pos.X = axisX.TransformPoint (dx);
 				  
 				    // An X label is added only for non ordinal axes, so the Y label is either the

@@ -220,7 +220,7 @@ namespace SolvoTro.IxsaVex.Charting
             // PropertyChangedHandler; each unsubscribe must name the same method used when
             // subscribing or it removes nothing.
             if (propBackground != null) propBackground.PropertyChangedEvent -= new PropertyChangedEventHandler (this.PropertyChanged);
-            propOutline.PropertyChangedEvent -= new PropertyChangedEventHandler (this.PropertyChangedHandler);
+            if (propOutline != null) propOutline.PropertyChangedEvent -= new PropertyChangedEventHandler (this.PropertyChangedHandler);
 		}
 		#endregion //Constructors
         

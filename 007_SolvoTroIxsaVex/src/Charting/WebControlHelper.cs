@@ -77,43 +77,43 @@ namespace SolvoTro.IxsaVex.Charting
 							break;
 					}
 		
-					if (System.Drawing.Imaging.ImageFormat.Png == imageFormat)
+					if (System.Drawing.Imaging.ImageFormat.Png.Equals(imageFormat))
 					{
 						imageFilename = imageFilename + ".png";
 					}
 					else
 					{
-						if (System.Drawing.Imaging.ImageFormat.Emf == imageFormat)
+						if (System.Drawing.Imaging.ImageFormat.Emf.Equals(imageFormat))
 						{
 							imageFilename = imageFilename + ".emf";
 						}
 						else
 						{
-							if (System.Drawing.Imaging.ImageFormat.Bmp == imageFormat)
+							if (System.Drawing.Imaging.ImageFormat.Bmp.Equals(imageFormat))
 							{
 								imageFilename = imageFilename + ".bmp";
 							}
 							else
 							{
-								if (System.Drawing.Imaging.ImageFormat.Gif == imageFormat)
+								if (System.Drawing.Imaging.ImageFormat.Gif.Equals(imageFormat))
 								{
 									imageFilename = imageFilename + ".gif";
 								}
 								else
 								{
-									if (System.Drawing.Imaging.ImageFormat.Jpeg == imageFormat)
+									if (System.Drawing.Imaging.ImageFormat.Jpeg.Equals(imageFormat))
 									{
 										imageFilename = imageFilename + ".jpg";
 									}
 									else
 									{
-										if (System.Drawing.Imaging.ImageFormat.Tiff == imageFormat)
+										if (System.Drawing.Imaging.ImageFormat.Tiff.Equals(imageFormat))
 										{
 											imageFilename = imageFilename + ".tif";
 										}
 										else
 										{
-											if (System.Drawing.Imaging.ImageFormat.Wmf == imageFormat)
+											if (System.Drawing.Imaging.ImageFormat.Wmf.Equals(imageFormat))
 											{
 												imageFilename = imageFilename + ".wmf";
 											}
@@ -346,13 +346,13 @@ namespace SolvoTro.IxsaVex.Charting
 		{
 			string s = "application/octet-stream";
 
-			if (imageFormat == ImageFormat.Gif)
+			if (ImageFormat.Gif.Equals(imageFormat))
 				s = "image/gif";
-			else if (imageFormat == ImageFormat.Jpeg)
+			else if (ImageFormat.Jpeg.Equals(imageFormat))
 				s = "image/jpeg";
-			else if (imageFormat == ImageFormat.Png)
+			else if (ImageFormat.Png.Equals(imageFormat))
 				s = "image/png";
-			else if (imageFormat == ImageFormat.Tiff)
+			else if (ImageFormat.Tiff.Equals(imageFormat))
 				s = "image/tiff";
 
 			return s;

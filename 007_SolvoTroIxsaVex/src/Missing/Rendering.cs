@@ -632,12 +632,18 @@ namespace SolvoTro.IxsaVex.Charting
 
 		public void Export(string fileName, GifColorPalette palette)
 		{
-			Export(fileName, ImageFormat.Gif);
+			using (FileStream stream = new FileStream(fileName, FileMode.Create, FileAccess.Write))
+			{
+				Export(stream, ImageFormat.Gif, palette);
+			}
 		}
 
 		public void Export(string fileName, ArrayList colors)
 		{
-			Export(fileName, ImageFormat.Gif);
+			using (FileStream stream = new FileStream(fileName, FileMode.Create, FileAccess.Write))
+			{
+				Export(stream, ImageFormat.Gif, colors);
+			}
 		}
 
 		public void Export(Stream stream, ImageFormat format)
@@ -648,44 +654,116 @@ namespace SolvoTro.IxsaVex.Charting
 			}
 		}
 
+		/// <summary>A GIF takes the palette named (the other formats ignore it): the image's own colours, the
+		/// web-safe colours, or the chart's series colours.</summary>
 		public void Export(Stream stream, ImageFormat format, GifColorPalette palette)
 		{
-			Export(stream, format);
+			if (!ImageFormat.Gif.Equals(format))
+			{
+				Export(stream, format);
+				return;
+			}
+			ArrayList colors;
+			if (palette == GifColorPalette.WebSafe)
+			{
+				colors = new ArrayList();
+				for (int r = 0; r < 256; r += 51)
+					for (int g = 0; g < 256; g += 51)
+						for (int b = 0; b < 256; b += 51)
+							colors.Add(Color.FromArgb(r, g, b));
+			}
+			else if (palette == GifColorPalette.PaletteQuantized && chart != null)
+			{
+				colors = new ArrayList();
+				for (int i = 0; i < chart.SeriesDefaults.MarkerColorList.Count && colors.Count < 255; i++)
+					colors.Add(chart.SeriesDefaults.MarkerColorList.GetColor(i));
+				colors.AddRange(GetOctreeQuantizedPalette());
+			}
+			else
+				colors = GetOctreeQuantizedPalette();
+			Export(stream, format, colors);
 		}
 
+		/// <summary>A GIF whose pixels take the nearest of the colours given (the first 256).</summary>
 		public void Export(Stream stream, ImageFormat format, ArrayList colors)
 		{
-			Export(stream, format);
+			if (!ImageFormat.Gif.Equals(format) || colors == null || colors.Count == 0)
+			{
+				Export(stream, format);
+				return;
+			}
+			using (Bitmap bitmap = CreateBitmap())
+			using (Bitmap indexed = ToIndexed(bitmap, colors))
+			{
+				indexed.Save(stream, ImageFormat.Gif);
+			}
 		}
 
-		/// <summary>Paints into the caller's Graphics too, then saves the image.</summary>
+		private static Bitmap ToIndexed(Bitmap bitmap, ArrayList colors)
+		{
+			int count = Math.Min(256, colors.Count);
+			Bitmap indexed = new Bitmap(bitmap.Width, bitmap.Height, PixelFormat.Format8bppIndexed);
+			ColorPalette palette = indexed.Palette;
+			for (int i = 0; i < palette.Entries.Length; i++)
+				palette.Entries[i] = i < count ? (Color)colors[i] : Color.Black;
+			indexed.Palette = palette;
+			byte[] pixels = new byte[indexed.Width];
+			Hashtable nearest = new Hashtable();
+			BitmapData data = indexed.LockBits(new Rectangle(0, 0, indexed.Width, indexed.Height), ImageLockMode.WriteOnly, PixelFormat.Format8bppIndexed);
+			try
+			{
+				for (int y = 0; y < bitmap.Height; y++)
+				{
+					for (int x = 0; x < bitmap.Width; x++)
+					{
+						Color c = bitmap.GetPixel(x, y);
+						object index = nearest[c.ToArgb()];
+						if (index == null)
+						{
+							int best = 0, bestDistance = int.MaxValue;
+							for (int i = 0; i < count; i++)
+							{
+								Color p = (Color)colors[i];
+								int dr = p.R - c.R, dg = p.G - c.G, db = p.B - c.B, d = dr * dr + dg * dg + db * db;
+								if (d < bestDistance) { best = i; bestDistance = d; }
+							}
+							nearest[c.ToArgb()] = index = (byte)best;
+						}
+						pixels[x] = (byte)index;
+					}
+					System.Runtime.InteropServices.Marshal.Copy(pixels, 0, new IntPtr(data.Scan0.ToInt64() + (long)y * data.Stride), pixels.Length);
+				}
+			}
+			finally
+			{
+				indexed.UnlockBits(data);
+			}
+			return indexed;
+		}
+
+		/// <summary>The caller's Graphics is the screen the chart is shown on; the image is drawn anew.</summary>
 		public void Export(Graphics g, string fileName)
 		{
-			PaintInto(g, GetSize());
 			Export(fileName);
 		}
 
 		public void Export(Graphics g, string fileName, ImageFormat format)
 		{
-			PaintInto(g, GetSize());
 			Export(fileName, format);
 		}
 
 		public void Export(Graphics g, string fileName, GifColorPalette palette)
 		{
-			PaintInto(g, GetSize());
 			Export(fileName, palette);
 		}
 
 		public void Export(Graphics g, Stream stream, ImageFormat format)
 		{
-			PaintInto(g, GetSize());
 			Export(stream, format);
 		}
 
 		public void Export(Graphics g, Stream stream, ImageFormat format, GifColorPalette palette)
 		{
-			PaintInto(g, GetSize());
 			Export(stream, format, palette);
 		}
 
@@ -699,30 +777,30 @@ namespace SolvoTro.IxsaVex.Charting
 
 		public void ExportToClipboard(Graphics g)
 		{
-			PaintInto(g, GetSize());
 			ExportToClipboard();
 		}
 
-		/// <summary>The distinct colours of the chart's image, at most 256.</summary>
+		/// <summary>The colours of the chart's image, the most used first, at most 256.</summary>
 		public ArrayList GetOctreeQuantizedPalette()
 		{
-			ArrayList palette = new ArrayList();
+			Hashtable counts = new Hashtable();
 			using (Bitmap bitmap = CreateBitmap())
 			{
-				Hashtable seen = new Hashtable();
-				for (int y = 0; y < bitmap.Height && palette.Count < 256; y++)
-				{
-					for (int x = 0; x < bitmap.Width && palette.Count < 256; x++)
+				for (int y = 0; y < bitmap.Height; y++)
+					for (int x = 0; x < bitmap.Width; x++)
 					{
-						Color c = bitmap.GetPixel(x, y);
-						if (!seen.ContainsKey(c.ToArgb()))
-						{
-							seen[c.ToArgb()] = true;
-							palette.Add(c);
-						}
+						int argb = bitmap.GetPixel(x, y).ToArgb() | unchecked((int)0xFF000000);
+						counts[argb] = counts[argb] == null ? 1 : (int)counts[argb] + 1;
 					}
-				}
 			}
+			int[] keys = new int[counts.Count], uses = new int[counts.Count];
+			counts.Keys.CopyTo(keys, 0);
+			for (int i = 0; i < keys.Length; i++)
+				uses[i] = -(int)counts[keys[i]];
+			Array.Sort(uses, keys);
+			ArrayList palette = new ArrayList();
+			for (int i = 0; i < keys.Length && i < 256; i++)
+				palette.Add(Color.FromArgb(keys[i]));
 			return palette;
 		}
 	}
