@@ -317,7 +317,9 @@ namespace SolvoTro.IxsaVex.Charting
 						// The write permission is asserted only for the target folder and only
 						// around the Save call, then Deny is applied.
 						ps.Assert();
-						objBitmap.Save(PhysicalSaveTo, imageFormat);
+						// saved through a managed stream, so that Mono maps the Windows path (MONO_IOMAP)
+						using (FileStream file = File.Create(PhysicalSaveTo))
+							objBitmap.Save(file, imageFormat);
 						ps.Deny();						
 					}
 				}
