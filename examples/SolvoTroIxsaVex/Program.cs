@@ -1,5 +1,7 @@
 // Builds a chart of each kind from a few series and exports each to a PNG file:
 //   mono SolvoTroIxsaVex.Example.exe [output folder]
+// or serves web/Default.aspx, a page with a VBChartWeb (see WebHost.cs):
+//   MONO_IOMAP=all mono SolvoTroIxsaVex.Example.exe --serve [port]
 using System;
 using System.Drawing;
 using System.IO;
@@ -57,6 +59,11 @@ namespace SolvoTroIxsaVex.Example
 
 		private static void Main(string[] args)
 		{
+			if (args.Length > 0 && args[0] == "--serve")
+			{
+				WebHost.Serve(Path.Combine(Path.GetDirectoryName(typeof(Program).Assembly.Location), "../../../web"), args.Length > 1 ? int.Parse(args[1]) : 8080);
+				return;
+			}
 			string folder = args.Length > 0 ? args[0] : "charts";
 			Directory.CreateDirectory(folder);
 			Series[] two = { NewSeries("North", SeriesComponent.Y, 4, 7, 5, 9, 6, 8), NewSeries("South", SeriesComponent.Y, 2, 3, 6, 4, 5, 3) };

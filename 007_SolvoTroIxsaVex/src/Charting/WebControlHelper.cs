@@ -515,7 +515,7 @@ namespace SolvoTro.IxsaVex.Charting
 						}
 						else
 						{
-							PhysicalSaveTo = context.Server.MapPath("~\\");
+							PhysicalSaveTo = context.Server.MapPath("~/");
 						}
 					}
 					catch(Exception)
