@@ -67,12 +67,13 @@ namespace SolvoTroIxsaVex.Example
 			string folder = args.Length > 0 ? args[0] : "charts";
 			Directory.CreateDirectory(folder);
 			Series[] two = { NewSeries("North", SeriesComponent.Y, 4, 7, 5, 9, 6, 8), NewSeries("South", SeriesComponent.Y, 2, 3, 6, 4, 5, 3) };
-			foreach (ChartType type in new ChartType[] {
-				ChartType.Area2D, ChartType.AreaStacked2D, ChartType.AreaStackedFloating2D, ChartType.AreaStackedPercent2D,
-				ChartType.Bar2D, ChartType.BarStacked2D, ChartType.BarStackedFloating2D, ChartType.BarStackedPercent2D,
-				ChartType.Bar2DHorizontal, ChartType.BarStacked2DHorizontal, ChartType.BarStackedFloating2DHorizontal, ChartType.BarStackedPercent2DHorizontal,
-				ChartType.Line2D, ChartType.Radar2D, ChartType.Area3D, ChartType.BarSimple3D, ChartType.Line3D })
-				Export(folder, Enum.GetName(typeof(ChartType), type), type, two);
+			// (Enum.GetName may answer an alias such as "VerticalBar" for Bar2D, so the names are given)
+			string[] names = { "Area2D", "AreaStacked2D", "AreaStackedFloating2D", "AreaStackedPercent2D",
+				"Bar2D", "BarStacked2D", "BarStackedFloating2D", "BarStackedPercent2D",
+				"Bar2DHorizontal", "BarStacked2DHorizontal", "BarStackedFloating2DHorizontal", "BarStackedPercent2DHorizontal",
+				"Line2D", "Radar2D", "Area3D", "BarSimple3D", "Line3D" };
+			foreach (string name in names)
+				Export(folder, name, (ChartType)Enum.Parse(typeof(ChartType), name), two);
 
 			Export(folder, "Pie2D", ChartType.Pie2D, NewSeries("Share", SeriesComponent.Y, 10, 20, 30, 40));
 			Export(folder, "Pie3D", ChartType.Pie3D, NewSeries("Share", SeriesComponent.Y, 10, 20, 30, 40));
