@@ -41,7 +41,31 @@ namespace SolvoTro.IxsaVex.Charting.Designer
 	public class GSPanel : Panel { }
 	public class GSPanelLarge : Panel { }
 	public class GSSubTabPanel : Panel { }
-	public class GSTrackBar : TrackBar { }
+	/// <summary>A track bar whose Value keeps to its range, as the chart's values may lie outside it. Mono's
+	/// track bar raises Scroll when its window is made; the wizard's handlers expect it only from the user.</summary>
+	public class GSTrackBar : TrackBar
+	{
+		private bool creatingHandle;
+
+		protected override void OnHandleCreated(EventArgs e)
+		{
+			creatingHandle = true;
+			try { base.OnHandleCreated(e); }
+			finally { creatingHandle = false; }
+		}
+
+		protected override void OnScroll(EventArgs e)
+		{
+			if (!creatingHandle)
+				base.OnScroll(e);
+		}
+
+		public new int Value
+		{
+			get { return base.Value; }
+			set { base.Value = Math.Max(Minimum, Math.Min(Maximum, value)); }
+		}
+	}
 
 	/// <summary>A colour swatch; a click opens the colour dialog and raises ColorChanged.</summary>
 	public class ColorPicker : UserControl
@@ -154,6 +178,9 @@ namespace SolvoTro.IxsaVex.Charting.Designer
 
 		protected override void Edit(CurrencyManager source, int rowNum, Rectangle bounds, bool readOnly, string displayText, bool cellIsVisible)
 		{
+			// The grid also calls Edit when a cell only becomes current; the dialog opens on a click.
+			if (Control.MouseButtons != MouseButtons.Left)
+				return;
 			using (ColorDialog dlg = new ColorDialog())
 			{
 				if (dlg.ShowDialog() == DialogResult.OK && ColorValueChangedEvent != null)
@@ -241,6 +268,9 @@ namespace SolvoTro.IxsaVex.Designer
 		public VBChartWizard(Chart chart)
 			: base(chart)
 		{
+			InitializeComponent();
+			InitializeResourceValues();
+			paletteColorList = new ColorList();
 		}
 	}
 }
