@@ -342,6 +342,7 @@ namespace SolvoTro.IxsaVex.Designer.Wizard
 
 		public TextFormatStyle()
 		{
+			Size = new Size(300, 340);
 			grid.Dock = DockStyle.Fill;
 			Controls.Add(grid);
 		}
@@ -362,6 +363,7 @@ namespace SolvoTro.IxsaVex.Designer.Wizard
 
 		public BackgroundStyle()
 		{
+			Size = new Size(300, 340);
 			grid.Dock = DockStyle.Fill;
 			Controls.Add(grid);
 		}

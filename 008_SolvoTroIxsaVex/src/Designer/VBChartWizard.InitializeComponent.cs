@@ -734,50 +734,50 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelAxisPolar.Controls.Add(this.panelAxisPolarRadial);
 			this.panelAxisPolar.Controls.Add(this.panelAxisPolarAngular);
 			this.panelAxisPolar.Name = "panelAxisPolar";
-			this.panelAxisPolar.Location = new System.Drawing.Point(40, 10);
-			this.panelAxisPolar.Size = new System.Drawing.Size(330, 480);
+			this.panelAxisPolar.Location = new System.Drawing.Point(56, 10);
+			this.panelAxisPolar.Size = new System.Drawing.Size(340, 480);
 			// 
 			// pictureBoxRadialTextFormat
 			// 
 			this.pictureBoxRadialTextFormat.Name = "pictureBoxRadialTextFormat";
 			this.pictureBoxRadialTextFormat.Location = new System.Drawing.Point(0, 4);
-			this.pictureBoxRadialTextFormat.Size = new System.Drawing.Size(24, 94);
+			this.pictureBoxRadialTextFormat.Size = new System.Drawing.Size(24, 96);
 			this.pictureBoxRadialTextFormat.VerticalText = "Radial Text Format";
 			this.pictureBoxRadialTextFormat.Click += new System.EventHandler(this.pictureBoxRadialTextFormat_Click);
 			// 
 			// pictureBoxAngularTextFormat
 			// 
 			this.pictureBoxAngularTextFormat.Name = "pictureBoxAngularTextFormat";
-			this.pictureBoxAngularTextFormat.Location = new System.Drawing.Point(0, 100);
-			this.pictureBoxAngularTextFormat.Size = new System.Drawing.Size(24, 94);
+			this.pictureBoxAngularTextFormat.Location = new System.Drawing.Point(24, 4);
+			this.pictureBoxAngularTextFormat.Size = new System.Drawing.Size(24, 96);
 			this.pictureBoxAngularTextFormat.VerticalText = "Angular Text Format";
 			this.pictureBoxAngularTextFormat.Click += new System.EventHandler(this.pictureBoxAngularTextFormat_Click);
 			// 
 			// panelRadialTextFormat
 			// 
 			this.panelRadialTextFormat.Name = "panelRadialTextFormat";
-			this.panelRadialTextFormat.Location = new System.Drawing.Point(25, 0);
-			this.panelRadialTextFormat.Size = new System.Drawing.Size(305, 480);
+			this.panelRadialTextFormat.Location = new System.Drawing.Point(49, 0);
+			this.panelRadialTextFormat.Size = new System.Drawing.Size(291, 480);
 			// 
 			// panelAngularTextFormat
 			// 
 			this.panelAngularTextFormat.Name = "panelAngularTextFormat";
-			this.panelAngularTextFormat.Location = new System.Drawing.Point(25, 0);
-			this.panelAngularTextFormat.Size = new System.Drawing.Size(305, 480);
+			this.panelAngularTextFormat.Location = new System.Drawing.Point(49, 0);
+			this.panelAngularTextFormat.Size = new System.Drawing.Size(291, 480);
 			// 
 			// pictureBoxAxisPolarRadial
 			// 
 			this.pictureBoxAxisPolarRadial.Name = "pictureBoxAxisPolarRadial";
-			this.pictureBoxAxisPolarRadial.Location = new System.Drawing.Point(0, 196);
-			this.pictureBoxAxisPolarRadial.Size = new System.Drawing.Size(24, 94);
+			this.pictureBoxAxisPolarRadial.Location = new System.Drawing.Point(0, 104);
+			this.pictureBoxAxisPolarRadial.Size = new System.Drawing.Size(24, 96);
 			this.pictureBoxAxisPolarRadial.VerticalText = "Axis Polar Radial";
 			this.pictureBoxAxisPolarRadial.Click += new System.EventHandler(this.pictureBoxAxisPolarRadial_Click);
 			// 
 			// pictureBoxAxisPolarAngular
 			// 
 			this.pictureBoxAxisPolarAngular.Name = "pictureBoxAxisPolarAngular";
-			this.pictureBoxAxisPolarAngular.Location = new System.Drawing.Point(0, 292);
-			this.pictureBoxAxisPolarAngular.Size = new System.Drawing.Size(24, 94);
+			this.pictureBoxAxisPolarAngular.Location = new System.Drawing.Point(24, 104);
+			this.pictureBoxAxisPolarAngular.Size = new System.Drawing.Size(24, 96);
 			this.pictureBoxAxisPolarAngular.VerticalText = "Axis Polar Angular";
 			this.pictureBoxAxisPolarAngular.Click += new System.EventHandler(this.pictureBoxAxisPolarAngular_Click);
 			// 
@@ -787,8 +787,8 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelAxisPolarRadial.Controls.Add(this.panelAxisPolarRadialAxisPosition);
 			this.panelAxisPolarRadial.Controls.Add(this.panelAxisPolarRadialMinorTickCount);
 			this.panelAxisPolarRadial.Name = "panelAxisPolarRadial";
-			this.panelAxisPolarRadial.Location = new System.Drawing.Point(25, 0);
-			this.panelAxisPolarRadial.Size = new System.Drawing.Size(305, 480);
+			this.panelAxisPolarRadial.Location = new System.Drawing.Point(49, 0);
+			this.panelAxisPolarRadial.Size = new System.Drawing.Size(291, 480);
 			// 
 			// panelAxisPolarRadialMajorTickInterval
 			// 
@@ -796,7 +796,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelAxisPolarRadialMajorTickInterval.Controls.Add(this.labelAxisPolarRadialMajorTickInterval);
 			this.panelAxisPolarRadialMajorTickInterval.Name = "panelAxisPolarRadialMajorTickInterval";
 			this.panelAxisPolarRadialMajorTickInterval.Location = new System.Drawing.Point(6, 8);
-			this.panelAxisPolarRadialMajorTickInterval.Size = new System.Drawing.Size(291, 30);
+			this.panelAxisPolarRadialMajorTickInterval.Size = new System.Drawing.Size(277, 30);
 			// 
 			// txtAxisPolarRadialMajorTickInterval
 			// 
@@ -810,7 +810,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelAxisPolarRadialMajorTickInterval.Name = "labelAxisPolarRadialMajorTickInterval";
 			this.labelAxisPolarRadialMajorTickInterval.Location = new System.Drawing.Point(4, 7);
 			this.labelAxisPolarRadialMajorTickInterval.Size = new System.Drawing.Size(118, 18);
-			this.labelAxisPolarRadialMajorTickInterval.Text = "Axis Polar Radial Major Tick Interval";
+			this.labelAxisPolarRadialMajorTickInterval.Text = "Major Tick Interval";
 			// 
 			// panelAxisPolarRadialAxisPosition
 			// 
@@ -818,7 +818,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelAxisPolarRadialAxisPosition.Controls.Add(this.labelAxisPolarRadialAxisPosition);
 			this.panelAxisPolarRadialAxisPosition.Name = "panelAxisPolarRadialAxisPosition";
 			this.panelAxisPolarRadialAxisPosition.Location = new System.Drawing.Point(6, 44);
-			this.panelAxisPolarRadialAxisPosition.Size = new System.Drawing.Size(291, 30);
+			this.panelAxisPolarRadialAxisPosition.Size = new System.Drawing.Size(277, 30);
 			// 
 			// cboAxisPolarRadialAxisPosition
 			// 
@@ -833,7 +833,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelAxisPolarRadialAxisPosition.Name = "labelAxisPolarRadialAxisPosition";
 			this.labelAxisPolarRadialAxisPosition.Location = new System.Drawing.Point(4, 7);
 			this.labelAxisPolarRadialAxisPosition.Size = new System.Drawing.Size(118, 18);
-			this.labelAxisPolarRadialAxisPosition.Text = "Axis Polar Radial Axis Position";
+			this.labelAxisPolarRadialAxisPosition.Text = "Position";
 			// 
 			// panelAxisPolarRadialMinorTickCount
 			// 
@@ -841,7 +841,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelAxisPolarRadialMinorTickCount.Controls.Add(this.labelAxisPolarRadialMinorTickCount);
 			this.panelAxisPolarRadialMinorTickCount.Name = "panelAxisPolarRadialMinorTickCount";
 			this.panelAxisPolarRadialMinorTickCount.Location = new System.Drawing.Point(6, 80);
-			this.panelAxisPolarRadialMinorTickCount.Size = new System.Drawing.Size(291, 30);
+			this.panelAxisPolarRadialMinorTickCount.Size = new System.Drawing.Size(277, 30);
 			// 
 			// txtAxisPolarRadialMinorTickCount
 			// 
@@ -855,7 +855,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelAxisPolarRadialMinorTickCount.Name = "labelAxisPolarRadialMinorTickCount";
 			this.labelAxisPolarRadialMinorTickCount.Location = new System.Drawing.Point(4, 7);
 			this.labelAxisPolarRadialMinorTickCount.Size = new System.Drawing.Size(118, 18);
-			this.labelAxisPolarRadialMinorTickCount.Text = "Axis Polar Radial Minor Tick Count";
+			this.labelAxisPolarRadialMinorTickCount.Text = "Minor Tick Count";
 			// 
 			// panelAxisPolarAngular
 			// 
@@ -863,8 +863,8 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelAxisPolarAngular.Controls.Add(this.panelAxisPolarAngularAxisPosition);
 			this.panelAxisPolarAngular.Controls.Add(this.panelAxisPolarAngularMinorTickCount);
 			this.panelAxisPolarAngular.Name = "panelAxisPolarAngular";
-			this.panelAxisPolarAngular.Location = new System.Drawing.Point(25, 0);
-			this.panelAxisPolarAngular.Size = new System.Drawing.Size(305, 480);
+			this.panelAxisPolarAngular.Location = new System.Drawing.Point(49, 0);
+			this.panelAxisPolarAngular.Size = new System.Drawing.Size(291, 480);
 			// 
 			// panelAxisPolarAngularMajorTickCount
 			// 
@@ -872,7 +872,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelAxisPolarAngularMajorTickCount.Controls.Add(this.labelAxisPolarAngularMajorTickCount);
 			this.panelAxisPolarAngularMajorTickCount.Name = "panelAxisPolarAngularMajorTickCount";
 			this.panelAxisPolarAngularMajorTickCount.Location = new System.Drawing.Point(6, 8);
-			this.panelAxisPolarAngularMajorTickCount.Size = new System.Drawing.Size(291, 30);
+			this.panelAxisPolarAngularMajorTickCount.Size = new System.Drawing.Size(277, 30);
 			// 
 			// txtAxisPolarAngularMajorTickCount
 			// 
@@ -886,7 +886,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelAxisPolarAngularMajorTickCount.Name = "labelAxisPolarAngularMajorTickCount";
 			this.labelAxisPolarAngularMajorTickCount.Location = new System.Drawing.Point(4, 7);
 			this.labelAxisPolarAngularMajorTickCount.Size = new System.Drawing.Size(118, 18);
-			this.labelAxisPolarAngularMajorTickCount.Text = "Axis Polar Angular Major Tick Count";
+			this.labelAxisPolarAngularMajorTickCount.Text = "Major Tick Count";
 			// 
 			// panelAxisPolarAngularAxisPosition
 			// 
@@ -894,7 +894,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelAxisPolarAngularAxisPosition.Controls.Add(this.labelAxisPolarAngularStartPosition);
 			this.panelAxisPolarAngularAxisPosition.Name = "panelAxisPolarAngularAxisPosition";
 			this.panelAxisPolarAngularAxisPosition.Location = new System.Drawing.Point(6, 44);
-			this.panelAxisPolarAngularAxisPosition.Size = new System.Drawing.Size(291, 30);
+			this.panelAxisPolarAngularAxisPosition.Size = new System.Drawing.Size(277, 30);
 			// 
 			// cboAxisPolarAngularStartPosition
 			// 
@@ -909,7 +909,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelAxisPolarAngularStartPosition.Name = "labelAxisPolarAngularStartPosition";
 			this.labelAxisPolarAngularStartPosition.Location = new System.Drawing.Point(4, 7);
 			this.labelAxisPolarAngularStartPosition.Size = new System.Drawing.Size(118, 18);
-			this.labelAxisPolarAngularStartPosition.Text = "Axis Polar Angular Start Position";
+			this.labelAxisPolarAngularStartPosition.Text = "Start Position";
 			// 
 			// panelAxisPolarAngularMinorTickCount
 			// 
@@ -917,7 +917,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelAxisPolarAngularMinorTickCount.Controls.Add(this.labelAxisPolarAngularMinorTickCount);
 			this.panelAxisPolarAngularMinorTickCount.Name = "panelAxisPolarAngularMinorTickCount";
 			this.panelAxisPolarAngularMinorTickCount.Location = new System.Drawing.Point(6, 80);
-			this.panelAxisPolarAngularMinorTickCount.Size = new System.Drawing.Size(291, 30);
+			this.panelAxisPolarAngularMinorTickCount.Size = new System.Drawing.Size(277, 30);
 			// 
 			// txtAxisPolarAngularMinorTickCount
 			// 
@@ -931,7 +931,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelAxisPolarAngularMinorTickCount.Name = "labelAxisPolarAngularMinorTickCount";
 			this.labelAxisPolarAngularMinorTickCount.Location = new System.Drawing.Point(4, 7);
 			this.labelAxisPolarAngularMinorTickCount.Size = new System.Drawing.Size(118, 18);
-			this.labelAxisPolarAngularMinorTickCount.Text = "Axis Polar Angular Minor Tick Count";
+			this.labelAxisPolarAngularMinorTickCount.Text = "Minor Tick Count";
 			// 
 			// panelAxisRadar
 			// 
@@ -940,28 +940,28 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelAxisRadar.Controls.Add(this.pictureBoxAxisRadar);
 			this.panelAxisRadar.Controls.Add(this.panelAxisRadarInner);
 			this.panelAxisRadar.Name = "panelAxisRadar";
-			this.panelAxisRadar.Location = new System.Drawing.Point(40, 10);
-			this.panelAxisRadar.Size = new System.Drawing.Size(330, 480);
+			this.panelAxisRadar.Location = new System.Drawing.Point(56, 10);
+			this.panelAxisRadar.Size = new System.Drawing.Size(340, 480);
 			// 
 			// pictureBoxAxisRadarTextFormat
 			// 
 			this.pictureBoxAxisRadarTextFormat.Name = "pictureBoxAxisRadarTextFormat";
 			this.pictureBoxAxisRadarTextFormat.Location = new System.Drawing.Point(0, 4);
-			this.pictureBoxAxisRadarTextFormat.Size = new System.Drawing.Size(24, 94);
+			this.pictureBoxAxisRadarTextFormat.Size = new System.Drawing.Size(24, 96);
 			this.pictureBoxAxisRadarTextFormat.VerticalText = "Axis Radar Text Format";
 			this.pictureBoxAxisRadarTextFormat.Click += new System.EventHandler(this.pictureBoxAxisRadarTextFormat_Click);
 			// 
 			// panelAxisRadarTextFormat
 			// 
 			this.panelAxisRadarTextFormat.Name = "panelAxisRadarTextFormat";
-			this.panelAxisRadarTextFormat.Location = new System.Drawing.Point(25, 0);
-			this.panelAxisRadarTextFormat.Size = new System.Drawing.Size(305, 480);
+			this.panelAxisRadarTextFormat.Location = new System.Drawing.Point(49, 0);
+			this.panelAxisRadarTextFormat.Size = new System.Drawing.Size(291, 480);
 			// 
 			// pictureBoxAxisRadar
 			// 
 			this.pictureBoxAxisRadar.Name = "pictureBoxAxisRadar";
-			this.pictureBoxAxisRadar.Location = new System.Drawing.Point(0, 100);
-			this.pictureBoxAxisRadar.Size = new System.Drawing.Size(24, 94);
+			this.pictureBoxAxisRadar.Location = new System.Drawing.Point(24, 4);
+			this.pictureBoxAxisRadar.Size = new System.Drawing.Size(24, 96);
 			this.pictureBoxAxisRadar.VerticalText = "Axis Radar";
 			this.pictureBoxAxisRadar.Click += new System.EventHandler(this.pictureBoxAxisRadar_Click);
 			// 
@@ -972,14 +972,14 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelAxisRadarInner.Controls.Add(this.panelAxisRadarMajorTickCount);
 			this.panelAxisRadarInner.Controls.Add(this.panelAxisRadarRotationDirection);
 			this.panelAxisRadarInner.Name = "panelAxisRadarInner";
-			this.panelAxisRadarInner.Location = new System.Drawing.Point(25, 0);
-			this.panelAxisRadarInner.Size = new System.Drawing.Size(305, 480);
+			this.panelAxisRadarInner.Location = new System.Drawing.Point(49, 0);
+			this.panelAxisRadarInner.Size = new System.Drawing.Size(291, 480);
 			// 
 			// chkAxisRadarReverseValues
 			// 
 			this.chkAxisRadarReverseValues.Name = "chkAxisRadarReverseValues";
 			this.chkAxisRadarReverseValues.Location = new System.Drawing.Point(6, 8);
-			this.chkAxisRadarReverseValues.Size = new System.Drawing.Size(291, 22);
+			this.chkAxisRadarReverseValues.Size = new System.Drawing.Size(277, 22);
 			this.chkAxisRadarReverseValues.Text = "Axis Radar Reverse Values";
 			this.chkAxisRadarReverseValues.CheckStateChanged += new System.EventHandler(this.chkAxisRadarReverseValues_CheckStateChanged);
 			// 
@@ -989,7 +989,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelAxisRadarMajorTickInterval.Controls.Add(this.labelAxisRadarMajorTickInterval);
 			this.panelAxisRadarMajorTickInterval.Name = "panelAxisRadarMajorTickInterval";
 			this.panelAxisRadarMajorTickInterval.Location = new System.Drawing.Point(6, 36);
-			this.panelAxisRadarMajorTickInterval.Size = new System.Drawing.Size(291, 30);
+			this.panelAxisRadarMajorTickInterval.Size = new System.Drawing.Size(277, 30);
 			// 
 			// txtAxisRadarMajorTickInterval
 			// 
@@ -1003,7 +1003,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelAxisRadarMajorTickInterval.Name = "labelAxisRadarMajorTickInterval";
 			this.labelAxisRadarMajorTickInterval.Location = new System.Drawing.Point(4, 7);
 			this.labelAxisRadarMajorTickInterval.Size = new System.Drawing.Size(118, 18);
-			this.labelAxisRadarMajorTickInterval.Text = "Axis Radar Major Tick Interval";
+			this.labelAxisRadarMajorTickInterval.Text = "Major Tick Interval";
 			// 
 			// panelAxisRadarMajorTickCount
 			// 
@@ -1011,7 +1011,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelAxisRadarMajorTickCount.Controls.Add(this.labelAxisRadarMajorTickCount);
 			this.panelAxisRadarMajorTickCount.Name = "panelAxisRadarMajorTickCount";
 			this.panelAxisRadarMajorTickCount.Location = new System.Drawing.Point(6, 72);
-			this.panelAxisRadarMajorTickCount.Size = new System.Drawing.Size(291, 30);
+			this.panelAxisRadarMajorTickCount.Size = new System.Drawing.Size(277, 30);
 			// 
 			// txtAxisRadarMajorTickCount
 			// 
@@ -1025,7 +1025,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelAxisRadarMajorTickCount.Name = "labelAxisRadarMajorTickCount";
 			this.labelAxisRadarMajorTickCount.Location = new System.Drawing.Point(4, 7);
 			this.labelAxisRadarMajorTickCount.Size = new System.Drawing.Size(118, 18);
-			this.labelAxisRadarMajorTickCount.Text = "Axis Radar Major Tick Count";
+			this.labelAxisRadarMajorTickCount.Text = "Major Tick Count";
 			// 
 			// panelAxisRadarRotationDirection
 			// 
@@ -1033,7 +1033,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelAxisRadarRotationDirection.Controls.Add(this.labelAxisRadarRotationDirection);
 			this.panelAxisRadarRotationDirection.Name = "panelAxisRadarRotationDirection";
 			this.panelAxisRadarRotationDirection.Location = new System.Drawing.Point(6, 108);
-			this.panelAxisRadarRotationDirection.Size = new System.Drawing.Size(291, 30);
+			this.panelAxisRadarRotationDirection.Size = new System.Drawing.Size(277, 30);
 			// 
 			// cboAxisRadarRotationDirection
 			// 
@@ -1048,21 +1048,21 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelAxisRadarRotationDirection.Name = "labelAxisRadarRotationDirection";
 			this.labelAxisRadarRotationDirection.Location = new System.Drawing.Point(4, 7);
 			this.labelAxisRadarRotationDirection.Size = new System.Drawing.Size(118, 18);
-			this.labelAxisRadarRotationDirection.Text = "Axis Radar Rotation Direction";
+			this.labelAxisRadarRotationDirection.Text = "Rotation Direction";
 			// 
 			// panelAxisPie
 			// 
 			this.panelAxisPie.Controls.Add(this.pictureBoxAxisPieSelected);
 			this.panelAxisPie.Controls.Add(this.panelPieAxisSub);
 			this.panelAxisPie.Name = "panelAxisPie";
-			this.panelAxisPie.Location = new System.Drawing.Point(40, 10);
-			this.panelAxisPie.Size = new System.Drawing.Size(330, 480);
+			this.panelAxisPie.Location = new System.Drawing.Point(56, 10);
+			this.panelAxisPie.Size = new System.Drawing.Size(340, 480);
 			// 
 			// pictureBoxAxisPieSelected
 			// 
 			this.pictureBoxAxisPieSelected.Name = "pictureBoxAxisPieSelected";
 			this.pictureBoxAxisPieSelected.Location = new System.Drawing.Point(0, 4);
-			this.pictureBoxAxisPieSelected.Size = new System.Drawing.Size(24, 94);
+			this.pictureBoxAxisPieSelected.Size = new System.Drawing.Size(24, 96);
 			this.pictureBoxAxisPieSelected.VerticalText = "Axis Pie";
 			this.pictureBoxAxisPieSelected.Click += new System.EventHandler(this.pictureBoxAxisPieSelected_Click);
 			// 
@@ -1075,14 +1075,14 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelPieAxisSub.Controls.Add(this.panelPieAxisDirection);
 			this.panelPieAxisSub.Controls.Add(this.panelPieAxisStartPosition);
 			this.panelPieAxisSub.Name = "panelPieAxisSub";
-			this.panelPieAxisSub.Location = new System.Drawing.Point(25, 0);
-			this.panelPieAxisSub.Size = new System.Drawing.Size(305, 480);
+			this.panelPieAxisSub.Location = new System.Drawing.Point(49, 0);
+			this.panelPieAxisSub.Size = new System.Drawing.Size(291, 480);
 			// 
 			// chkPieMarkerLabel
 			// 
 			this.chkPieMarkerLabel.Name = "chkPieMarkerLabel";
 			this.chkPieMarkerLabel.Location = new System.Drawing.Point(6, 8);
-			this.chkPieMarkerLabel.Size = new System.Drawing.Size(291, 22);
+			this.chkPieMarkerLabel.Size = new System.Drawing.Size(277, 22);
 			this.chkPieMarkerLabel.Text = "Pie Marker Label";
 			this.chkPieMarkerLabel.CheckStateChanged += new System.EventHandler(this.chkPieMarkerLabel_CheckStateChanged);
 			// 
@@ -1093,20 +1093,20 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelPieAxis3DThickness.Controls.Add(this.labelPieAxis3DThickness);
 			this.panelPieAxis3DThickness.Name = "panelPieAxis3DThickness";
 			this.panelPieAxis3DThickness.Location = new System.Drawing.Point(6, 36);
-			this.panelPieAxis3DThickness.Size = new System.Drawing.Size(291, 30);
+			this.panelPieAxis3DThickness.Size = new System.Drawing.Size(277, 30);
 			// 
 			// txtPieAxis3DThickness
 			// 
 			this.txtPieAxis3DThickness.Name = "txtPieAxis3DThickness";
 			this.txtPieAxis3DThickness.Location = new System.Drawing.Point(126, 4);
-			this.txtPieAxis3DThickness.Size = new System.Drawing.Size(46, 22);
+			this.txtPieAxis3DThickness.Size = new System.Drawing.Size(40, 22);
 			this.txtPieAxis3DThickness.Leave += new System.EventHandler(this.txtPieAxis3DThickness_Leave);
 			// 
 			// sliderPieAxis3DThickness
 			// 
 			this.sliderPieAxis3DThickness.Name = "sliderPieAxis3DThickness";
-			this.sliderPieAxis3DThickness.Location = new System.Drawing.Point(176, 2);
-			this.sliderPieAxis3DThickness.Size = new System.Drawing.Size(104, 26);
+			this.sliderPieAxis3DThickness.Location = new System.Drawing.Point(170, 2);
+			this.sliderPieAxis3DThickness.Size = new System.Drawing.Size(90, 26);
 			this.sliderPieAxis3DThickness.Minimum = 0;
 			this.sliderPieAxis3DThickness.Maximum = 100;
 			this.sliderPieAxis3DThickness.TickStyle = System.Windows.Forms.TickStyle.None;
@@ -1118,7 +1118,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelPieAxis3DThickness.Name = "labelPieAxis3DThickness";
 			this.labelPieAxis3DThickness.Location = new System.Drawing.Point(4, 7);
 			this.labelPieAxis3DThickness.Size = new System.Drawing.Size(118, 18);
-			this.labelPieAxis3DThickness.Text = "Pie Axis 3DT hickness";
+			this.labelPieAxis3DThickness.Text = "3D Thickness";
 			// 
 			// panelPieAxis3DRotation
 			// 
@@ -1127,20 +1127,20 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelPieAxis3DRotation.Controls.Add(this.labelPieAxis3DRotation);
 			this.panelPieAxis3DRotation.Name = "panelPieAxis3DRotation";
 			this.panelPieAxis3DRotation.Location = new System.Drawing.Point(6, 72);
-			this.panelPieAxis3DRotation.Size = new System.Drawing.Size(291, 30);
+			this.panelPieAxis3DRotation.Size = new System.Drawing.Size(277, 30);
 			// 
 			// txtPieAxis3DRotation
 			// 
 			this.txtPieAxis3DRotation.Name = "txtPieAxis3DRotation";
 			this.txtPieAxis3DRotation.Location = new System.Drawing.Point(126, 4);
-			this.txtPieAxis3DRotation.Size = new System.Drawing.Size(46, 22);
+			this.txtPieAxis3DRotation.Size = new System.Drawing.Size(40, 22);
 			this.txtPieAxis3DRotation.TextChanged += new System.EventHandler(this.txtPieAxis3DRotation_TextChanged);
 			// 
 			// sliderPieAxis3DRotation
 			// 
 			this.sliderPieAxis3DRotation.Name = "sliderPieAxis3DRotation";
-			this.sliderPieAxis3DRotation.Location = new System.Drawing.Point(176, 2);
-			this.sliderPieAxis3DRotation.Size = new System.Drawing.Size(104, 26);
+			this.sliderPieAxis3DRotation.Location = new System.Drawing.Point(170, 2);
+			this.sliderPieAxis3DRotation.Size = new System.Drawing.Size(90, 26);
 			this.sliderPieAxis3DRotation.Minimum = 0;
 			this.sliderPieAxis3DRotation.Maximum = 359;
 			this.sliderPieAxis3DRotation.TickStyle = System.Windows.Forms.TickStyle.None;
@@ -1152,7 +1152,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelPieAxis3DRotation.Name = "labelPieAxis3DRotation";
 			this.labelPieAxis3DRotation.Location = new System.Drawing.Point(4, 7);
 			this.labelPieAxis3DRotation.Size = new System.Drawing.Size(118, 18);
-			this.labelPieAxis3DRotation.Text = "Pie Axis 3DR otation";
+			this.labelPieAxis3DRotation.Text = "3D Rotation";
 			// 
 			// panelPieAxisLabelLocation
 			// 
@@ -1160,7 +1160,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelPieAxisLabelLocation.Controls.Add(this.labelPieAxisLabelLocation);
 			this.panelPieAxisLabelLocation.Name = "panelPieAxisLabelLocation";
 			this.panelPieAxisLabelLocation.Location = new System.Drawing.Point(6, 108);
-			this.panelPieAxisLabelLocation.Size = new System.Drawing.Size(291, 30);
+			this.panelPieAxisLabelLocation.Size = new System.Drawing.Size(277, 30);
 			// 
 			// comboBoxPieAxisLabelLocation
 			// 
@@ -1175,7 +1175,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelPieAxisLabelLocation.Name = "labelPieAxisLabelLocation";
 			this.labelPieAxisLabelLocation.Location = new System.Drawing.Point(4, 7);
 			this.labelPieAxisLabelLocation.Size = new System.Drawing.Size(118, 18);
-			this.labelPieAxisLabelLocation.Text = "Pie Axis Label Location";
+			this.labelPieAxisLabelLocation.Text = "Label Location";
 			// 
 			// panelPieAxisDirection
 			// 
@@ -1183,7 +1183,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelPieAxisDirection.Controls.Add(this.labelPieAxisDirection);
 			this.panelPieAxisDirection.Name = "panelPieAxisDirection";
 			this.panelPieAxisDirection.Location = new System.Drawing.Point(6, 144);
-			this.panelPieAxisDirection.Size = new System.Drawing.Size(291, 30);
+			this.panelPieAxisDirection.Size = new System.Drawing.Size(277, 30);
 			// 
 			// comboBoxPieAxisDirection
 			// 
@@ -1198,7 +1198,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelPieAxisDirection.Name = "labelPieAxisDirection";
 			this.labelPieAxisDirection.Location = new System.Drawing.Point(4, 7);
 			this.labelPieAxisDirection.Size = new System.Drawing.Size(118, 18);
-			this.labelPieAxisDirection.Text = "Pie Axis Direction";
+			this.labelPieAxisDirection.Text = "Direction";
 			// 
 			// panelPieAxisStartPosition
 			// 
@@ -1206,7 +1206,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelPieAxisStartPosition.Controls.Add(this.labelPieAxisStartPosition);
 			this.panelPieAxisStartPosition.Name = "panelPieAxisStartPosition";
 			this.panelPieAxisStartPosition.Location = new System.Drawing.Point(6, 180);
-			this.panelPieAxisStartPosition.Size = new System.Drawing.Size(291, 30);
+			this.panelPieAxisStartPosition.Size = new System.Drawing.Size(277, 30);
 			// 
 			// comboBoxPieAxisStartPosition
 			// 
@@ -1221,7 +1221,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelPieAxisStartPosition.Name = "labelPieAxisStartPosition";
 			this.labelPieAxisStartPosition.Location = new System.Drawing.Point(4, 7);
 			this.labelPieAxisStartPosition.Size = new System.Drawing.Size(118, 18);
-			this.labelPieAxisStartPosition.Text = "Pie Axis Start Position";
+			this.labelPieAxisStartPosition.Text = "Start Position";
 			// 
 			// panelAxis
 			// 
@@ -1242,62 +1242,62 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelAxis.Controls.Add(this.panelAxisClipping);
 			this.panelAxis.Controls.Add(this.panelAxisMargins);
 			this.panelAxis.Name = "panelAxis";
-			this.panelAxis.Location = new System.Drawing.Point(40, 10);
-			this.panelAxis.Size = new System.Drawing.Size(330, 480);
+			this.panelAxis.Location = new System.Drawing.Point(56, 10);
+			this.panelAxis.Size = new System.Drawing.Size(340, 480);
 			// 
 			// pictureBoxAxisMargin
 			// 
 			this.pictureBoxAxisMargin.Name = "pictureBoxAxisMargin";
 			this.pictureBoxAxisMargin.Location = new System.Drawing.Point(0, 4);
-			this.pictureBoxAxisMargin.Size = new System.Drawing.Size(24, 57);
+			this.pictureBoxAxisMargin.Size = new System.Drawing.Size(24, 96);
 			this.pictureBoxAxisMargin.VerticalText = "Axis Margin";
 			this.pictureBoxAxisMargin.Click += new System.EventHandler(this.pictureBoxAxisMargin_Click);
 			// 
 			// pictureBoxZAxisTextFormat
 			// 
 			this.pictureBoxZAxisTextFormat.Name = "pictureBoxZAxisTextFormat";
-			this.pictureBoxZAxisTextFormat.Location = new System.Drawing.Point(0, 63);
-			this.pictureBoxZAxisTextFormat.Size = new System.Drawing.Size(24, 57);
+			this.pictureBoxZAxisTextFormat.Location = new System.Drawing.Point(24, 4);
+			this.pictureBoxZAxisTextFormat.Size = new System.Drawing.Size(24, 96);
 			this.pictureBoxZAxisTextFormat.VerticalText = "Z Axis Text Format";
 			this.pictureBoxZAxisTextFormat.Click += new System.EventHandler(this.pictureBoxZAxisTextFormat_Click);
 			// 
 			// pictureBoxYAxisTextFormat
 			// 
 			this.pictureBoxYAxisTextFormat.Name = "pictureBoxYAxisTextFormat";
-			this.pictureBoxYAxisTextFormat.Location = new System.Drawing.Point(0, 122);
-			this.pictureBoxYAxisTextFormat.Size = new System.Drawing.Size(24, 57);
+			this.pictureBoxYAxisTextFormat.Location = new System.Drawing.Point(0, 104);
+			this.pictureBoxYAxisTextFormat.Size = new System.Drawing.Size(24, 96);
 			this.pictureBoxYAxisTextFormat.VerticalText = "Y Axis Text Format";
 			this.pictureBoxYAxisTextFormat.Click += new System.EventHandler(this.pictureBoxYAxisTextFormat_Click);
 			// 
 			// pictureBoxXAxisTextFormat
 			// 
 			this.pictureBoxXAxisTextFormat.Name = "pictureBoxXAxisTextFormat";
-			this.pictureBoxXAxisTextFormat.Location = new System.Drawing.Point(0, 181);
-			this.pictureBoxXAxisTextFormat.Size = new System.Drawing.Size(24, 57);
+			this.pictureBoxXAxisTextFormat.Location = new System.Drawing.Point(24, 104);
+			this.pictureBoxXAxisTextFormat.Size = new System.Drawing.Size(24, 96);
 			this.pictureBoxXAxisTextFormat.VerticalText = "X Axis Text Format";
 			this.pictureBoxXAxisTextFormat.Click += new System.EventHandler(this.pictureBoxXAxisTextFormat_Click);
 			// 
 			// pictureBoxAxisClipping
 			// 
 			this.pictureBoxAxisClipping.Name = "pictureBoxAxisClipping";
-			this.pictureBoxAxisClipping.Location = new System.Drawing.Point(0, 240);
-			this.pictureBoxAxisClipping.Size = new System.Drawing.Size(24, 57);
+			this.pictureBoxAxisClipping.Location = new System.Drawing.Point(0, 204);
+			this.pictureBoxAxisClipping.Size = new System.Drawing.Size(24, 96);
 			this.pictureBoxAxisClipping.VerticalText = "Axis Clipping";
 			this.pictureBoxAxisClipping.Click += new System.EventHandler(this.pictureBoxAxisClipping_Click);
 			// 
 			// picBoxYAxisWhite
 			// 
 			this.picBoxYAxisWhite.Name = "picBoxYAxisWhite";
-			this.picBoxYAxisWhite.Location = new System.Drawing.Point(0, 299);
-			this.picBoxYAxisWhite.Size = new System.Drawing.Size(24, 57);
+			this.picBoxYAxisWhite.Location = new System.Drawing.Point(24, 204);
+			this.picBoxYAxisWhite.Size = new System.Drawing.Size(24, 96);
 			this.picBoxYAxisWhite.VerticalText = "Y Axis";
 			this.picBoxYAxisWhite.Click += new System.EventHandler(this.picBoxYAxisWhite_Click);
 			// 
 			// picBoxZAxisWhite
 			// 
 			this.picBoxZAxisWhite.Name = "picBoxZAxisWhite";
-			this.picBoxZAxisWhite.Location = new System.Drawing.Point(0, 358);
-			this.picBoxZAxisWhite.Size = new System.Drawing.Size(24, 57);
+			this.picBoxZAxisWhite.Location = new System.Drawing.Point(0, 304);
+			this.picBoxZAxisWhite.Size = new System.Drawing.Size(24, 96);
 			this.picBoxZAxisWhite.VerticalText = "Z Axis";
 			this.picBoxZAxisWhite.Click += new System.EventHandler(this.picBoxZAxisWhite_Click);
 			// 
@@ -1310,8 +1310,8 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelXAxis.Controls.Add(this.chkXAxisGridLine);
 			this.panelXAxis.Controls.Add(this.panelXAxisMinorTickCount);
 			this.panelXAxis.Name = "panelXAxis";
-			this.panelXAxis.Location = new System.Drawing.Point(25, 0);
-			this.panelXAxis.Size = new System.Drawing.Size(305, 480);
+			this.panelXAxis.Location = new System.Drawing.Point(49, 0);
+			this.panelXAxis.Size = new System.Drawing.Size(291, 480);
 			// 
 			// panelXAxisGridLineColor
 			// 
@@ -1319,7 +1319,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelXAxisGridLineColor.Controls.Add(this.labelXAxisGridLineColor);
 			this.panelXAxisGridLineColor.Name = "panelXAxisGridLineColor";
 			this.panelXAxisGridLineColor.Location = new System.Drawing.Point(6, 8);
-			this.panelXAxisGridLineColor.Size = new System.Drawing.Size(291, 30);
+			this.panelXAxisGridLineColor.Size = new System.Drawing.Size(277, 30);
 			// 
 			// colorPickerXAxisGridLineColor
 			// 
@@ -1333,7 +1333,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelXAxisGridLineColor.Name = "labelXAxisGridLineColor";
 			this.labelXAxisGridLineColor.Location = new System.Drawing.Point(4, 7);
 			this.labelXAxisGridLineColor.Size = new System.Drawing.Size(118, 18);
-			this.labelXAxisGridLineColor.Text = "X Axis Grid Line Color";
+			this.labelXAxisGridLineColor.Text = "Grid Line Color";
 			// 
 			// groupBoxXAxisMode
 			// 
@@ -1341,7 +1341,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.groupBoxXAxisMode.Controls.Add(this.radioButtonXAxisModeCategory);
 			this.groupBoxXAxisMode.Name = "groupBoxXAxisMode";
 			this.groupBoxXAxisMode.Location = new System.Drawing.Point(6, 44);
-			this.groupBoxXAxisMode.Size = new System.Drawing.Size(291, 64);
+			this.groupBoxXAxisMode.Size = new System.Drawing.Size(277, 64);
 			this.groupBoxXAxisMode.Text = "X Axis Mode";
 			// 
 			// radioButtonXAxisModeNumeric
@@ -1366,7 +1366,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelXAxisColor.Controls.Add(this.labelXAxisColor);
 			this.panelXAxisColor.Name = "panelXAxisColor";
 			this.panelXAxisColor.Location = new System.Drawing.Point(6, 114);
-			this.panelXAxisColor.Size = new System.Drawing.Size(291, 30);
+			this.panelXAxisColor.Size = new System.Drawing.Size(277, 30);
 			// 
 			// colorPickerXAxisColor
 			// 
@@ -1380,7 +1380,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelXAxisColor.Name = "labelXAxisColor";
 			this.labelXAxisColor.Location = new System.Drawing.Point(4, 7);
 			this.labelXAxisColor.Size = new System.Drawing.Size(118, 18);
-			this.labelXAxisColor.Text = "X Axis Color";
+			this.labelXAxisColor.Text = "Color";
 			// 
 			// gbXMajorTick
 			// 
@@ -1390,7 +1390,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.gbXMajorTick.Controls.Add(this.radioXTickInterval);
 			this.gbXMajorTick.Name = "gbXMajorTick";
 			this.gbXMajorTick.Location = new System.Drawing.Point(6, 150);
-			this.gbXMajorTick.Size = new System.Drawing.Size(291, 108);
+			this.gbXMajorTick.Size = new System.Drawing.Size(277, 108);
 			this.gbXMajorTick.Text = "X Major Tick";
 			// 
 			// txtXTickCount
@@ -1427,7 +1427,7 @@ namespace SolvoTro.IxsaVex.Designer
 			// 
 			this.chkXAxisGridLine.Name = "chkXAxisGridLine";
 			this.chkXAxisGridLine.Location = new System.Drawing.Point(6, 264);
-			this.chkXAxisGridLine.Size = new System.Drawing.Size(291, 22);
+			this.chkXAxisGridLine.Size = new System.Drawing.Size(277, 22);
 			this.chkXAxisGridLine.Text = "X Axis Grid Line";
 			this.chkXAxisGridLine.CheckStateChanged += new System.EventHandler(this.chkXAxisGridLine_CheckStateChanged);
 			// 
@@ -1437,7 +1437,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelXAxisMinorTickCount.Controls.Add(this.lblXMinorTick);
 			this.panelXAxisMinorTickCount.Name = "panelXAxisMinorTickCount";
 			this.panelXAxisMinorTickCount.Location = new System.Drawing.Point(6, 292);
-			this.panelXAxisMinorTickCount.Size = new System.Drawing.Size(291, 30);
+			this.panelXAxisMinorTickCount.Size = new System.Drawing.Size(277, 30);
 			// 
 			// txtXMinorTick
 			// 
@@ -1451,7 +1451,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.lblXMinorTick.Name = "lblXMinorTick";
 			this.lblXMinorTick.Location = new System.Drawing.Point(4, 7);
 			this.lblXMinorTick.Size = new System.Drawing.Size(118, 18);
-			this.lblXMinorTick.Text = "X Minor Tick";
+			this.lblXMinorTick.Text = "Minor Tick";
 			// 
 			// panelZAxis
 			// 
@@ -1461,8 +1461,8 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelZAxis.Controls.Add(this.chkZAxisGridLine);
 			this.panelZAxis.Controls.Add(this.panelZAxisTickCount);
 			this.panelZAxis.Name = "panelZAxis";
-			this.panelZAxis.Location = new System.Drawing.Point(25, 0);
-			this.panelZAxis.Size = new System.Drawing.Size(305, 480);
+			this.panelZAxis.Location = new System.Drawing.Point(49, 0);
+			this.panelZAxis.Size = new System.Drawing.Size(291, 480);
 			// 
 			// panelZAxisGridLineColor
 			// 
@@ -1470,7 +1470,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelZAxisGridLineColor.Controls.Add(this.labelZAxisGridLineColor);
 			this.panelZAxisGridLineColor.Name = "panelZAxisGridLineColor";
 			this.panelZAxisGridLineColor.Location = new System.Drawing.Point(6, 8);
-			this.panelZAxisGridLineColor.Size = new System.Drawing.Size(291, 30);
+			this.panelZAxisGridLineColor.Size = new System.Drawing.Size(277, 30);
 			// 
 			// colorPickerZAxisGridLineColor
 			// 
@@ -1484,7 +1484,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelZAxisGridLineColor.Name = "labelZAxisGridLineColor";
 			this.labelZAxisGridLineColor.Location = new System.Drawing.Point(4, 7);
 			this.labelZAxisGridLineColor.Size = new System.Drawing.Size(118, 18);
-			this.labelZAxisGridLineColor.Text = "Z Axis Grid Line Color";
+			this.labelZAxisGridLineColor.Text = "Grid Line Color";
 			// 
 			// panelZAxisColor
 			// 
@@ -1492,7 +1492,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelZAxisColor.Controls.Add(this.lblZAxisColor);
 			this.panelZAxisColor.Name = "panelZAxisColor";
 			this.panelZAxisColor.Location = new System.Drawing.Point(6, 44);
-			this.panelZAxisColor.Size = new System.Drawing.Size(291, 30);
+			this.panelZAxisColor.Size = new System.Drawing.Size(277, 30);
 			// 
 			// colorPickerZAxisColor
 			// 
@@ -1506,7 +1506,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.lblZAxisColor.Name = "lblZAxisColor";
 			this.lblZAxisColor.Location = new System.Drawing.Point(4, 7);
 			this.lblZAxisColor.Size = new System.Drawing.Size(118, 18);
-			this.lblZAxisColor.Text = "Z Axis Color";
+			this.lblZAxisColor.Text = "Color";
 			// 
 			// gbZMajorTicks
 			// 
@@ -1516,7 +1516,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.gbZMajorTicks.Controls.Add(this.radioZMajorTickCount);
 			this.gbZMajorTicks.Name = "gbZMajorTicks";
 			this.gbZMajorTicks.Location = new System.Drawing.Point(6, 80);
-			this.gbZMajorTicks.Size = new System.Drawing.Size(291, 108);
+			this.gbZMajorTicks.Size = new System.Drawing.Size(277, 108);
 			this.gbZMajorTicks.Text = "Z Major Ticks";
 			// 
 			// txtZTickCount
@@ -1553,7 +1553,7 @@ namespace SolvoTro.IxsaVex.Designer
 			// 
 			this.chkZAxisGridLine.Name = "chkZAxisGridLine";
 			this.chkZAxisGridLine.Location = new System.Drawing.Point(6, 194);
-			this.chkZAxisGridLine.Size = new System.Drawing.Size(291, 22);
+			this.chkZAxisGridLine.Size = new System.Drawing.Size(277, 22);
 			this.chkZAxisGridLine.Text = "Z Axis Grid Line";
 			this.chkZAxisGridLine.CheckStateChanged += new System.EventHandler(this.chkZAxisGridLine_CheckStateChanged);
 			// 
@@ -1563,7 +1563,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelZAxisTickCount.Controls.Add(this.lblZMinorTick);
 			this.panelZAxisTickCount.Name = "panelZAxisTickCount";
 			this.panelZAxisTickCount.Location = new System.Drawing.Point(6, 222);
-			this.panelZAxisTickCount.Size = new System.Drawing.Size(291, 30);
+			this.panelZAxisTickCount.Size = new System.Drawing.Size(277, 30);
 			// 
 			// txtZMinorTick
 			// 
@@ -1577,25 +1577,25 @@ namespace SolvoTro.IxsaVex.Designer
 			this.lblZMinorTick.Name = "lblZMinorTick";
 			this.lblZMinorTick.Location = new System.Drawing.Point(4, 7);
 			this.lblZMinorTick.Size = new System.Drawing.Size(118, 18);
-			this.lblZMinorTick.Text = "Z Minor Tick";
+			this.lblZMinorTick.Text = "Minor Tick";
 			// 
 			// panelZAxisTextFormat
 			// 
 			this.panelZAxisTextFormat.Name = "panelZAxisTextFormat";
-			this.panelZAxisTextFormat.Location = new System.Drawing.Point(25, 0);
-			this.panelZAxisTextFormat.Size = new System.Drawing.Size(305, 480);
+			this.panelZAxisTextFormat.Location = new System.Drawing.Point(49, 0);
+			this.panelZAxisTextFormat.Size = new System.Drawing.Size(291, 480);
 			// 
 			// panelYAxisTextFormat
 			// 
 			this.panelYAxisTextFormat.Name = "panelYAxisTextFormat";
-			this.panelYAxisTextFormat.Location = new System.Drawing.Point(25, 0);
-			this.panelYAxisTextFormat.Size = new System.Drawing.Size(305, 480);
+			this.panelYAxisTextFormat.Location = new System.Drawing.Point(49, 0);
+			this.panelYAxisTextFormat.Size = new System.Drawing.Size(291, 480);
 			// 
 			// panelXAxisTextFormat
 			// 
 			this.panelXAxisTextFormat.Name = "panelXAxisTextFormat";
-			this.panelXAxisTextFormat.Location = new System.Drawing.Point(25, 0);
-			this.panelXAxisTextFormat.Size = new System.Drawing.Size(305, 480);
+			this.panelXAxisTextFormat.Location = new System.Drawing.Point(49, 0);
+			this.panelXAxisTextFormat.Size = new System.Drawing.Size(291, 480);
 			// 
 			// panelYAxis
 			// 
@@ -1605,8 +1605,8 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelYAxis.Controls.Add(this.chkYAxisGridLine);
 			this.panelYAxis.Controls.Add(this.panelYAxisTickCount);
 			this.panelYAxis.Name = "panelYAxis";
-			this.panelYAxis.Location = new System.Drawing.Point(25, 0);
-			this.panelYAxis.Size = new System.Drawing.Size(305, 480);
+			this.panelYAxis.Location = new System.Drawing.Point(49, 0);
+			this.panelYAxis.Size = new System.Drawing.Size(291, 480);
 			// 
 			// panelYAxisGridLineColor
 			// 
@@ -1614,7 +1614,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelYAxisGridLineColor.Controls.Add(this.labelYAxisGridLineColorColor);
 			this.panelYAxisGridLineColor.Name = "panelYAxisGridLineColor";
 			this.panelYAxisGridLineColor.Location = new System.Drawing.Point(6, 8);
-			this.panelYAxisGridLineColor.Size = new System.Drawing.Size(291, 30);
+			this.panelYAxisGridLineColor.Size = new System.Drawing.Size(277, 30);
 			// 
 			// colorPickerYAxisGridLineColor
 			// 
@@ -1628,7 +1628,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelYAxisGridLineColorColor.Name = "labelYAxisGridLineColorColor";
 			this.labelYAxisGridLineColorColor.Location = new System.Drawing.Point(4, 7);
 			this.labelYAxisGridLineColorColor.Size = new System.Drawing.Size(118, 18);
-			this.labelYAxisGridLineColorColor.Text = "Y Axis Grid Line Color Color";
+			this.labelYAxisGridLineColorColor.Text = "Grid Line Color Color";
 			// 
 			// panelYAxisColor
 			// 
@@ -1636,7 +1636,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelYAxisColor.Controls.Add(this.labelYAxisColor);
 			this.panelYAxisColor.Name = "panelYAxisColor";
 			this.panelYAxisColor.Location = new System.Drawing.Point(6, 44);
-			this.panelYAxisColor.Size = new System.Drawing.Size(291, 30);
+			this.panelYAxisColor.Size = new System.Drawing.Size(277, 30);
 			// 
 			// colorPickerYAxisColor
 			// 
@@ -1650,7 +1650,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelYAxisColor.Name = "labelYAxisColor";
 			this.labelYAxisColor.Location = new System.Drawing.Point(4, 7);
 			this.labelYAxisColor.Size = new System.Drawing.Size(118, 18);
-			this.labelYAxisColor.Text = "Y Axis Color";
+			this.labelYAxisColor.Text = "Color";
 			// 
 			// gbYMajorTicks
 			// 
@@ -1660,7 +1660,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.gbYMajorTicks.Controls.Add(this.radioYMajorTickCount);
 			this.gbYMajorTicks.Name = "gbYMajorTicks";
 			this.gbYMajorTicks.Location = new System.Drawing.Point(6, 80);
-			this.gbYMajorTicks.Size = new System.Drawing.Size(291, 108);
+			this.gbYMajorTicks.Size = new System.Drawing.Size(277, 108);
 			this.gbYMajorTicks.Text = "Y Major Ticks";
 			// 
 			// txtYTickCount
@@ -1697,7 +1697,7 @@ namespace SolvoTro.IxsaVex.Designer
 			// 
 			this.chkYAxisGridLine.Name = "chkYAxisGridLine";
 			this.chkYAxisGridLine.Location = new System.Drawing.Point(6, 194);
-			this.chkYAxisGridLine.Size = new System.Drawing.Size(291, 22);
+			this.chkYAxisGridLine.Size = new System.Drawing.Size(277, 22);
 			this.chkYAxisGridLine.Text = "Y Axis Grid Line";
 			this.chkYAxisGridLine.CheckStateChanged += new System.EventHandler(this.chkYAxisGridLine_CheckStateChanged);
 			// 
@@ -1707,7 +1707,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelYAxisTickCount.Controls.Add(this.lblYMinorTick);
 			this.panelYAxisTickCount.Name = "panelYAxisTickCount";
 			this.panelYAxisTickCount.Location = new System.Drawing.Point(6, 222);
-			this.panelYAxisTickCount.Size = new System.Drawing.Size(291, 30);
+			this.panelYAxisTickCount.Size = new System.Drawing.Size(277, 30);
 			// 
 			// txtYMinorTick
 			// 
@@ -1721,13 +1721,13 @@ namespace SolvoTro.IxsaVex.Designer
 			this.lblYMinorTick.Name = "lblYMinorTick";
 			this.lblYMinorTick.Location = new System.Drawing.Point(4, 7);
 			this.lblYMinorTick.Size = new System.Drawing.Size(118, 18);
-			this.lblYMinorTick.Text = "Y Minor Tick";
+			this.lblYMinorTick.Text = "Minor Tick";
 			// 
 			// picBoxXAxisWhite
 			// 
 			this.picBoxXAxisWhite.Name = "picBoxXAxisWhite";
-			this.picBoxXAxisWhite.Location = new System.Drawing.Point(0, 417);
-			this.picBoxXAxisWhite.Size = new System.Drawing.Size(24, 57);
+			this.picBoxXAxisWhite.Location = new System.Drawing.Point(24, 304);
+			this.picBoxXAxisWhite.Size = new System.Drawing.Size(24, 96);
 			this.picBoxXAxisWhite.VerticalText = "X Axis";
 			this.picBoxXAxisWhite.Click += new System.EventHandler(this.picBoxXAxisWhite_Click);
 			// 
@@ -1738,14 +1738,14 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelAxisClipping.Controls.Add(this.chkLeftMarginClipping);
 			this.panelAxisClipping.Controls.Add(this.chkRightMarginClipping);
 			this.panelAxisClipping.Name = "panelAxisClipping";
-			this.panelAxisClipping.Location = new System.Drawing.Point(25, 0);
-			this.panelAxisClipping.Size = new System.Drawing.Size(305, 480);
+			this.panelAxisClipping.Location = new System.Drawing.Point(49, 0);
+			this.panelAxisClipping.Size = new System.Drawing.Size(291, 480);
 			// 
 			// chkBottomMarginClipping
 			// 
 			this.chkBottomMarginClipping.Name = "chkBottomMarginClipping";
 			this.chkBottomMarginClipping.Location = new System.Drawing.Point(6, 8);
-			this.chkBottomMarginClipping.Size = new System.Drawing.Size(291, 22);
+			this.chkBottomMarginClipping.Size = new System.Drawing.Size(277, 22);
 			this.chkBottomMarginClipping.Text = "Bottom Margin Clipping";
 			this.chkBottomMarginClipping.CheckStateChanged += new System.EventHandler(this.chkBottomMarginClipping_CheckStateChanged);
 			// 
@@ -1753,7 +1753,7 @@ namespace SolvoTro.IxsaVex.Designer
 			// 
 			this.chkTopMarginClipping.Name = "chkTopMarginClipping";
 			this.chkTopMarginClipping.Location = new System.Drawing.Point(6, 36);
-			this.chkTopMarginClipping.Size = new System.Drawing.Size(291, 22);
+			this.chkTopMarginClipping.Size = new System.Drawing.Size(277, 22);
 			this.chkTopMarginClipping.Text = "Top Margin Clipping";
 			this.chkTopMarginClipping.CheckStateChanged += new System.EventHandler(this.chkTopMarginClipping_CheckStateChanged);
 			// 
@@ -1761,7 +1761,7 @@ namespace SolvoTro.IxsaVex.Designer
 			// 
 			this.chkLeftMarginClipping.Name = "chkLeftMarginClipping";
 			this.chkLeftMarginClipping.Location = new System.Drawing.Point(6, 64);
-			this.chkLeftMarginClipping.Size = new System.Drawing.Size(291, 22);
+			this.chkLeftMarginClipping.Size = new System.Drawing.Size(277, 22);
 			this.chkLeftMarginClipping.Text = "Left Margin Clipping";
 			this.chkLeftMarginClipping.CheckStateChanged += new System.EventHandler(this.chkLeftMarginClipping_CheckStateChanged);
 			// 
@@ -1769,7 +1769,7 @@ namespace SolvoTro.IxsaVex.Designer
 			// 
 			this.chkRightMarginClipping.Name = "chkRightMarginClipping";
 			this.chkRightMarginClipping.Location = new System.Drawing.Point(6, 92);
-			this.chkRightMarginClipping.Size = new System.Drawing.Size(291, 22);
+			this.chkRightMarginClipping.Size = new System.Drawing.Size(277, 22);
 			this.chkRightMarginClipping.Text = "Right Margin Clipping";
 			this.chkRightMarginClipping.CheckStateChanged += new System.EventHandler(this.chkRightMarginClipping_CheckStateChanged);
 			// 
@@ -1780,8 +1780,8 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelAxisMargins.Controls.Add(this.panelAxisRightMargin);
 			this.panelAxisMargins.Controls.Add(this.panelAxisLeftMargin);
 			this.panelAxisMargins.Name = "panelAxisMargins";
-			this.panelAxisMargins.Location = new System.Drawing.Point(25, 0);
-			this.panelAxisMargins.Size = new System.Drawing.Size(305, 480);
+			this.panelAxisMargins.Location = new System.Drawing.Point(49, 0);
+			this.panelAxisMargins.Size = new System.Drawing.Size(291, 480);
 			// 
 			// panelAxisBottomMargin
 			// 
@@ -1789,7 +1789,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelAxisBottomMargin.Controls.Add(this.labelAxisBottomMargin);
 			this.panelAxisBottomMargin.Name = "panelAxisBottomMargin";
 			this.panelAxisBottomMargin.Location = new System.Drawing.Point(6, 8);
-			this.panelAxisBottomMargin.Size = new System.Drawing.Size(291, 30);
+			this.panelAxisBottomMargin.Size = new System.Drawing.Size(277, 30);
 			// 
 			// txtAxisBottomMargin
 			// 
@@ -1803,7 +1803,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelAxisBottomMargin.Name = "labelAxisBottomMargin";
 			this.labelAxisBottomMargin.Location = new System.Drawing.Point(4, 7);
 			this.labelAxisBottomMargin.Size = new System.Drawing.Size(118, 18);
-			this.labelAxisBottomMargin.Text = "Axis Bottom Margin";
+			this.labelAxisBottomMargin.Text = "Bottom Margin";
 			// 
 			// panelAxisTopMargin
 			// 
@@ -1811,7 +1811,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelAxisTopMargin.Controls.Add(this.labelAxisTopMargin);
 			this.panelAxisTopMargin.Name = "panelAxisTopMargin";
 			this.panelAxisTopMargin.Location = new System.Drawing.Point(6, 44);
-			this.panelAxisTopMargin.Size = new System.Drawing.Size(291, 30);
+			this.panelAxisTopMargin.Size = new System.Drawing.Size(277, 30);
 			// 
 			// txtAxisTopMargin
 			// 
@@ -1825,7 +1825,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelAxisTopMargin.Name = "labelAxisTopMargin";
 			this.labelAxisTopMargin.Location = new System.Drawing.Point(4, 7);
 			this.labelAxisTopMargin.Size = new System.Drawing.Size(118, 18);
-			this.labelAxisTopMargin.Text = "Axis Top Margin";
+			this.labelAxisTopMargin.Text = "Top Margin";
 			// 
 			// panelAxisRightMargin
 			// 
@@ -1833,7 +1833,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelAxisRightMargin.Controls.Add(this.labelAxisRightMargin);
 			this.panelAxisRightMargin.Name = "panelAxisRightMargin";
 			this.panelAxisRightMargin.Location = new System.Drawing.Point(6, 80);
-			this.panelAxisRightMargin.Size = new System.Drawing.Size(291, 30);
+			this.panelAxisRightMargin.Size = new System.Drawing.Size(277, 30);
 			// 
 			// txtAxisRightMargin
 			// 
@@ -1847,7 +1847,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelAxisRightMargin.Name = "labelAxisRightMargin";
 			this.labelAxisRightMargin.Location = new System.Drawing.Point(4, 7);
 			this.labelAxisRightMargin.Size = new System.Drawing.Size(118, 18);
-			this.labelAxisRightMargin.Text = "Axis Right Margin";
+			this.labelAxisRightMargin.Text = "Right Margin";
 			// 
 			// panelAxisLeftMargin
 			// 
@@ -1855,7 +1855,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelAxisLeftMargin.Controls.Add(this.labelAxisLeftMargin);
 			this.panelAxisLeftMargin.Name = "panelAxisLeftMargin";
 			this.panelAxisLeftMargin.Location = new System.Drawing.Point(6, 116);
-			this.panelAxisLeftMargin.Size = new System.Drawing.Size(291, 30);
+			this.panelAxisLeftMargin.Size = new System.Drawing.Size(277, 30);
 			// 
 			// txtAxisLeftMargin
 			// 
@@ -1869,7 +1869,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelAxisLeftMargin.Name = "labelAxisLeftMargin";
 			this.labelAxisLeftMargin.Location = new System.Drawing.Point(4, 7);
 			this.labelAxisLeftMargin.Size = new System.Drawing.Size(118, 18);
-			this.labelAxisLeftMargin.Text = "Axis Left Margin";
+			this.labelAxisLeftMargin.Text = "Left Margin";
 			// 
 			// panelTitles
 			// 
@@ -1879,8 +1879,8 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelTitles.Controls.Add(this.panelTitlesChartTitleBorder);
 			this.panelTitles.Controls.Add(this.panelTitlesChartTitleBackground);
 			this.panelTitles.Name = "panelTitles";
-			this.panelTitles.Location = new System.Drawing.Point(40, 10);
-			this.panelTitles.Size = new System.Drawing.Size(330, 480);
+			this.panelTitles.Location = new System.Drawing.Point(56, 10);
+			this.panelTitles.Size = new System.Drawing.Size(340, 480);
 			// 
 			// panelTitlesChartTitle
 			// 
@@ -1889,13 +1889,13 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelTitlesChartTitle.Controls.Add(this.panelChartTitleBack);
 			this.panelTitlesChartTitle.Name = "panelTitlesChartTitle";
 			this.panelTitlesChartTitle.Location = new System.Drawing.Point(0, 0);
-			this.panelTitlesChartTitle.Size = new System.Drawing.Size(330, 480);
+			this.panelTitlesChartTitle.Size = new System.Drawing.Size(340, 480);
 			// 
 			// chkChartTitleVertical
 			// 
 			this.chkChartTitleVertical.Name = "chkChartTitleVertical";
 			this.chkChartTitleVertical.Location = new System.Drawing.Point(6, 8);
-			this.chkChartTitleVertical.Size = new System.Drawing.Size(316, 22);
+			this.chkChartTitleVertical.Size = new System.Drawing.Size(326, 22);
 			this.chkChartTitleVertical.Text = "Chart Title Vertical";
 			this.chkChartTitleVertical.CheckedChanged += new System.EventHandler(this.chkChartTitleVertical_CheckedChanged);
 			// 
@@ -1903,7 +1903,7 @@ namespace SolvoTro.IxsaVex.Designer
 			// 
 			this.chkTitleChartTitleAutoSizeText.Name = "chkTitleChartTitleAutoSizeText";
 			this.chkTitleChartTitleAutoSizeText.Location = new System.Drawing.Point(6, 36);
-			this.chkTitleChartTitleAutoSizeText.Size = new System.Drawing.Size(316, 22);
+			this.chkTitleChartTitleAutoSizeText.Size = new System.Drawing.Size(326, 22);
 			this.chkTitleChartTitleAutoSizeText.Text = "Title Chart Title Auto Size Text";
 			this.chkTitleChartTitleAutoSizeText.CheckStateChanged += new System.EventHandler(this.chkTitleChartTitleAutoSizeText_CheckStateChanged);
 			// 
@@ -1913,7 +1913,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelChartTitleBack.Controls.Add(this.lblTitleChartTitle);
 			this.panelChartTitleBack.Name = "panelChartTitleBack";
 			this.panelChartTitleBack.Location = new System.Drawing.Point(6, 64);
-			this.panelChartTitleBack.Size = new System.Drawing.Size(316, 30);
+			this.panelChartTitleBack.Size = new System.Drawing.Size(326, 30);
 			// 
 			// txtTitleChartTitle
 			// 
@@ -1927,7 +1927,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.lblTitleChartTitle.Name = "lblTitleChartTitle";
 			this.lblTitleChartTitle.Location = new System.Drawing.Point(4, 7);
 			this.lblTitleChartTitle.Size = new System.Drawing.Size(118, 18);
-			this.lblTitleChartTitle.Text = "Title Chart Title";
+			this.lblTitleChartTitle.Text = "Title";
 			// 
 			// panelTitlesLeftTitle
 			// 
@@ -1936,13 +1936,13 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelTitlesLeftTitle.Controls.Add(this.panelLeftTitleBack);
 			this.panelTitlesLeftTitle.Name = "panelTitlesLeftTitle";
 			this.panelTitlesLeftTitle.Location = new System.Drawing.Point(0, 0);
-			this.panelTitlesLeftTitle.Size = new System.Drawing.Size(330, 480);
+			this.panelTitlesLeftTitle.Size = new System.Drawing.Size(340, 480);
 			// 
 			// chkLeftTitleVertical
 			// 
 			this.chkLeftTitleVertical.Name = "chkLeftTitleVertical";
 			this.chkLeftTitleVertical.Location = new System.Drawing.Point(6, 8);
-			this.chkLeftTitleVertical.Size = new System.Drawing.Size(316, 22);
+			this.chkLeftTitleVertical.Size = new System.Drawing.Size(326, 22);
 			this.chkLeftTitleVertical.Text = "Left Title Vertical";
 			this.chkLeftTitleVertical.CheckStateChanged += new System.EventHandler(this.chkLeftTitleVertical_CheckStateChanged);
 			// 
@@ -1950,7 +1950,7 @@ namespace SolvoTro.IxsaVex.Designer
 			// 
 			this.chkTitleLeftTitleAutoSizeText.Name = "chkTitleLeftTitleAutoSizeText";
 			this.chkTitleLeftTitleAutoSizeText.Location = new System.Drawing.Point(6, 36);
-			this.chkTitleLeftTitleAutoSizeText.Size = new System.Drawing.Size(316, 22);
+			this.chkTitleLeftTitleAutoSizeText.Size = new System.Drawing.Size(326, 22);
 			this.chkTitleLeftTitleAutoSizeText.Text = "Title Left Title Auto Size Text";
 			this.chkTitleLeftTitleAutoSizeText.CheckStateChanged += new System.EventHandler(this.chkTitleLeftTitleAutoSizeText_CheckStateChanged);
 			// 
@@ -1960,7 +1960,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelLeftTitleBack.Controls.Add(this.lblTitleLeft);
 			this.panelLeftTitleBack.Name = "panelLeftTitleBack";
 			this.panelLeftTitleBack.Location = new System.Drawing.Point(6, 64);
-			this.panelLeftTitleBack.Size = new System.Drawing.Size(316, 30);
+			this.panelLeftTitleBack.Size = new System.Drawing.Size(326, 30);
 			// 
 			// txtTitleLeft
 			// 
@@ -1974,7 +1974,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.lblTitleLeft.Name = "lblTitleLeft";
 			this.lblTitleLeft.Location = new System.Drawing.Point(4, 7);
 			this.lblTitleLeft.Size = new System.Drawing.Size(118, 18);
-			this.lblTitleLeft.Text = "Title Left";
+			this.lblTitleLeft.Text = "Left";
 			// 
 			// panelTitlesBottomTitle
 			// 
@@ -1983,13 +1983,13 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelTitlesBottomTitle.Controls.Add(this.panelBottomTitleBack);
 			this.panelTitlesBottomTitle.Name = "panelTitlesBottomTitle";
 			this.panelTitlesBottomTitle.Location = new System.Drawing.Point(0, 0);
-			this.panelTitlesBottomTitle.Size = new System.Drawing.Size(330, 480);
+			this.panelTitlesBottomTitle.Size = new System.Drawing.Size(340, 480);
 			// 
 			// chkBottomTitlevertical
 			// 
 			this.chkBottomTitlevertical.Name = "chkBottomTitlevertical";
 			this.chkBottomTitlevertical.Location = new System.Drawing.Point(6, 8);
-			this.chkBottomTitlevertical.Size = new System.Drawing.Size(316, 22);
+			this.chkBottomTitlevertical.Size = new System.Drawing.Size(326, 22);
 			this.chkBottomTitlevertical.Text = "Bottom Titlevertical";
 			this.chkBottomTitlevertical.CheckedChanged += new System.EventHandler(this.chkBottomTitlevertical_CheckedChanged);
 			// 
@@ -1997,7 +1997,7 @@ namespace SolvoTro.IxsaVex.Designer
 			// 
 			this.chkTitleBottomTitleAutoSizeText.Name = "chkTitleBottomTitleAutoSizeText";
 			this.chkTitleBottomTitleAutoSizeText.Location = new System.Drawing.Point(6, 36);
-			this.chkTitleBottomTitleAutoSizeText.Size = new System.Drawing.Size(316, 22);
+			this.chkTitleBottomTitleAutoSizeText.Size = new System.Drawing.Size(326, 22);
 			this.chkTitleBottomTitleAutoSizeText.Text = "Title Bottom Title Auto Size Text";
 			this.chkTitleBottomTitleAutoSizeText.CheckStateChanged += new System.EventHandler(this.chkTitleBottomTitleAutoSizeText_CheckStateChanged);
 			// 
@@ -2007,7 +2007,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelBottomTitleBack.Controls.Add(this.lblTitleBottom);
 			this.panelBottomTitleBack.Name = "panelBottomTitleBack";
 			this.panelBottomTitleBack.Location = new System.Drawing.Point(6, 64);
-			this.panelBottomTitleBack.Size = new System.Drawing.Size(316, 30);
+			this.panelBottomTitleBack.Size = new System.Drawing.Size(326, 30);
 			// 
 			// txtTitleBottom
 			// 
@@ -2021,19 +2021,19 @@ namespace SolvoTro.IxsaVex.Designer
 			this.lblTitleBottom.Name = "lblTitleBottom";
 			this.lblTitleBottom.Location = new System.Drawing.Point(4, 7);
 			this.lblTitleBottom.Size = new System.Drawing.Size(118, 18);
-			this.lblTitleBottom.Text = "Title Bottom";
+			this.lblTitleBottom.Text = "Bottom";
 			// 
 			// panelTitlesChartTitleBorder
 			// 
 			this.panelTitlesChartTitleBorder.Name = "panelTitlesChartTitleBorder";
 			this.panelTitlesChartTitleBorder.Location = new System.Drawing.Point(0, 0);
-			this.panelTitlesChartTitleBorder.Size = new System.Drawing.Size(330, 480);
+			this.panelTitlesChartTitleBorder.Size = new System.Drawing.Size(340, 480);
 			// 
 			// panelTitlesChartTitleBackground
 			// 
 			this.panelTitlesChartTitleBackground.Name = "panelTitlesChartTitleBackground";
 			this.panelTitlesChartTitleBackground.Location = new System.Drawing.Point(0, 0);
-			this.panelTitlesChartTitleBackground.Size = new System.Drawing.Size(330, 480);
+			this.panelTitlesChartTitleBackground.Size = new System.Drawing.Size(340, 480);
 			// 
 			// panelBackgroundTab
 			// 
@@ -2043,46 +2043,46 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelBackgroundTab.Controls.Add(this.pictureBoxPageBorder);
 			this.panelBackgroundTab.Controls.Add(this.pictureBoxPageBackground);
 			this.panelBackgroundTab.Name = "panelBackgroundTab";
-			this.panelBackgroundTab.Location = new System.Drawing.Point(17, 22);
-			this.panelBackgroundTab.Size = new System.Drawing.Size(24, 458);
+			this.panelBackgroundTab.Location = new System.Drawing.Point(9, 22);
+			this.panelBackgroundTab.Size = new System.Drawing.Size(48, 458);
 			// 
 			// pictureBoxGridBackground
 			// 
 			this.pictureBoxGridBackground.Name = "pictureBoxGridBackground";
 			this.pictureBoxGridBackground.Location = new System.Drawing.Point(0, 4);
-			this.pictureBoxGridBackground.Size = new System.Drawing.Size(23, 88);
+			this.pictureBoxGridBackground.Size = new System.Drawing.Size(24, 96);
 			this.pictureBoxGridBackground.VerticalText = "Grid Background";
 			this.pictureBoxGridBackground.Click += new System.EventHandler(this.pictureBoxGridBackground_Click);
 			// 
 			// pictureBoxGridBorder
 			// 
 			this.pictureBoxGridBorder.Name = "pictureBoxGridBorder";
-			this.pictureBoxGridBorder.Location = new System.Drawing.Point(0, 94);
-			this.pictureBoxGridBorder.Size = new System.Drawing.Size(23, 88);
+			this.pictureBoxGridBorder.Location = new System.Drawing.Point(24, 4);
+			this.pictureBoxGridBorder.Size = new System.Drawing.Size(24, 96);
 			this.pictureBoxGridBorder.VerticalText = "Grid Border";
 			this.pictureBoxGridBorder.Click += new System.EventHandler(this.pictureBoxGridBorder_Click);
 			// 
 			// pictureBoxAxisBackground
 			// 
 			this.pictureBoxAxisBackground.Name = "pictureBoxAxisBackground";
-			this.pictureBoxAxisBackground.Location = new System.Drawing.Point(0, 184);
-			this.pictureBoxAxisBackground.Size = new System.Drawing.Size(23, 88);
+			this.pictureBoxAxisBackground.Location = new System.Drawing.Point(0, 104);
+			this.pictureBoxAxisBackground.Size = new System.Drawing.Size(24, 96);
 			this.pictureBoxAxisBackground.VerticalText = "Axis Background";
 			this.pictureBoxAxisBackground.Click += new System.EventHandler(this.pictureBoxAxisBackground_Click);
 			// 
 			// pictureBoxPageBorder
 			// 
 			this.pictureBoxPageBorder.Name = "pictureBoxPageBorder";
-			this.pictureBoxPageBorder.Location = new System.Drawing.Point(0, 274);
-			this.pictureBoxPageBorder.Size = new System.Drawing.Size(23, 88);
+			this.pictureBoxPageBorder.Location = new System.Drawing.Point(24, 104);
+			this.pictureBoxPageBorder.Size = new System.Drawing.Size(24, 96);
 			this.pictureBoxPageBorder.VerticalText = "Page Border";
 			this.pictureBoxPageBorder.Click += new System.EventHandler(this.pictureBoxPageBorder_Click);
 			// 
 			// pictureBoxPageBackground
 			// 
 			this.pictureBoxPageBackground.Name = "pictureBoxPageBackground";
-			this.pictureBoxPageBackground.Location = new System.Drawing.Point(0, 364);
-			this.pictureBoxPageBackground.Size = new System.Drawing.Size(23, 88);
+			this.pictureBoxPageBackground.Location = new System.Drawing.Point(0, 204);
+			this.pictureBoxPageBackground.Size = new System.Drawing.Size(24, 96);
 			this.pictureBoxPageBackground.VerticalText = "Page Background";
 			this.pictureBoxPageBackground.Click += new System.EventHandler(this.pictureBoxPageBackground_Click);
 			// 
@@ -2097,38 +2097,38 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelAnnotations.Controls.Add(this.panelAnnotationsBackground);
 			this.panelAnnotations.Controls.Add(this.panelAnnotationsBorder);
 			this.panelAnnotations.Name = "panelAnnotations";
-			this.panelAnnotations.Location = new System.Drawing.Point(40, 10);
-			this.panelAnnotations.Size = new System.Drawing.Size(330, 480);
+			this.panelAnnotations.Location = new System.Drawing.Point(56, 10);
+			this.panelAnnotations.Size = new System.Drawing.Size(340, 480);
 			// 
 			// pictureBoxAnnotationsBorder
 			// 
 			this.pictureBoxAnnotationsBorder.Name = "pictureBoxAnnotationsBorder";
 			this.pictureBoxAnnotationsBorder.Location = new System.Drawing.Point(0, 4);
-			this.pictureBoxAnnotationsBorder.Size = new System.Drawing.Size(24, 94);
+			this.pictureBoxAnnotationsBorder.Size = new System.Drawing.Size(24, 96);
 			this.pictureBoxAnnotationsBorder.VerticalText = "Annotations Border";
 			this.pictureBoxAnnotationsBorder.Click += new System.EventHandler(this.pictureBoxAnnotationsBorder_Click);
 			// 
 			// pictureBoxAnnotations
 			// 
 			this.pictureBoxAnnotations.Name = "pictureBoxAnnotations";
-			this.pictureBoxAnnotations.Location = new System.Drawing.Point(0, 100);
-			this.pictureBoxAnnotations.Size = new System.Drawing.Size(24, 94);
+			this.pictureBoxAnnotations.Location = new System.Drawing.Point(24, 4);
+			this.pictureBoxAnnotations.Size = new System.Drawing.Size(24, 96);
 			this.pictureBoxAnnotations.VerticalText = "Annotations";
 			this.pictureBoxAnnotations.Click += new System.EventHandler(this.pictureBoxAnnotations_Click);
 			// 
 			// pictureBoxAnnotationsTextFormat
 			// 
 			this.pictureBoxAnnotationsTextFormat.Name = "pictureBoxAnnotationsTextFormat";
-			this.pictureBoxAnnotationsTextFormat.Location = new System.Drawing.Point(0, 196);
-			this.pictureBoxAnnotationsTextFormat.Size = new System.Drawing.Size(24, 94);
+			this.pictureBoxAnnotationsTextFormat.Location = new System.Drawing.Point(0, 104);
+			this.pictureBoxAnnotationsTextFormat.Size = new System.Drawing.Size(24, 96);
 			this.pictureBoxAnnotationsTextFormat.VerticalText = "Annotations Text Format";
 			this.pictureBoxAnnotationsTextFormat.Click += new System.EventHandler(this.pictureBoxAnnotationsTextFormat_Click);
 			// 
 			// pictureBoxAnnotationsBackground
 			// 
 			this.pictureBoxAnnotationsBackground.Name = "pictureBoxAnnotationsBackground";
-			this.pictureBoxAnnotationsBackground.Location = new System.Drawing.Point(0, 292);
-			this.pictureBoxAnnotationsBackground.Size = new System.Drawing.Size(24, 94);
+			this.pictureBoxAnnotationsBackground.Location = new System.Drawing.Point(24, 104);
+			this.pictureBoxAnnotationsBackground.Size = new System.Drawing.Size(24, 96);
 			this.pictureBoxAnnotationsBackground.VerticalText = "Annotations Background";
 			this.pictureBoxAnnotationsBackground.Click += new System.EventHandler(this.pictureBoxAnnotationsBackgroundSelected_Click);
 			// 
@@ -2138,14 +2138,14 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelAnnotationAnnotation.Controls.Add(this.panelAnnotationText);
 			this.panelAnnotationAnnotation.Controls.Add(this.chkAnnotationVertical);
 			this.panelAnnotationAnnotation.Name = "panelAnnotationAnnotation";
-			this.panelAnnotationAnnotation.Location = new System.Drawing.Point(25, 0);
-			this.panelAnnotationAnnotation.Size = new System.Drawing.Size(305, 480);
+			this.panelAnnotationAnnotation.Location = new System.Drawing.Point(49, 0);
+			this.panelAnnotationAnnotation.Size = new System.Drawing.Size(291, 480);
 			// 
 			// chkAnnotationAutoSizeText
 			// 
 			this.chkAnnotationAutoSizeText.Name = "chkAnnotationAutoSizeText";
 			this.chkAnnotationAutoSizeText.Location = new System.Drawing.Point(6, 8);
-			this.chkAnnotationAutoSizeText.Size = new System.Drawing.Size(291, 22);
+			this.chkAnnotationAutoSizeText.Size = new System.Drawing.Size(277, 22);
 			this.chkAnnotationAutoSizeText.Text = "Annotation Auto Size Text";
 			this.chkAnnotationAutoSizeText.CheckStateChanged += new System.EventHandler(this.chkAnnotationAutoSizeText_CheckStateChanged);
 			// 
@@ -2159,7 +2159,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelAnnotationText.Controls.Add(this.lblAnnotations);
 			this.panelAnnotationText.Name = "panelAnnotationText";
 			this.panelAnnotationText.Location = new System.Drawing.Point(6, 36);
-			this.panelAnnotationText.Size = new System.Drawing.Size(291, 30);
+			this.panelAnnotationText.Size = new System.Drawing.Size(277, 30);
 			// 
 			// txtAnnotationText
 			// 
@@ -2173,13 +2173,13 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelAnnotationText.Name = "labelAnnotationText";
 			this.labelAnnotationText.Location = new System.Drawing.Point(4, 7);
 			this.labelAnnotationText.Size = new System.Drawing.Size(118, 18);
-			this.labelAnnotationText.Text = "Annotation Text";
+			this.labelAnnotationText.Text = "Text";
 			// 
 			// chkAnnotationVertical
 			// 
 			this.chkAnnotationVertical.Name = "chkAnnotationVertical";
 			this.chkAnnotationVertical.Location = new System.Drawing.Point(6, 72);
-			this.chkAnnotationVertical.Size = new System.Drawing.Size(291, 22);
+			this.chkAnnotationVertical.Size = new System.Drawing.Size(277, 22);
 			this.chkAnnotationVertical.Text = "Annotation Vertical";
 			this.chkAnnotationVertical.CheckStateChanged += new System.EventHandler(this.chkAnnotationVertical_CheckStateChanged);
 			// 
@@ -2216,20 +2216,20 @@ namespace SolvoTro.IxsaVex.Designer
 			// panelAnnotationsTextFormat
 			// 
 			this.panelAnnotationsTextFormat.Name = "panelAnnotationsTextFormat";
-			this.panelAnnotationsTextFormat.Location = new System.Drawing.Point(25, 0);
-			this.panelAnnotationsTextFormat.Size = new System.Drawing.Size(305, 480);
+			this.panelAnnotationsTextFormat.Location = new System.Drawing.Point(49, 0);
+			this.panelAnnotationsTextFormat.Size = new System.Drawing.Size(291, 480);
 			// 
 			// panelAnnotationsBackground
 			// 
 			this.panelAnnotationsBackground.Name = "panelAnnotationsBackground";
-			this.panelAnnotationsBackground.Location = new System.Drawing.Point(25, 0);
-			this.panelAnnotationsBackground.Size = new System.Drawing.Size(305, 480);
+			this.panelAnnotationsBackground.Location = new System.Drawing.Point(49, 0);
+			this.panelAnnotationsBackground.Size = new System.Drawing.Size(291, 480);
 			// 
 			// panelAnnotationsBorder
 			// 
 			this.panelAnnotationsBorder.Name = "panelAnnotationsBorder";
-			this.panelAnnotationsBorder.Location = new System.Drawing.Point(25, 0);
-			this.panelAnnotationsBorder.Size = new System.Drawing.Size(305, 480);
+			this.panelAnnotationsBorder.Location = new System.Drawing.Point(49, 0);
+			this.panelAnnotationsBorder.Size = new System.Drawing.Size(291, 480);
 			// 
 			// panelMarkers
 			// 
@@ -2239,22 +2239,22 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelMarkers.Controls.Add(this.panelMarkersSymbol);
 			this.panelMarkers.Controls.Add(this.panelMarkersMarker);
 			this.panelMarkers.Name = "panelMarkers";
-			this.panelMarkers.Location = new System.Drawing.Point(40, 10);
-			this.panelMarkers.Size = new System.Drawing.Size(330, 480);
+			this.panelMarkers.Location = new System.Drawing.Point(56, 10);
+			this.panelMarkers.Size = new System.Drawing.Size(340, 480);
 			// 
 			// pictureBoxMarkersSymbolWhite
 			// 
 			this.pictureBoxMarkersSymbolWhite.Name = "pictureBoxMarkersSymbolWhite";
 			this.pictureBoxMarkersSymbolWhite.Location = new System.Drawing.Point(0, 4);
-			this.pictureBoxMarkersSymbolWhite.Size = new System.Drawing.Size(24, 94);
+			this.pictureBoxMarkersSymbolWhite.Size = new System.Drawing.Size(24, 96);
 			this.pictureBoxMarkersSymbolWhite.VerticalText = "Markers Symbol";
 			this.pictureBoxMarkersSymbolWhite.Click += new System.EventHandler(this.pictureBoxMarkersSymbolWhite_Click);
 			// 
 			// pictureBoxMarkersMarkerWhite
 			// 
 			this.pictureBoxMarkersMarkerWhite.Name = "pictureBoxMarkersMarkerWhite";
-			this.pictureBoxMarkersMarkerWhite.Location = new System.Drawing.Point(0, 100);
-			this.pictureBoxMarkersMarkerWhite.Size = new System.Drawing.Size(24, 94);
+			this.pictureBoxMarkersMarkerWhite.Location = new System.Drawing.Point(24, 4);
+			this.pictureBoxMarkersMarkerWhite.Size = new System.Drawing.Size(24, 96);
 			this.pictureBoxMarkersMarkerWhite.VerticalText = "Markers Marker";
 			this.pictureBoxMarkersMarkerWhite.Click += new System.EventHandler(this.pictureBoxMarkersMarkerWhite_Click);
 			// 
@@ -2263,21 +2263,21 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelMarkerDataSeries.Controls.Add(this.panelMarkerColorList);
 			this.panelMarkerDataSeries.Controls.Add(this.labelMarkerDataSeries);
 			this.panelMarkerDataSeries.Name = "panelMarkerDataSeries";
-			this.panelMarkerDataSeries.Location = new System.Drawing.Point(25, 0);
-			this.panelMarkerDataSeries.Size = new System.Drawing.Size(305, 480);
+			this.panelMarkerDataSeries.Location = new System.Drawing.Point(49, 0);
+			this.panelMarkerDataSeries.Size = new System.Drawing.Size(291, 480);
 			// 
 			// panelMarkerColorList
 			// 
 			this.panelMarkerColorList.Controls.Add(this.dataGridMarkerColorList);
 			this.panelMarkerColorList.Name = "panelMarkerColorList";
 			this.panelMarkerColorList.Location = new System.Drawing.Point(6, 8);
-			this.panelMarkerColorList.Size = new System.Drawing.Size(291, 320);
+			this.panelMarkerColorList.Size = new System.Drawing.Size(277, 320);
 			// 
 			// dataGridMarkerColorList
 			// 
 			this.dataGridMarkerColorList.Name = "dataGridMarkerColorList";
 			this.dataGridMarkerColorList.Location = new System.Drawing.Point(0, 0);
-			this.dataGridMarkerColorList.Size = new System.Drawing.Size(291, 320);
+			this.dataGridMarkerColorList.Size = new System.Drawing.Size(277, 320);
 			this.dataGridMarkerColorList.Dock = System.Windows.Forms.DockStyle.Fill;
 			this.dataGridMarkerColorList.CaptionVisible = false;
 			// 
@@ -2285,8 +2285,8 @@ namespace SolvoTro.IxsaVex.Designer
 			// 
 			this.labelMarkerDataSeries.Name = "labelMarkerDataSeries";
 			this.labelMarkerDataSeries.Location = new System.Drawing.Point(6, 334);
-			this.labelMarkerDataSeries.Size = new System.Drawing.Size(291, 18);
-			this.labelMarkerDataSeries.Text = "Marker Data Series";
+			this.labelMarkerDataSeries.Size = new System.Drawing.Size(277, 18);
+			this.labelMarkerDataSeries.Text = "Series";
 			// 
 			// panelMarkersSymbol
 			// 
@@ -2295,14 +2295,14 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelMarkersSymbol.Controls.Add(this.chkSymbolOn);
 			this.panelMarkersSymbol.Controls.Add(this.panelMarkerSymbolSize);
 			this.panelMarkersSymbol.Name = "panelMarkersSymbol";
-			this.panelMarkersSymbol.Location = new System.Drawing.Point(25, 0);
-			this.panelMarkersSymbol.Size = new System.Drawing.Size(305, 480);
+			this.panelMarkersSymbol.Location = new System.Drawing.Point(49, 0);
+			this.panelMarkersSymbol.Size = new System.Drawing.Size(291, 480);
 			// 
 			// radioButtonSymbol
 			// 
 			this.radioButtonSymbol.Name = "radioButtonSymbol";
 			this.radioButtonSymbol.Location = new System.Drawing.Point(6, 8);
-			this.radioButtonSymbol.Size = new System.Drawing.Size(291, 22);
+			this.radioButtonSymbol.Size = new System.Drawing.Size(277, 22);
 			this.radioButtonSymbol.Text = "Symbol";
 			this.radioButtonSymbol.CheckedChanged += new System.EventHandler(this.radioButtonSymbol_CheckedChanged);
 			// 
@@ -2310,7 +2310,7 @@ namespace SolvoTro.IxsaVex.Designer
 			// 
 			this.radioButtonPattern.Name = "radioButtonPattern";
 			this.radioButtonPattern.Location = new System.Drawing.Point(6, 36);
-			this.radioButtonPattern.Size = new System.Drawing.Size(291, 22);
+			this.radioButtonPattern.Size = new System.Drawing.Size(277, 22);
 			this.radioButtonPattern.Text = "Pattern";
 			this.radioButtonPattern.CheckedChanged += new System.EventHandler(this.radioButtonPattern_CheckedChanged);
 			// 
@@ -2318,7 +2318,7 @@ namespace SolvoTro.IxsaVex.Designer
 			// 
 			this.chkSymbolOn.Name = "chkSymbolOn";
 			this.chkSymbolOn.Location = new System.Drawing.Point(6, 64);
-			this.chkSymbolOn.Size = new System.Drawing.Size(291, 22);
+			this.chkSymbolOn.Size = new System.Drawing.Size(277, 22);
 			this.chkSymbolOn.Text = "Symbol On";
 			this.chkSymbolOn.CheckStateChanged += new System.EventHandler(this.chkSymbolOn_CheckStateChanged);
 			// 
@@ -2329,20 +2329,20 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelMarkerSymbolSize.Controls.Add(this.lblSymbolSize);
 			this.panelMarkerSymbolSize.Name = "panelMarkerSymbolSize";
 			this.panelMarkerSymbolSize.Location = new System.Drawing.Point(6, 92);
-			this.panelMarkerSymbolSize.Size = new System.Drawing.Size(291, 30);
+			this.panelMarkerSymbolSize.Size = new System.Drawing.Size(277, 30);
 			// 
 			// txtSymbolSize
 			// 
 			this.txtSymbolSize.Name = "txtSymbolSize";
 			this.txtSymbolSize.Location = new System.Drawing.Point(126, 4);
-			this.txtSymbolSize.Size = new System.Drawing.Size(46, 22);
+			this.txtSymbolSize.Size = new System.Drawing.Size(40, 22);
 			this.txtSymbolSize.TextChanged += new System.EventHandler(this.txtSymbolSize_TextChanged);
 			// 
 			// sliderSymbolSize
 			// 
 			this.sliderSymbolSize.Name = "sliderSymbolSize";
-			this.sliderSymbolSize.Location = new System.Drawing.Point(176, 2);
-			this.sliderSymbolSize.Size = new System.Drawing.Size(104, 26);
+			this.sliderSymbolSize.Location = new System.Drawing.Point(170, 2);
+			this.sliderSymbolSize.Size = new System.Drawing.Size(90, 26);
 			this.sliderSymbolSize.Minimum = 1;
 			this.sliderSymbolSize.Maximum = 40;
 			this.sliderSymbolSize.TickStyle = System.Windows.Forms.TickStyle.None;
@@ -2354,7 +2354,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.lblSymbolSize.Name = "lblSymbolSize";
 			this.lblSymbolSize.Location = new System.Drawing.Point(4, 7);
 			this.lblSymbolSize.Size = new System.Drawing.Size(118, 18);
-			this.lblSymbolSize.Text = "Symbol Size";
+			this.lblSymbolSize.Text = "Size";
 			// 
 			// panelMarkersMarker
 			// 
@@ -2363,14 +2363,14 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelMarkersMarker.Controls.Add(this.panelMarkerLinethickness);
 			this.panelMarkersMarker.Controls.Add(this.panelMarkerOutlineThickness);
 			this.panelMarkersMarker.Name = "panelMarkersMarker";
-			this.panelMarkersMarker.Location = new System.Drawing.Point(25, 0);
-			this.panelMarkersMarker.Size = new System.Drawing.Size(305, 480);
+			this.panelMarkersMarker.Location = new System.Drawing.Point(49, 0);
+			this.panelMarkersMarker.Size = new System.Drawing.Size(291, 480);
 			// 
 			// chkMarkersOutlineOn
 			// 
 			this.chkMarkersOutlineOn.Name = "chkMarkersOutlineOn";
 			this.chkMarkersOutlineOn.Location = new System.Drawing.Point(6, 8);
-			this.chkMarkersOutlineOn.Size = new System.Drawing.Size(291, 22);
+			this.chkMarkersOutlineOn.Size = new System.Drawing.Size(277, 22);
 			this.chkMarkersOutlineOn.Text = "Markers Outline On";
 			this.chkMarkersOutlineOn.CheckStateChanged += new System.EventHandler(this.chkMarkersOutlineOn_CheckStateChanged);
 			// 
@@ -2378,7 +2378,7 @@ namespace SolvoTro.IxsaVex.Designer
 			// 
 			this.chkMarkerLabelsOn.Name = "chkMarkerLabelsOn";
 			this.chkMarkerLabelsOn.Location = new System.Drawing.Point(6, 36);
-			this.chkMarkerLabelsOn.Size = new System.Drawing.Size(291, 22);
+			this.chkMarkerLabelsOn.Size = new System.Drawing.Size(277, 22);
 			this.chkMarkerLabelsOn.Text = "Marker Labels On";
 			this.chkMarkerLabelsOn.CheckStateChanged += new System.EventHandler(this.chkMarkerLabelsOn_CheckStateChanged);
 			// 
@@ -2389,20 +2389,20 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelMarkerLinethickness.Controls.Add(this.txtMarkerLineThickness);
 			this.panelMarkerLinethickness.Name = "panelMarkerLinethickness";
 			this.panelMarkerLinethickness.Location = new System.Drawing.Point(6, 64);
-			this.panelMarkerLinethickness.Size = new System.Drawing.Size(291, 30);
+			this.panelMarkerLinethickness.Size = new System.Drawing.Size(277, 30);
 			// 
 			// lblMarkerLineThickness
 			// 
 			this.lblMarkerLineThickness.Name = "lblMarkerLineThickness";
 			this.lblMarkerLineThickness.Location = new System.Drawing.Point(4, 7);
 			this.lblMarkerLineThickness.Size = new System.Drawing.Size(118, 18);
-			this.lblMarkerLineThickness.Text = "Marker Line Thickness";
+			this.lblMarkerLineThickness.Text = "Line Thickness";
 			// 
 			// sliderMarkerLineThickness
 			// 
 			this.sliderMarkerLineThickness.Name = "sliderMarkerLineThickness";
 			this.sliderMarkerLineThickness.Location = new System.Drawing.Point(126, 2);
-			this.sliderMarkerLineThickness.Size = new System.Drawing.Size(104, 26);
+			this.sliderMarkerLineThickness.Size = new System.Drawing.Size(90, 26);
 			this.sliderMarkerLineThickness.Minimum = 1;
 			this.sliderMarkerLineThickness.Maximum = 10;
 			this.sliderMarkerLineThickness.TickStyle = System.Windows.Forms.TickStyle.None;
@@ -2412,8 +2412,8 @@ namespace SolvoTro.IxsaVex.Designer
 			// txtMarkerLineThickness
 			// 
 			this.txtMarkerLineThickness.Name = "txtMarkerLineThickness";
-			this.txtMarkerLineThickness.Location = new System.Drawing.Point(234, 4);
-			this.txtMarkerLineThickness.Size = new System.Drawing.Size(46, 22);
+			this.txtMarkerLineThickness.Location = new System.Drawing.Point(220, 4);
+			this.txtMarkerLineThickness.Size = new System.Drawing.Size(40, 22);
 			this.txtMarkerLineThickness.TextChanged += new System.EventHandler(this.txtMarkerLineThickness_TextChanged);
 			// 
 			// panelMarkerOutlineThickness
@@ -2423,20 +2423,20 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelMarkerOutlineThickness.Controls.Add(this.txtMarkerOutlineThickness);
 			this.panelMarkerOutlineThickness.Name = "panelMarkerOutlineThickness";
 			this.panelMarkerOutlineThickness.Location = new System.Drawing.Point(6, 100);
-			this.panelMarkerOutlineThickness.Size = new System.Drawing.Size(291, 30);
+			this.panelMarkerOutlineThickness.Size = new System.Drawing.Size(277, 30);
 			// 
 			// lblMarkerOutlineThickness
 			// 
 			this.lblMarkerOutlineThickness.Name = "lblMarkerOutlineThickness";
 			this.lblMarkerOutlineThickness.Location = new System.Drawing.Point(4, 7);
 			this.lblMarkerOutlineThickness.Size = new System.Drawing.Size(118, 18);
-			this.lblMarkerOutlineThickness.Text = "Marker Outline Thickness";
+			this.lblMarkerOutlineThickness.Text = "Outline Thickness";
 			// 
 			// sliderMarkerOutlineThickness
 			// 
 			this.sliderMarkerOutlineThickness.Name = "sliderMarkerOutlineThickness";
 			this.sliderMarkerOutlineThickness.Location = new System.Drawing.Point(126, 2);
-			this.sliderMarkerOutlineThickness.Size = new System.Drawing.Size(104, 26);
+			this.sliderMarkerOutlineThickness.Size = new System.Drawing.Size(90, 26);
 			this.sliderMarkerOutlineThickness.Minimum = 1;
 			this.sliderMarkerOutlineThickness.Maximum = 10;
 			this.sliderMarkerOutlineThickness.TickStyle = System.Windows.Forms.TickStyle.None;
@@ -2446,8 +2446,8 @@ namespace SolvoTro.IxsaVex.Designer
 			// txtMarkerOutlineThickness
 			// 
 			this.txtMarkerOutlineThickness.Name = "txtMarkerOutlineThickness";
-			this.txtMarkerOutlineThickness.Location = new System.Drawing.Point(234, 4);
-			this.txtMarkerOutlineThickness.Size = new System.Drawing.Size(46, 22);
+			this.txtMarkerOutlineThickness.Location = new System.Drawing.Point(220, 4);
+			this.txtMarkerOutlineThickness.Size = new System.Drawing.Size(40, 22);
 			this.txtMarkerOutlineThickness.TextChanged += new System.EventHandler(this.txtMarkerOutlineThickness_TextChanged);
 			// 
 			// panelTitlesTab
@@ -2458,46 +2458,46 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelTitlesTab.Controls.Add(this.pictureBoxLeftTitle);
 			this.panelTitlesTab.Controls.Add(this.pictureBoxChartTitleBorder);
 			this.panelTitlesTab.Name = "panelTitlesTab";
-			this.panelTitlesTab.Location = new System.Drawing.Point(17, 22);
-			this.panelTitlesTab.Size = new System.Drawing.Size(24, 458);
+			this.panelTitlesTab.Location = new System.Drawing.Point(9, 22);
+			this.panelTitlesTab.Size = new System.Drawing.Size(48, 458);
 			// 
 			// pictureBoxChartTitleBackground
 			// 
 			this.pictureBoxChartTitleBackground.Name = "pictureBoxChartTitleBackground";
 			this.pictureBoxChartTitleBackground.Location = new System.Drawing.Point(0, 4);
-			this.pictureBoxChartTitleBackground.Size = new System.Drawing.Size(23, 88);
+			this.pictureBoxChartTitleBackground.Size = new System.Drawing.Size(24, 96);
 			this.pictureBoxChartTitleBackground.VerticalText = "Chart Title Background";
 			this.pictureBoxChartTitleBackground.Click += new System.EventHandler(this.pictureBoxChartTitleBackground_Click);
 			// 
 			// pictureBoxBottomTitle
 			// 
 			this.pictureBoxBottomTitle.Name = "pictureBoxBottomTitle";
-			this.pictureBoxBottomTitle.Location = new System.Drawing.Point(0, 94);
-			this.pictureBoxBottomTitle.Size = new System.Drawing.Size(23, 88);
+			this.pictureBoxBottomTitle.Location = new System.Drawing.Point(24, 4);
+			this.pictureBoxBottomTitle.Size = new System.Drawing.Size(24, 96);
 			this.pictureBoxBottomTitle.VerticalText = "Bottom Title";
 			this.pictureBoxBottomTitle.Click += new System.EventHandler(this.pictureBoxBottomTitle_Click);
 			// 
 			// pictureBoxChartTitle
 			// 
 			this.pictureBoxChartTitle.Name = "pictureBoxChartTitle";
-			this.pictureBoxChartTitle.Location = new System.Drawing.Point(0, 184);
-			this.pictureBoxChartTitle.Size = new System.Drawing.Size(23, 88);
+			this.pictureBoxChartTitle.Location = new System.Drawing.Point(0, 104);
+			this.pictureBoxChartTitle.Size = new System.Drawing.Size(24, 96);
 			this.pictureBoxChartTitle.VerticalText = "Chart Title";
 			this.pictureBoxChartTitle.Click += new System.EventHandler(this.pictureBoxChartTitle_Click);
 			// 
 			// pictureBoxLeftTitle
 			// 
 			this.pictureBoxLeftTitle.Name = "pictureBoxLeftTitle";
-			this.pictureBoxLeftTitle.Location = new System.Drawing.Point(0, 274);
-			this.pictureBoxLeftTitle.Size = new System.Drawing.Size(23, 88);
+			this.pictureBoxLeftTitle.Location = new System.Drawing.Point(24, 104);
+			this.pictureBoxLeftTitle.Size = new System.Drawing.Size(24, 96);
 			this.pictureBoxLeftTitle.VerticalText = "Left Title";
 			this.pictureBoxLeftTitle.Click += new System.EventHandler(this.pictureBoxLeftTitle_Click);
 			// 
 			// pictureBoxChartTitleBorder
 			// 
 			this.pictureBoxChartTitleBorder.Name = "pictureBoxChartTitleBorder";
-			this.pictureBoxChartTitleBorder.Location = new System.Drawing.Point(0, 364);
-			this.pictureBoxChartTitleBorder.Size = new System.Drawing.Size(23, 88);
+			this.pictureBoxChartTitleBorder.Location = new System.Drawing.Point(0, 204);
+			this.pictureBoxChartTitleBorder.Size = new System.Drawing.Size(24, 96);
 			this.pictureBoxChartTitleBorder.VerticalText = "Chart Title Border";
 			this.pictureBoxChartTitleBorder.Click += new System.EventHandler(this.pictureBoxChartTitleBorder_Click);
 			// 
@@ -2512,38 +2512,38 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelLegends.Controls.Add(this.panelLegendBorder);
 			this.panelLegends.Controls.Add(this.panelLegendTextFormat);
 			this.panelLegends.Name = "panelLegends";
-			this.panelLegends.Location = new System.Drawing.Point(40, 10);
-			this.panelLegends.Size = new System.Drawing.Size(330, 480);
+			this.panelLegends.Location = new System.Drawing.Point(56, 10);
+			this.panelLegends.Size = new System.Drawing.Size(340, 480);
 			// 
 			// pictureBoxLegendTextFormat
 			// 
 			this.pictureBoxLegendTextFormat.Name = "pictureBoxLegendTextFormat";
 			this.pictureBoxLegendTextFormat.Location = new System.Drawing.Point(0, 4);
-			this.pictureBoxLegendTextFormat.Size = new System.Drawing.Size(24, 94);
+			this.pictureBoxLegendTextFormat.Size = new System.Drawing.Size(24, 96);
 			this.pictureBoxLegendTextFormat.VerticalText = "Legend Text Format";
 			this.pictureBoxLegendTextFormat.Click += new System.EventHandler(this.pictureBoxLegendTextFormat_Click);
 			// 
 			// pictureBoxLegendsBorder
 			// 
 			this.pictureBoxLegendsBorder.Name = "pictureBoxLegendsBorder";
-			this.pictureBoxLegendsBorder.Location = new System.Drawing.Point(0, 100);
-			this.pictureBoxLegendsBorder.Size = new System.Drawing.Size(24, 94);
+			this.pictureBoxLegendsBorder.Location = new System.Drawing.Point(24, 4);
+			this.pictureBoxLegendsBorder.Size = new System.Drawing.Size(24, 96);
 			this.pictureBoxLegendsBorder.VerticalText = "Legends Border";
 			this.pictureBoxLegendsBorder.Click += new System.EventHandler(this.pictureBoxLegendsBorder_Click);
 			// 
 			// pictureBoxLegendsLegend
 			// 
 			this.pictureBoxLegendsLegend.Name = "pictureBoxLegendsLegend";
-			this.pictureBoxLegendsLegend.Location = new System.Drawing.Point(0, 196);
-			this.pictureBoxLegendsLegend.Size = new System.Drawing.Size(24, 94);
+			this.pictureBoxLegendsLegend.Location = new System.Drawing.Point(0, 104);
+			this.pictureBoxLegendsLegend.Size = new System.Drawing.Size(24, 96);
 			this.pictureBoxLegendsLegend.VerticalText = "Legends Legend";
 			this.pictureBoxLegendsLegend.Click += new System.EventHandler(this.pictureBoxLegendsLegend_Click);
 			// 
 			// pictureBoxLegendsBackground
 			// 
 			this.pictureBoxLegendsBackground.Name = "pictureBoxLegendsBackground";
-			this.pictureBoxLegendsBackground.Location = new System.Drawing.Point(0, 292);
-			this.pictureBoxLegendsBackground.Size = new System.Drawing.Size(24, 94);
+			this.pictureBoxLegendsBackground.Location = new System.Drawing.Point(24, 104);
+			this.pictureBoxLegendsBackground.Size = new System.Drawing.Size(24, 96);
 			this.pictureBoxLegendsBackground.VerticalText = "Legends Background";
 			this.pictureBoxLegendsBackground.Click += new System.EventHandler(this.pictureBoxLegendsBackground_Click);
 			// 
@@ -2561,8 +2561,8 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelLegendsLegend.Controls.Add(this.panelLegendsNoOfColumnsBack);
 			this.panelLegendsLegend.Controls.Add(this.panelLegendsIconsTypeBack);
 			this.panelLegendsLegend.Name = "panelLegendsLegend";
-			this.panelLegendsLegend.Location = new System.Drawing.Point(25, 0);
-			this.panelLegendsLegend.Size = new System.Drawing.Size(305, 480);
+			this.panelLegendsLegend.Location = new System.Drawing.Point(49, 0);
+			this.panelLegendsLegend.Size = new System.Drawing.Size(291, 480);
 			// 
 			// panelLegendIconHeightBack
 			// 
@@ -2571,13 +2571,13 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelLegendIconHeightBack.Controls.Add(this.txtLegendIconHeight);
 			this.panelLegendIconHeightBack.Name = "panelLegendIconHeightBack";
 			this.panelLegendIconHeightBack.Location = new System.Drawing.Point(6, 8);
-			this.panelLegendIconHeightBack.Size = new System.Drawing.Size(291, 30);
+			this.panelLegendIconHeightBack.Size = new System.Drawing.Size(277, 30);
 			// 
 			// sliderIconHeight
 			// 
 			this.sliderIconHeight.Name = "sliderIconHeight";
 			this.sliderIconHeight.Location = new System.Drawing.Point(126, 2);
-			this.sliderIconHeight.Size = new System.Drawing.Size(104, 26);
+			this.sliderIconHeight.Size = new System.Drawing.Size(90, 26);
 			this.sliderIconHeight.Minimum = 1;
 			this.sliderIconHeight.Maximum = 40;
 			this.sliderIconHeight.TickStyle = System.Windows.Forms.TickStyle.None;
@@ -2594,8 +2594,8 @@ namespace SolvoTro.IxsaVex.Designer
 			// txtLegendIconHeight
 			// 
 			this.txtLegendIconHeight.Name = "txtLegendIconHeight";
-			this.txtLegendIconHeight.Location = new System.Drawing.Point(234, 4);
-			this.txtLegendIconHeight.Size = new System.Drawing.Size(46, 22);
+			this.txtLegendIconHeight.Location = new System.Drawing.Point(220, 4);
+			this.txtLegendIconHeight.Size = new System.Drawing.Size(40, 22);
 			this.txtLegendIconHeight.TextChanged += new System.EventHandler(this.txtLegendIconHeight_TextChanged);
 			// 
 			// panelLegendIconWidthBack
@@ -2605,13 +2605,13 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelLegendIconWidthBack.Controls.Add(this.txtLagendIconWidth);
 			this.panelLegendIconWidthBack.Name = "panelLegendIconWidthBack";
 			this.panelLegendIconWidthBack.Location = new System.Drawing.Point(6, 44);
-			this.panelLegendIconWidthBack.Size = new System.Drawing.Size(291, 30);
+			this.panelLegendIconWidthBack.Size = new System.Drawing.Size(277, 30);
 			// 
 			// sliderIconWidth
 			// 
 			this.sliderIconWidth.Name = "sliderIconWidth";
 			this.sliderIconWidth.Location = new System.Drawing.Point(126, 2);
-			this.sliderIconWidth.Size = new System.Drawing.Size(104, 26);
+			this.sliderIconWidth.Size = new System.Drawing.Size(90, 26);
 			this.sliderIconWidth.Minimum = 1;
 			this.sliderIconWidth.Maximum = 40;
 			this.sliderIconWidth.TickStyle = System.Windows.Forms.TickStyle.None;
@@ -2628,29 +2628,29 @@ namespace SolvoTro.IxsaVex.Designer
 			// txtLagendIconWidth
 			// 
 			this.txtLagendIconWidth.Name = "txtLagendIconWidth";
-			this.txtLagendIconWidth.Location = new System.Drawing.Point(234, 4);
-			this.txtLagendIconWidth.Size = new System.Drawing.Size(46, 22);
+			this.txtLagendIconWidth.Location = new System.Drawing.Point(220, 4);
+			this.txtLagendIconWidth.Size = new System.Drawing.Size(40, 22);
 			this.txtLagendIconWidth.TextChanged += new System.EventHandler(this.txtLagendIconWidth_TextChanged);
 			// 
 			// lbDataSeriesText
 			// 
 			this.lbDataSeriesText.Name = "lbDataSeriesText";
 			this.lbDataSeriesText.Location = new System.Drawing.Point(6, 80);
-			this.lbDataSeriesText.Size = new System.Drawing.Size(291, 84);
+			this.lbDataSeriesText.Size = new System.Drawing.Size(277, 84);
 			this.lbDataSeriesText.SelectedIndexChanged += new System.EventHandler(this.lbDataSeriesText_SelectedIndexChanged);
 			// 
 			// lblDataSeriesText
 			// 
 			this.lblDataSeriesText.Name = "lblDataSeriesText";
 			this.lblDataSeriesText.Location = new System.Drawing.Point(6, 170);
-			this.lblDataSeriesText.Size = new System.Drawing.Size(291, 18);
+			this.lblDataSeriesText.Size = new System.Drawing.Size(277, 18);
 			this.lblDataSeriesText.Text = "Data Series Text";
 			// 
 			// chkLegendAutoTextColor
 			// 
 			this.chkLegendAutoTextColor.Name = "chkLegendAutoTextColor";
 			this.chkLegendAutoTextColor.Location = new System.Drawing.Point(6, 194);
-			this.chkLegendAutoTextColor.Size = new System.Drawing.Size(291, 22);
+			this.chkLegendAutoTextColor.Size = new System.Drawing.Size(277, 22);
 			this.chkLegendAutoTextColor.Text = "Legend Auto Text Color";
 			this.chkLegendAutoTextColor.CheckedChanged += new System.EventHandler(this.chkLegendAutoTextColor_CheckedChanged);
 			// 
@@ -2658,7 +2658,7 @@ namespace SolvoTro.IxsaVex.Designer
 			// 
 			this.chkLegendHorizontalcheck.Name = "chkLegendHorizontalcheck";
 			this.chkLegendHorizontalcheck.Location = new System.Drawing.Point(6, 222);
-			this.chkLegendHorizontalcheck.Size = new System.Drawing.Size(291, 22);
+			this.chkLegendHorizontalcheck.Size = new System.Drawing.Size(277, 22);
 			this.chkLegendHorizontalcheck.Text = "Legend Horizontalcheck";
 			this.chkLegendHorizontalcheck.CheckStateChanged += new System.EventHandler(this.chkLegendHorizontalcheck_CheckStateChanged);
 			// 
@@ -2666,7 +2666,7 @@ namespace SolvoTro.IxsaVex.Designer
 			// 
 			this.chkLegendOnCheck.Name = "chkLegendOnCheck";
 			this.chkLegendOnCheck.Location = new System.Drawing.Point(6, 250);
-			this.chkLegendOnCheck.Size = new System.Drawing.Size(291, 22);
+			this.chkLegendOnCheck.Size = new System.Drawing.Size(277, 22);
 			this.chkLegendOnCheck.Text = "Legend On Check";
 			this.chkLegendOnCheck.CheckStateChanged += new System.EventHandler(this.chkLegendOnCheck_CheckStateChanged);
 			// 
@@ -2674,7 +2674,7 @@ namespace SolvoTro.IxsaVex.Designer
 			// 
 			this.txtDataSeriesText.Name = "txtDataSeriesText";
 			this.txtDataSeriesText.Location = new System.Drawing.Point(6, 278);
-			this.txtDataSeriesText.Size = new System.Drawing.Size(291, 22);
+			this.txtDataSeriesText.Size = new System.Drawing.Size(277, 22);
 			this.txtDataSeriesText.TextChanged += new System.EventHandler(this.txtDataSeriesText_TextChanged);
 			// 
 			// panelLegendsIconAlignmentBack
@@ -2683,13 +2683,14 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelLegendsIconAlignmentBack.Controls.Add(this.lblIconAlignment);
 			this.panelLegendsIconAlignmentBack.Name = "panelLegendsIconAlignmentBack";
 			this.panelLegendsIconAlignmentBack.Location = new System.Drawing.Point(6, 306);
-			this.panelLegendsIconAlignmentBack.Size = new System.Drawing.Size(291, 30);
+			this.panelLegendsIconAlignmentBack.Size = new System.Drawing.Size(277, 30);
 			// 
 			// cboIconAlignment
 			// 
 			this.cboIconAlignment.Name = "cboIconAlignment";
 			this.cboIconAlignment.Location = new System.Drawing.Point(126, 4);
 			this.cboIconAlignment.Size = new System.Drawing.Size(150, 22);
+			this.cboIconAlignment.Items.AddRange(new object[] { "LeftTop", "LeftCenter", "LeftBottom", "CenterTop", "CenterBottom", "RightTop", "RightCenter", "RightBottom" });
 			this.cboIconAlignment.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
 			this.cboIconAlignment.SelectedIndexChanged += new System.EventHandler(this.cboIconAlignment_SelectedIndexChanged);
 			// 
@@ -2706,7 +2707,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelLegendsNoOfColumnsBack.Controls.Add(this.lblNoOfColumns);
 			this.panelLegendsNoOfColumnsBack.Name = "panelLegendsNoOfColumnsBack";
 			this.panelLegendsNoOfColumnsBack.Location = new System.Drawing.Point(6, 342);
-			this.panelLegendsNoOfColumnsBack.Size = new System.Drawing.Size(291, 30);
+			this.panelLegendsNoOfColumnsBack.Size = new System.Drawing.Size(277, 30);
 			// 
 			// txtNoOfColumns
 			// 
@@ -2728,13 +2729,14 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelLegendsIconsTypeBack.Controls.Add(this.lblIconType);
 			this.panelLegendsIconsTypeBack.Name = "panelLegendsIconsTypeBack";
 			this.panelLegendsIconsTypeBack.Location = new System.Drawing.Point(6, 378);
-			this.panelLegendsIconsTypeBack.Size = new System.Drawing.Size(291, 30);
+			this.panelLegendsIconsTypeBack.Size = new System.Drawing.Size(277, 30);
 			// 
 			// cboIconType
 			// 
 			this.cboIconType.Name = "cboIconType";
 			this.cboIconType.Location = new System.Drawing.Point(126, 4);
 			this.cboIconType.Size = new System.Drawing.Size(150, 22);
+			this.cboIconType.Items.AddRange(new object[] { "IconsOn", "BoxesOn", "Off" });
 			this.cboIconType.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
 			this.cboIconType.SelectedIndexChanged += new System.EventHandler(this.cboIconType_SelectedIndexChanged);
 			// 
@@ -2748,27 +2750,27 @@ namespace SolvoTro.IxsaVex.Designer
 			// panelLegendBackground
 			// 
 			this.panelLegendBackground.Name = "panelLegendBackground";
-			this.panelLegendBackground.Location = new System.Drawing.Point(25, 0);
-			this.panelLegendBackground.Size = new System.Drawing.Size(305, 480);
+			this.panelLegendBackground.Location = new System.Drawing.Point(49, 0);
+			this.panelLegendBackground.Size = new System.Drawing.Size(291, 480);
 			// 
 			// panelLegendBorder
 			// 
 			this.panelLegendBorder.Name = "panelLegendBorder";
-			this.panelLegendBorder.Location = new System.Drawing.Point(25, 0);
-			this.panelLegendBorder.Size = new System.Drawing.Size(305, 480);
+			this.panelLegendBorder.Location = new System.Drawing.Point(49, 0);
+			this.panelLegendBorder.Size = new System.Drawing.Size(291, 480);
 			// 
 			// panelLegendTextFormat
 			// 
 			this.panelLegendTextFormat.Name = "panelLegendTextFormat";
-			this.panelLegendTextFormat.Location = new System.Drawing.Point(25, 0);
-			this.panelLegendTextFormat.Size = new System.Drawing.Size(305, 480);
+			this.panelLegendTextFormat.Location = new System.Drawing.Point(49, 0);
+			this.panelLegendTextFormat.Size = new System.Drawing.Size(291, 480);
 			// 
 			// panelGeneral
 			// 
 			this.panelGeneral.Controls.Add(this.panelGeneralTab);
 			this.panelGeneral.Name = "panelGeneral";
-			this.panelGeneral.Location = new System.Drawing.Point(40, 10);
-			this.panelGeneral.Size = new System.Drawing.Size(330, 480);
+			this.panelGeneral.Location = new System.Drawing.Point(56, 10);
+			this.panelGeneral.Size = new System.Drawing.Size(340, 480);
 			// 
 			// panelGeneralTab
 			// 
@@ -2782,7 +2784,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelGeneralTab.Controls.Add(this.panelGenQuickLayout);
 			this.panelGeneralTab.Name = "panelGeneralTab";
 			this.panelGeneralTab.Location = new System.Drawing.Point(0, 0);
-			this.panelGeneralTab.Size = new System.Drawing.Size(330, 480);
+			this.panelGeneralTab.Size = new System.Drawing.Size(340, 480);
 			// 
 			// panelTemplates
 			// 
@@ -2790,7 +2792,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelTemplates.Controls.Add(this.labelTemplates);
 			this.panelTemplates.Name = "panelTemplates";
 			this.panelTemplates.Location = new System.Drawing.Point(6, 8);
-			this.panelTemplates.Size = new System.Drawing.Size(316, 30);
+			this.panelTemplates.Size = new System.Drawing.Size(326, 30);
 			// 
 			// cboTemplates
 			// 
@@ -2813,7 +2815,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelGenChartType.Controls.Add(this.labelChartType);
 			this.panelGenChartType.Name = "panelGenChartType";
 			this.panelGenChartType.Location = new System.Drawing.Point(6, 44);
-			this.panelGenChartType.Size = new System.Drawing.Size(316, 30);
+			this.panelGenChartType.Size = new System.Drawing.Size(326, 30);
 			// 
 			// cboChartType
 			// 
@@ -2835,7 +2837,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelGenChartTitle.Controls.Add(this.lblChartTitle);
 			this.panelGenChartTitle.Name = "panelGenChartTitle";
 			this.panelGenChartTitle.Location = new System.Drawing.Point(6, 80);
-			this.panelGenChartTitle.Size = new System.Drawing.Size(316, 30);
+			this.panelGenChartTitle.Size = new System.Drawing.Size(326, 30);
 			// 
 			// txtChartTitle
 			// 
@@ -2857,7 +2859,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelGenLeftTitle.Controls.Add(this.lblLeftTitle);
 			this.panelGenLeftTitle.Name = "panelGenLeftTitle";
 			this.panelGenLeftTitle.Location = new System.Drawing.Point(6, 116);
-			this.panelGenLeftTitle.Size = new System.Drawing.Size(316, 30);
+			this.panelGenLeftTitle.Size = new System.Drawing.Size(326, 30);
 			// 
 			// txtLeftTitle
 			// 
@@ -2879,7 +2881,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelGenBottomTitle.Controls.Add(this.lblBottomTitle);
 			this.panelGenBottomTitle.Name = "panelGenBottomTitle";
 			this.panelGenBottomTitle.Location = new System.Drawing.Point(6, 152);
-			this.panelGenBottomTitle.Size = new System.Drawing.Size(316, 30);
+			this.panelGenBottomTitle.Size = new System.Drawing.Size(326, 30);
 			// 
 			// txtBottomTitle
 			// 
@@ -2902,7 +2904,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelGenLegend.Controls.Add(this.chkLegendOn);
 			this.panelGenLegend.Name = "panelGenLegend";
 			this.panelGenLegend.Location = new System.Drawing.Point(6, 188);
-			this.panelGenLegend.Size = new System.Drawing.Size(316, 30);
+			this.panelGenLegend.Size = new System.Drawing.Size(326, 30);
 			// 
 			// chkLegendHorizontal
 			// 
@@ -2933,7 +2935,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelGenColor.Controls.Add(this.lblColors);
 			this.panelGenColor.Name = "panelGenColor";
 			this.panelGenColor.Location = new System.Drawing.Point(6, 224);
-			this.panelGenColor.Size = new System.Drawing.Size(316, 30);
+			this.panelGenColor.Size = new System.Drawing.Size(326, 30);
 			// 
 			// cboColors
 			// 
@@ -2956,7 +2958,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelGenQuickLayout.Controls.Add(this.lblQuickLayout);
 			this.panelGenQuickLayout.Name = "panelGenQuickLayout";
 			this.panelGenQuickLayout.Location = new System.Drawing.Point(6, 260);
-			this.panelGenQuickLayout.Size = new System.Drawing.Size(316, 30);
+			this.panelGenQuickLayout.Size = new System.Drawing.Size(326, 30);
 			// 
 			// cboQuickLayout
 			// 
@@ -2980,21 +2982,21 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelBackground.Controls.Add(this.panelBackgroundPageBorder);
 			this.panelBackground.Controls.Add(this.panelBackgroundPageBackground);
 			this.panelBackground.Name = "panelBackground";
-			this.panelBackground.Location = new System.Drawing.Point(40, 10);
-			this.panelBackground.Size = new System.Drawing.Size(330, 480);
+			this.panelBackground.Location = new System.Drawing.Point(56, 10);
+			this.panelBackground.Size = new System.Drawing.Size(340, 480);
 			// 
 			// panelBackgroundAxisBackground
 			// 
 			this.panelBackgroundAxisBackground.Controls.Add(this.checkBoxAxisBackground);
 			this.panelBackgroundAxisBackground.Name = "panelBackgroundAxisBackground";
 			this.panelBackgroundAxisBackground.Location = new System.Drawing.Point(0, 0);
-			this.panelBackgroundAxisBackground.Size = new System.Drawing.Size(330, 480);
+			this.panelBackgroundAxisBackground.Size = new System.Drawing.Size(340, 480);
 			// 
 			// checkBoxAxisBackground
 			// 
 			this.checkBoxAxisBackground.Name = "checkBoxAxisBackground";
 			this.checkBoxAxisBackground.Location = new System.Drawing.Point(6, 8);
-			this.checkBoxAxisBackground.Size = new System.Drawing.Size(316, 22);
+			this.checkBoxAxisBackground.Size = new System.Drawing.Size(326, 22);
 			this.checkBoxAxisBackground.Text = "Axis Background";
 			this.checkBoxAxisBackground.CheckStateChanged += new System.EventHandler(this.checkBoxAxisBackground_CheckStateChanged);
 			// 
@@ -3002,25 +3004,25 @@ namespace SolvoTro.IxsaVex.Designer
 			// 
 			this.panelBackgroundGridBackground.Name = "panelBackgroundGridBackground";
 			this.panelBackgroundGridBackground.Location = new System.Drawing.Point(0, 0);
-			this.panelBackgroundGridBackground.Size = new System.Drawing.Size(330, 480);
+			this.panelBackgroundGridBackground.Size = new System.Drawing.Size(340, 480);
 			// 
 			// panelBackgroundGridBorder
 			// 
 			this.panelBackgroundGridBorder.Name = "panelBackgroundGridBorder";
 			this.panelBackgroundGridBorder.Location = new System.Drawing.Point(0, 0);
-			this.panelBackgroundGridBorder.Size = new System.Drawing.Size(330, 480);
+			this.panelBackgroundGridBorder.Size = new System.Drawing.Size(340, 480);
 			// 
 			// panelBackgroundPageBorder
 			// 
 			this.panelBackgroundPageBorder.Name = "panelBackgroundPageBorder";
 			this.panelBackgroundPageBorder.Location = new System.Drawing.Point(0, 0);
-			this.panelBackgroundPageBorder.Size = new System.Drawing.Size(330, 480);
+			this.panelBackgroundPageBorder.Size = new System.Drawing.Size(340, 480);
 			// 
 			// panelBackgroundPageBackground
 			// 
 			this.panelBackgroundPageBackground.Name = "panelBackgroundPageBackground";
 			this.panelBackgroundPageBackground.Location = new System.Drawing.Point(0, 0);
-			this.panelBackgroundPageBackground.Size = new System.Drawing.Size(330, 480);
+			this.panelBackgroundPageBackground.Size = new System.Drawing.Size(340, 480);
 			// 
 			// panelStatisticsTab
 			// 
@@ -3031,54 +3033,54 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelStatisticsTab.Controls.Add(this.pictureBoxErrorBarX);
 			this.panelStatisticsTab.Controls.Add(this.pictureBoxMean);
 			this.panelStatisticsTab.Name = "panelStatisticsTab";
-			this.panelStatisticsTab.Location = new System.Drawing.Point(17, 22);
-			this.panelStatisticsTab.Size = new System.Drawing.Size(24, 458);
+			this.panelStatisticsTab.Location = new System.Drawing.Point(9, 22);
+			this.panelStatisticsTab.Size = new System.Drawing.Size(48, 458);
 			// 
 			// pictureBoxStandardDeviation
 			// 
 			this.pictureBoxStandardDeviation.Name = "pictureBoxStandardDeviation";
 			this.pictureBoxStandardDeviation.Location = new System.Drawing.Point(0, 4);
-			this.pictureBoxStandardDeviation.Size = new System.Drawing.Size(23, 73);
+			this.pictureBoxStandardDeviation.Size = new System.Drawing.Size(24, 96);
 			this.pictureBoxStandardDeviation.VerticalText = "Standard Deviation";
 			this.pictureBoxStandardDeviation.Click += new System.EventHandler(this.pictureBoxStandardDeviation_Click);
 			// 
 			// pictureBoxMinMax
 			// 
 			this.pictureBoxMinMax.Name = "pictureBoxMinMax";
-			this.pictureBoxMinMax.Location = new System.Drawing.Point(0, 79);
-			this.pictureBoxMinMax.Size = new System.Drawing.Size(23, 73);
+			this.pictureBoxMinMax.Location = new System.Drawing.Point(24, 4);
+			this.pictureBoxMinMax.Size = new System.Drawing.Size(24, 96);
 			this.pictureBoxMinMax.VerticalText = "Min Max";
 			this.pictureBoxMinMax.Click += new System.EventHandler(this.pictureBoxMinMax_Click);
 			// 
 			// pictureBoxMAT
 			// 
 			this.pictureBoxMAT.Name = "pictureBoxMAT";
-			this.pictureBoxMAT.Location = new System.Drawing.Point(0, 154);
-			this.pictureBoxMAT.Size = new System.Drawing.Size(23, 73);
+			this.pictureBoxMAT.Location = new System.Drawing.Point(0, 104);
+			this.pictureBoxMAT.Size = new System.Drawing.Size(24, 96);
 			this.pictureBoxMAT.VerticalText = "Moving Average";
 			this.pictureBoxMAT.Click += new System.EventHandler(this.pictureBoxMAT_Click);
 			// 
 			// pictureBoxErrorBarY
 			// 
 			this.pictureBoxErrorBarY.Name = "pictureBoxErrorBarY";
-			this.pictureBoxErrorBarY.Location = new System.Drawing.Point(0, 229);
-			this.pictureBoxErrorBarY.Size = new System.Drawing.Size(23, 73);
+			this.pictureBoxErrorBarY.Location = new System.Drawing.Point(24, 104);
+			this.pictureBoxErrorBarY.Size = new System.Drawing.Size(24, 96);
 			this.pictureBoxErrorBarY.VerticalText = "Error Bar Y";
 			this.pictureBoxErrorBarY.Click += new System.EventHandler(this.pictureBoxErrorBarY_Click);
 			// 
 			// pictureBoxErrorBarX
 			// 
 			this.pictureBoxErrorBarX.Name = "pictureBoxErrorBarX";
-			this.pictureBoxErrorBarX.Location = new System.Drawing.Point(0, 304);
-			this.pictureBoxErrorBarX.Size = new System.Drawing.Size(23, 73);
+			this.pictureBoxErrorBarX.Location = new System.Drawing.Point(0, 204);
+			this.pictureBoxErrorBarX.Size = new System.Drawing.Size(24, 96);
 			this.pictureBoxErrorBarX.VerticalText = "Error Bar X";
 			this.pictureBoxErrorBarX.Click += new System.EventHandler(this.pictureBoxErrorBarX_Click);
 			// 
 			// pictureBoxMean
 			// 
 			this.pictureBoxMean.Name = "pictureBoxMean";
-			this.pictureBoxMean.Location = new System.Drawing.Point(0, 379);
-			this.pictureBoxMean.Size = new System.Drawing.Size(23, 73);
+			this.pictureBoxMean.Location = new System.Drawing.Point(24, 204);
+			this.pictureBoxMean.Size = new System.Drawing.Size(24, 96);
 			this.pictureBoxMean.VerticalText = "Mean";
 			this.pictureBoxMean.Click += new System.EventHandler(this.pictureBoxMean_Click);
 			// 
@@ -3086,8 +3088,8 @@ namespace SolvoTro.IxsaVex.Designer
 			// 
 			this.panel3D.Controls.Add(this.panel3DTab);
 			this.panel3D.Name = "panel3D";
-			this.panel3D.Location = new System.Drawing.Point(40, 10);
-			this.panel3D.Size = new System.Drawing.Size(330, 480);
+			this.panel3D.Location = new System.Drawing.Point(56, 10);
+			this.panel3D.Size = new System.Drawing.Size(340, 480);
 			// 
 			// panel3DTab
 			// 
@@ -3099,7 +3101,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panel3DTab.Controls.Add(this.panelWallThicknessBack);
 			this.panel3DTab.Name = "panel3DTab";
 			this.panel3DTab.Location = new System.Drawing.Point(0, 0);
-			this.panel3DTab.Size = new System.Drawing.Size(330, 480);
+			this.panel3DTab.Size = new System.Drawing.Size(340, 480);
 			// 
 			// panelCageOutlineColor
 			// 
@@ -3108,7 +3110,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelCageOutlineColor.Controls.Add(this.chk3DCage);
 			this.panelCageOutlineColor.Name = "panelCageOutlineColor";
 			this.panelCageOutlineColor.Location = new System.Drawing.Point(6, 8);
-			this.panelCageOutlineColor.Size = new System.Drawing.Size(316, 30);
+			this.panelCageOutlineColor.Size = new System.Drawing.Size(326, 30);
 			// 
 			// colorPickerCageOutlineColor
 			// 
@@ -3129,7 +3131,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.chk3DCage.Name = "chk3DCage";
 			this.chk3DCage.Location = new System.Drawing.Point(190, 4);
 			this.chk3DCage.Size = new System.Drawing.Size(110, 22);
-			this.chk3DCage.Text = "Chk 3DC age";
+			this.chk3DCage.Text = "Chk 3D Cage";
 			this.chk3DCage.CheckStateChanged += new System.EventHandler(this.chk3DCage_CheckStateChanged);
 			// 
 			// panelXAxisRotationBack
@@ -3139,13 +3141,13 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelXAxisRotationBack.Controls.Add(this.sliderXAxisRotation);
 			this.panelXAxisRotationBack.Name = "panelXAxisRotationBack";
 			this.panelXAxisRotationBack.Location = new System.Drawing.Point(6, 44);
-			this.panelXAxisRotationBack.Size = new System.Drawing.Size(316, 30);
+			this.panelXAxisRotationBack.Size = new System.Drawing.Size(326, 30);
 			// 
 			// txtXAxisRotation
 			// 
 			this.txtXAxisRotation.Name = "txtXAxisRotation";
 			this.txtXAxisRotation.Location = new System.Drawing.Point(126, 4);
-			this.txtXAxisRotation.Size = new System.Drawing.Size(46, 22);
+			this.txtXAxisRotation.Size = new System.Drawing.Size(40, 22);
 			this.txtXAxisRotation.TextChanged += new System.EventHandler(this.txtXAxisRotation_TextChanged);
 			// 
 			// lblXAxisRotation
@@ -3158,8 +3160,8 @@ namespace SolvoTro.IxsaVex.Designer
 			// sliderXAxisRotation
 			// 
 			this.sliderXAxisRotation.Name = "sliderXAxisRotation";
-			this.sliderXAxisRotation.Location = new System.Drawing.Point(176, 2);
-			this.sliderXAxisRotation.Size = new System.Drawing.Size(104, 26);
+			this.sliderXAxisRotation.Location = new System.Drawing.Point(170, 2);
+			this.sliderXAxisRotation.Size = new System.Drawing.Size(90, 26);
 			this.sliderXAxisRotation.Minimum = 0;
 			this.sliderXAxisRotation.Maximum = 359;
 			this.sliderXAxisRotation.TickStyle = System.Windows.Forms.TickStyle.None;
@@ -3173,7 +3175,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelYAxisRotationBack.Controls.Add(this.txtYAxisRotation);
 			this.panelYAxisRotationBack.Name = "panelYAxisRotationBack";
 			this.panelYAxisRotationBack.Location = new System.Drawing.Point(6, 80);
-			this.panelYAxisRotationBack.Size = new System.Drawing.Size(316, 30);
+			this.panelYAxisRotationBack.Size = new System.Drawing.Size(326, 30);
 			// 
 			// lblYAxisRotation
 			// 
@@ -3186,7 +3188,7 @@ namespace SolvoTro.IxsaVex.Designer
 			// 
 			this.sliderYAxisRotation.Name = "sliderYAxisRotation";
 			this.sliderYAxisRotation.Location = new System.Drawing.Point(126, 2);
-			this.sliderYAxisRotation.Size = new System.Drawing.Size(104, 26);
+			this.sliderYAxisRotation.Size = new System.Drawing.Size(90, 26);
 			this.sliderYAxisRotation.Minimum = 0;
 			this.sliderYAxisRotation.Maximum = 359;
 			this.sliderYAxisRotation.TickStyle = System.Windows.Forms.TickStyle.None;
@@ -3196,8 +3198,8 @@ namespace SolvoTro.IxsaVex.Designer
 			// txtYAxisRotation
 			// 
 			this.txtYAxisRotation.Name = "txtYAxisRotation";
-			this.txtYAxisRotation.Location = new System.Drawing.Point(234, 4);
-			this.txtYAxisRotation.Size = new System.Drawing.Size(46, 22);
+			this.txtYAxisRotation.Location = new System.Drawing.Point(220, 4);
+			this.txtYAxisRotation.Size = new System.Drawing.Size(40, 22);
 			this.txtYAxisRotation.TextChanged += new System.EventHandler(this.txtYAxisRotation_TextChanged);
 			// 
 			// panelZAxisRotationBack
@@ -3207,13 +3209,13 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelZAxisRotationBack.Controls.Add(this.lblZAxisRotation);
 			this.panelZAxisRotationBack.Name = "panelZAxisRotationBack";
 			this.panelZAxisRotationBack.Location = new System.Drawing.Point(6, 116);
-			this.panelZAxisRotationBack.Size = new System.Drawing.Size(316, 30);
+			this.panelZAxisRotationBack.Size = new System.Drawing.Size(326, 30);
 			// 
 			// sliderZAxisRotation
 			// 
 			this.sliderZAxisRotation.Name = "sliderZAxisRotation";
 			this.sliderZAxisRotation.Location = new System.Drawing.Point(126, 2);
-			this.sliderZAxisRotation.Size = new System.Drawing.Size(104, 26);
+			this.sliderZAxisRotation.Size = new System.Drawing.Size(90, 26);
 			this.sliderZAxisRotation.Minimum = 0;
 			this.sliderZAxisRotation.Maximum = 359;
 			this.sliderZAxisRotation.TickStyle = System.Windows.Forms.TickStyle.None;
@@ -3223,8 +3225,8 @@ namespace SolvoTro.IxsaVex.Designer
 			// txtZAxisRotation
 			// 
 			this.txtZAxisRotation.Name = "txtZAxisRotation";
-			this.txtZAxisRotation.Location = new System.Drawing.Point(234, 4);
-			this.txtZAxisRotation.Size = new System.Drawing.Size(46, 22);
+			this.txtZAxisRotation.Location = new System.Drawing.Point(220, 4);
+			this.txtZAxisRotation.Size = new System.Drawing.Size(40, 22);
 			this.txtZAxisRotation.TextChanged += new System.EventHandler(this.txtZAxisRotation_TextChanged);
 			// 
 			// lblZAxisRotation
@@ -3240,7 +3242,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelProjectionTypeBack.Controls.Add(this.lblProjectionType);
 			this.panelProjectionTypeBack.Name = "panelProjectionTypeBack";
 			this.panelProjectionTypeBack.Location = new System.Drawing.Point(6, 152);
-			this.panelProjectionTypeBack.Size = new System.Drawing.Size(316, 30);
+			this.panelProjectionTypeBack.Size = new System.Drawing.Size(326, 30);
 			// 
 			// cboProjectionType
 			// 
@@ -3264,20 +3266,20 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelWallThicknessBack.Controls.Add(this.lblWallThickness);
 			this.panelWallThicknessBack.Name = "panelWallThicknessBack";
 			this.panelWallThicknessBack.Location = new System.Drawing.Point(6, 188);
-			this.panelWallThicknessBack.Size = new System.Drawing.Size(316, 30);
+			this.panelWallThicknessBack.Size = new System.Drawing.Size(326, 30);
 			// 
 			// txtWallThickness
 			// 
 			this.txtWallThickness.Name = "txtWallThickness";
 			this.txtWallThickness.Location = new System.Drawing.Point(126, 4);
-			this.txtWallThickness.Size = new System.Drawing.Size(46, 22);
+			this.txtWallThickness.Size = new System.Drawing.Size(40, 22);
 			this.txtWallThickness.TextChanged += new System.EventHandler(this.txtWallThickness_TextChanged);
 			// 
 			// sliderWallThickness
 			// 
 			this.sliderWallThickness.Name = "sliderWallThickness";
-			this.sliderWallThickness.Location = new System.Drawing.Point(176, 2);
-			this.sliderWallThickness.Size = new System.Drawing.Size(104, 26);
+			this.sliderWallThickness.Location = new System.Drawing.Point(170, 2);
+			this.sliderWallThickness.Size = new System.Drawing.Size(90, 26);
 			this.sliderWallThickness.Minimum = 0;
 			this.sliderWallThickness.Maximum = 40;
 			this.sliderWallThickness.TickStyle = System.Windows.Forms.TickStyle.None;
@@ -3300,8 +3302,8 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelStatistics.Controls.Add(this.panelStatisticsErrorBarY);
 			this.panelStatistics.Controls.Add(this.panelStatisticsMinMax);
 			this.panelStatistics.Name = "panelStatistics";
-			this.panelStatistics.Location = new System.Drawing.Point(40, 10);
-			this.panelStatistics.Size = new System.Drawing.Size(330, 480);
+			this.panelStatistics.Location = new System.Drawing.Point(56, 10);
+			this.panelStatistics.Size = new System.Drawing.Size(340, 480);
 			// 
 			// panelStatisticsMovingAverageTrend
 			// 
@@ -3314,13 +3316,13 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelStatisticsMovingAverageTrend.Controls.Add(this.panelMATPointToAvg);
 			this.panelStatisticsMovingAverageTrend.Name = "panelStatisticsMovingAverageTrend";
 			this.panelStatisticsMovingAverageTrend.Location = new System.Drawing.Point(0, 0);
-			this.panelStatisticsMovingAverageTrend.Size = new System.Drawing.Size(330, 480);
+			this.panelStatisticsMovingAverageTrend.Size = new System.Drawing.Size(340, 480);
 			// 
 			// chkMATOn
 			// 
 			this.chkMATOn.Name = "chkMATOn";
 			this.chkMATOn.Location = new System.Drawing.Point(6, 8);
-			this.chkMATOn.Size = new System.Drawing.Size(316, 22);
+			this.chkMATOn.Size = new System.Drawing.Size(326, 22);
 			this.chkMATOn.Text = "Moving Average On";
 			this.chkMATOn.CheckStateChanged += new System.EventHandler(this.chkMATOn_CheckStateChanged);
 			// 
@@ -3330,7 +3332,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelMATSeriesBack.Controls.Add(this.labelMATSeries);
 			this.panelMATSeriesBack.Name = "panelMATSeriesBack";
 			this.panelMATSeriesBack.Location = new System.Drawing.Point(6, 36);
-			this.panelMATSeriesBack.Size = new System.Drawing.Size(316, 30);
+			this.panelMATSeriesBack.Size = new System.Drawing.Size(326, 30);
 			// 
 			// cboMATSeries
 			// 
@@ -3345,7 +3347,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelMATSeries.Name = "labelMATSeries";
 			this.labelMATSeries.Location = new System.Drawing.Point(4, 7);
 			this.labelMATSeries.Size = new System.Drawing.Size(118, 18);
-			this.labelMATSeries.Text = "Moving Average Series";
+			this.labelMATSeries.Text = "Series";
 			// 
 			// panelMATLineColorBack
 			// 
@@ -3353,7 +3355,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelMATLineColorBack.Controls.Add(this.labelMATLineColor);
 			this.panelMATLineColorBack.Name = "panelMATLineColorBack";
 			this.panelMATLineColorBack.Location = new System.Drawing.Point(6, 72);
-			this.panelMATLineColorBack.Size = new System.Drawing.Size(316, 30);
+			this.panelMATLineColorBack.Size = new System.Drawing.Size(326, 30);
 			// 
 			// colorPickerMATLineColor
 			// 
@@ -3367,7 +3369,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelMATLineColor.Name = "labelMATLineColor";
 			this.labelMATLineColor.Location = new System.Drawing.Point(4, 7);
 			this.labelMATLineColor.Size = new System.Drawing.Size(118, 18);
-			this.labelMATLineColor.Text = "Moving Average Line Color";
+			this.labelMATLineColor.Text = "Line Color";
 			// 
 			// panelMATLineDashStyle
 			// 
@@ -3375,7 +3377,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelMATLineDashStyle.Controls.Add(this.labelMATLineDashStyle);
 			this.panelMATLineDashStyle.Name = "panelMATLineDashStyle";
 			this.panelMATLineDashStyle.Location = new System.Drawing.Point(6, 108);
-			this.panelMATLineDashStyle.Size = new System.Drawing.Size(316, 30);
+			this.panelMATLineDashStyle.Size = new System.Drawing.Size(326, 30);
 			// 
 			// cboMATLineDashStyle
 			// 
@@ -3390,7 +3392,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelMATLineDashStyle.Name = "labelMATLineDashStyle";
 			this.labelMATLineDashStyle.Location = new System.Drawing.Point(4, 7);
 			this.labelMATLineDashStyle.Size = new System.Drawing.Size(118, 18);
-			this.labelMATLineDashStyle.Text = "Moving Average Line Dash Style";
+			this.labelMATLineDashStyle.Text = "Line Dash Style";
 			// 
 			// panelMATLineThicknessBack
 			// 
@@ -3399,13 +3401,13 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelMATLineThicknessBack.Controls.Add(this.labelMATLineThickness);
 			this.panelMATLineThicknessBack.Name = "panelMATLineThicknessBack";
 			this.panelMATLineThicknessBack.Location = new System.Drawing.Point(6, 144);
-			this.panelMATLineThicknessBack.Size = new System.Drawing.Size(316, 30);
+			this.panelMATLineThicknessBack.Size = new System.Drawing.Size(326, 30);
 			// 
 			// sliderMATLineThickness
 			// 
 			this.sliderMATLineThickness.Name = "sliderMATLineThickness";
 			this.sliderMATLineThickness.Location = new System.Drawing.Point(126, 2);
-			this.sliderMATLineThickness.Size = new System.Drawing.Size(104, 26);
+			this.sliderMATLineThickness.Size = new System.Drawing.Size(90, 26);
 			this.sliderMATLineThickness.Minimum = 1;
 			this.sliderMATLineThickness.Maximum = 40;
 			this.sliderMATLineThickness.TickStyle = System.Windows.Forms.TickStyle.None;
@@ -3415,8 +3417,8 @@ namespace SolvoTro.IxsaVex.Designer
 			// txtMATLineThickness
 			// 
 			this.txtMATLineThickness.Name = "txtMATLineThickness";
-			this.txtMATLineThickness.Location = new System.Drawing.Point(234, 4);
-			this.txtMATLineThickness.Size = new System.Drawing.Size(46, 22);
+			this.txtMATLineThickness.Location = new System.Drawing.Point(220, 4);
+			this.txtMATLineThickness.Size = new System.Drawing.Size(40, 22);
 			this.txtMATLineThickness.MouseLeave += new System.EventHandler(this.txtMATLineThickness_MouseLeave);
 			// 
 			// labelMATLineThickness
@@ -3424,7 +3426,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelMATLineThickness.Name = "labelMATLineThickness";
 			this.labelMATLineThickness.Location = new System.Drawing.Point(4, 7);
 			this.labelMATLineThickness.Size = new System.Drawing.Size(118, 18);
-			this.labelMATLineThickness.Text = "Moving Average Line Thickness";
+			this.labelMATLineThickness.Text = "Line Thickness";
 			// 
 			// panelMATTransparencyBack
 			// 
@@ -3433,20 +3435,20 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelMATTransparencyBack.Controls.Add(this.txtMATTransparency);
 			this.panelMATTransparencyBack.Name = "panelMATTransparencyBack";
 			this.panelMATTransparencyBack.Location = new System.Drawing.Point(6, 180);
-			this.panelMATTransparencyBack.Size = new System.Drawing.Size(316, 30);
+			this.panelMATTransparencyBack.Size = new System.Drawing.Size(326, 30);
 			// 
 			// labelMATTransparency
 			// 
 			this.labelMATTransparency.Name = "labelMATTransparency";
 			this.labelMATTransparency.Location = new System.Drawing.Point(4, 7);
 			this.labelMATTransparency.Size = new System.Drawing.Size(118, 18);
-			this.labelMATTransparency.Text = "Moving Average Transparency";
+			this.labelMATTransparency.Text = "Transparency";
 			// 
 			// sliderMATTransparency
 			// 
 			this.sliderMATTransparency.Name = "sliderMATTransparency";
 			this.sliderMATTransparency.Location = new System.Drawing.Point(126, 2);
-			this.sliderMATTransparency.Size = new System.Drawing.Size(104, 26);
+			this.sliderMATTransparency.Size = new System.Drawing.Size(90, 26);
 			this.sliderMATTransparency.Minimum = 0;
 			this.sliderMATTransparency.Maximum = 100;
 			this.sliderMATTransparency.TickStyle = System.Windows.Forms.TickStyle.None;
@@ -3456,8 +3458,8 @@ namespace SolvoTro.IxsaVex.Designer
 			// txtMATTransparency
 			// 
 			this.txtMATTransparency.Name = "txtMATTransparency";
-			this.txtMATTransparency.Location = new System.Drawing.Point(234, 4);
-			this.txtMATTransparency.Size = new System.Drawing.Size(46, 22);
+			this.txtMATTransparency.Location = new System.Drawing.Point(220, 4);
+			this.txtMATTransparency.Size = new System.Drawing.Size(40, 22);
 			this.txtMATTransparency.MouseLeave += new System.EventHandler(this.txtMATTransparency_MouseLeave);
 			// 
 			// panelMATPointToAvg
@@ -3466,7 +3468,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelMATPointToAvg.Controls.Add(this.labelMATPointToAvg);
 			this.panelMATPointToAvg.Name = "panelMATPointToAvg";
 			this.panelMATPointToAvg.Location = new System.Drawing.Point(6, 216);
-			this.panelMATPointToAvg.Size = new System.Drawing.Size(316, 30);
+			this.panelMATPointToAvg.Size = new System.Drawing.Size(326, 30);
 			// 
 			// txtMATPointToAvg
 			// 
@@ -3480,7 +3482,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelMATPointToAvg.Name = "labelMATPointToAvg";
 			this.labelMATPointToAvg.Location = new System.Drawing.Point(4, 7);
 			this.labelMATPointToAvg.Size = new System.Drawing.Size(118, 18);
-			this.labelMATPointToAvg.Text = "Moving Average Point To Avg";
+			this.labelMATPointToAvg.Text = "Point To Avg";
 			// 
 			// panelStatisticsStandardDeviation
 			// 
@@ -3493,13 +3495,13 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelStatisticsStandardDeviation.Controls.Add(this.panelStandardDeviationNoOfDeviationBack);
 			this.panelStatisticsStandardDeviation.Name = "panelStatisticsStandardDeviation";
 			this.panelStatisticsStandardDeviation.Location = new System.Drawing.Point(0, 0);
-			this.panelStatisticsStandardDeviation.Size = new System.Drawing.Size(330, 480);
+			this.panelStatisticsStandardDeviation.Size = new System.Drawing.Size(340, 480);
 			// 
 			// chkStandardDeviationOn
 			// 
 			this.chkStandardDeviationOn.Name = "chkStandardDeviationOn";
 			this.chkStandardDeviationOn.Location = new System.Drawing.Point(6, 8);
-			this.chkStandardDeviationOn.Size = new System.Drawing.Size(316, 22);
+			this.chkStandardDeviationOn.Size = new System.Drawing.Size(326, 22);
 			this.chkStandardDeviationOn.Text = "Standard Deviation On";
 			this.chkStandardDeviationOn.CheckStateChanged += new System.EventHandler(this.chkStandardDeviationOn_CheckStateChanged);
 			// 
@@ -3509,7 +3511,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelStandardDeviationSeriesBack.Controls.Add(this.labelStandardDeviationSeries);
 			this.panelStandardDeviationSeriesBack.Name = "panelStandardDeviationSeriesBack";
 			this.panelStandardDeviationSeriesBack.Location = new System.Drawing.Point(6, 36);
-			this.panelStandardDeviationSeriesBack.Size = new System.Drawing.Size(316, 30);
+			this.panelStandardDeviationSeriesBack.Size = new System.Drawing.Size(326, 30);
 			// 
 			// cboStandardDeviationSeries
 			// 
@@ -3524,7 +3526,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelStandardDeviationSeries.Name = "labelStandardDeviationSeries";
 			this.labelStandardDeviationSeries.Location = new System.Drawing.Point(4, 7);
 			this.labelStandardDeviationSeries.Size = new System.Drawing.Size(118, 18);
-			this.labelStandardDeviationSeries.Text = "Standard Deviation Series";
+			this.labelStandardDeviationSeries.Text = "Series";
 			// 
 			// panelStandardDeviationLineColorBack
 			// 
@@ -3532,7 +3534,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelStandardDeviationLineColorBack.Controls.Add(this.labelStandardDeviationLineColor);
 			this.panelStandardDeviationLineColorBack.Name = "panelStandardDeviationLineColorBack";
 			this.panelStandardDeviationLineColorBack.Location = new System.Drawing.Point(6, 72);
-			this.panelStandardDeviationLineColorBack.Size = new System.Drawing.Size(316, 30);
+			this.panelStandardDeviationLineColorBack.Size = new System.Drawing.Size(326, 30);
 			// 
 			// colorPickerStandardDeviationLineColor
 			// 
@@ -3546,7 +3548,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelStandardDeviationLineColor.Name = "labelStandardDeviationLineColor";
 			this.labelStandardDeviationLineColor.Location = new System.Drawing.Point(4, 7);
 			this.labelStandardDeviationLineColor.Size = new System.Drawing.Size(118, 18);
-			this.labelStandardDeviationLineColor.Text = "Standard Deviation Line Color";
+			this.labelStandardDeviationLineColor.Text = "Line Color";
 			// 
 			// panelStandardDeviationLineDashStyleBack
 			// 
@@ -3554,7 +3556,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelStandardDeviationLineDashStyleBack.Controls.Add(this.labelStandardDeviationLineDashStyle);
 			this.panelStandardDeviationLineDashStyleBack.Name = "panelStandardDeviationLineDashStyleBack";
 			this.panelStandardDeviationLineDashStyleBack.Location = new System.Drawing.Point(6, 108);
-			this.panelStandardDeviationLineDashStyleBack.Size = new System.Drawing.Size(316, 30);
+			this.panelStandardDeviationLineDashStyleBack.Size = new System.Drawing.Size(326, 30);
 			// 
 			// cboStandardDeviationLineDashStyle
 			// 
@@ -3569,7 +3571,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelStandardDeviationLineDashStyle.Name = "labelStandardDeviationLineDashStyle";
 			this.labelStandardDeviationLineDashStyle.Location = new System.Drawing.Point(4, 7);
 			this.labelStandardDeviationLineDashStyle.Size = new System.Drawing.Size(118, 18);
-			this.labelStandardDeviationLineDashStyle.Text = "Standard Deviation Line Dash Style";
+			this.labelStandardDeviationLineDashStyle.Text = "Line Dash Style";
 			// 
 			// panelStandardDeviationLinethicknessBack
 			// 
@@ -3578,13 +3580,13 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelStandardDeviationLinethicknessBack.Controls.Add(this.labelStandardDeviationLineThickness);
 			this.panelStandardDeviationLinethicknessBack.Name = "panelStandardDeviationLinethicknessBack";
 			this.panelStandardDeviationLinethicknessBack.Location = new System.Drawing.Point(6, 144);
-			this.panelStandardDeviationLinethicknessBack.Size = new System.Drawing.Size(316, 30);
+			this.panelStandardDeviationLinethicknessBack.Size = new System.Drawing.Size(326, 30);
 			// 
 			// sliderStandardDeviationLineThickness
 			// 
 			this.sliderStandardDeviationLineThickness.Name = "sliderStandardDeviationLineThickness";
 			this.sliderStandardDeviationLineThickness.Location = new System.Drawing.Point(126, 2);
-			this.sliderStandardDeviationLineThickness.Size = new System.Drawing.Size(104, 26);
+			this.sliderStandardDeviationLineThickness.Size = new System.Drawing.Size(90, 26);
 			this.sliderStandardDeviationLineThickness.Minimum = 1;
 			this.sliderStandardDeviationLineThickness.Maximum = 40;
 			this.sliderStandardDeviationLineThickness.TickStyle = System.Windows.Forms.TickStyle.None;
@@ -3594,8 +3596,8 @@ namespace SolvoTro.IxsaVex.Designer
 			// txtStandardDeviationLineThickness
 			// 
 			this.txtStandardDeviationLineThickness.Name = "txtStandardDeviationLineThickness";
-			this.txtStandardDeviationLineThickness.Location = new System.Drawing.Point(234, 4);
-			this.txtStandardDeviationLineThickness.Size = new System.Drawing.Size(46, 22);
+			this.txtStandardDeviationLineThickness.Location = new System.Drawing.Point(220, 4);
+			this.txtStandardDeviationLineThickness.Size = new System.Drawing.Size(40, 22);
 			this.txtStandardDeviationLineThickness.Leave += new System.EventHandler(this.txtStandardDeviationLineThickness_Leave);
 			// 
 			// labelStandardDeviationLineThickness
@@ -3603,7 +3605,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelStandardDeviationLineThickness.Name = "labelStandardDeviationLineThickness";
 			this.labelStandardDeviationLineThickness.Location = new System.Drawing.Point(4, 7);
 			this.labelStandardDeviationLineThickness.Size = new System.Drawing.Size(118, 18);
-			this.labelStandardDeviationLineThickness.Text = "Standard Deviation Line Thickness";
+			this.labelStandardDeviationLineThickness.Text = "Line Thickness";
 			// 
 			// panelStandardDeviationTransparencyBack
 			// 
@@ -3612,20 +3614,20 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelStandardDeviationTransparencyBack.Controls.Add(this.txtStandardDeviationTransparency);
 			this.panelStandardDeviationTransparencyBack.Name = "panelStandardDeviationTransparencyBack";
 			this.panelStandardDeviationTransparencyBack.Location = new System.Drawing.Point(6, 180);
-			this.panelStandardDeviationTransparencyBack.Size = new System.Drawing.Size(316, 30);
+			this.panelStandardDeviationTransparencyBack.Size = new System.Drawing.Size(326, 30);
 			// 
 			// labelStandardDeviationTransparency
 			// 
 			this.labelStandardDeviationTransparency.Name = "labelStandardDeviationTransparency";
 			this.labelStandardDeviationTransparency.Location = new System.Drawing.Point(4, 7);
 			this.labelStandardDeviationTransparency.Size = new System.Drawing.Size(118, 18);
-			this.labelStandardDeviationTransparency.Text = "Standard Deviation Transparency";
+			this.labelStandardDeviationTransparency.Text = "Transparency";
 			// 
 			// sliderStandardDeviationTransparency
 			// 
 			this.sliderStandardDeviationTransparency.Name = "sliderStandardDeviationTransparency";
 			this.sliderStandardDeviationTransparency.Location = new System.Drawing.Point(126, 2);
-			this.sliderStandardDeviationTransparency.Size = new System.Drawing.Size(104, 26);
+			this.sliderStandardDeviationTransparency.Size = new System.Drawing.Size(90, 26);
 			this.sliderStandardDeviationTransparency.Minimum = 0;
 			this.sliderStandardDeviationTransparency.Maximum = 100;
 			this.sliderStandardDeviationTransparency.TickStyle = System.Windows.Forms.TickStyle.None;
@@ -3635,8 +3637,8 @@ namespace SolvoTro.IxsaVex.Designer
 			// txtStandardDeviationTransparency
 			// 
 			this.txtStandardDeviationTransparency.Name = "txtStandardDeviationTransparency";
-			this.txtStandardDeviationTransparency.Location = new System.Drawing.Point(234, 4);
-			this.txtStandardDeviationTransparency.Size = new System.Drawing.Size(46, 22);
+			this.txtStandardDeviationTransparency.Location = new System.Drawing.Point(220, 4);
+			this.txtStandardDeviationTransparency.Size = new System.Drawing.Size(40, 22);
 			this.txtStandardDeviationTransparency.Leave += new System.EventHandler(this.txtStandardDeviationTransparency_Leave);
 			// 
 			// panelStandardDeviationNoOfDeviationBack
@@ -3645,7 +3647,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelStandardDeviationNoOfDeviationBack.Controls.Add(this.labelStandardDeviationNoOfDeviation);
 			this.panelStandardDeviationNoOfDeviationBack.Name = "panelStandardDeviationNoOfDeviationBack";
 			this.panelStandardDeviationNoOfDeviationBack.Location = new System.Drawing.Point(6, 216);
-			this.panelStandardDeviationNoOfDeviationBack.Size = new System.Drawing.Size(316, 30);
+			this.panelStandardDeviationNoOfDeviationBack.Size = new System.Drawing.Size(326, 30);
 			// 
 			// txtStandardDeviationNoOfDeviation
 			// 
@@ -3659,7 +3661,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelStandardDeviationNoOfDeviation.Name = "labelStandardDeviationNoOfDeviation";
 			this.labelStandardDeviationNoOfDeviation.Location = new System.Drawing.Point(4, 7);
 			this.labelStandardDeviationNoOfDeviation.Size = new System.Drawing.Size(118, 18);
-			this.labelStandardDeviationNoOfDeviation.Text = "Standard Deviation Number of Deviation";
+			this.labelStandardDeviationNoOfDeviation.Text = "Number of Deviation";
 			// 
 			// panelStatisticsTrendMean
 			// 
@@ -3671,13 +3673,13 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelStatisticsTrendMean.Controls.Add(this.panelTrendMeanTransparency);
 			this.panelStatisticsTrendMean.Name = "panelStatisticsTrendMean";
 			this.panelStatisticsTrendMean.Location = new System.Drawing.Point(0, 0);
-			this.panelStatisticsTrendMean.Size = new System.Drawing.Size(330, 480);
+			this.panelStatisticsTrendMean.Size = new System.Drawing.Size(340, 480);
 			// 
 			// chkTrendMeanOn
 			// 
 			this.chkTrendMeanOn.Name = "chkTrendMeanOn";
 			this.chkTrendMeanOn.Location = new System.Drawing.Point(6, 8);
-			this.chkTrendMeanOn.Size = new System.Drawing.Size(316, 22);
+			this.chkTrendMeanOn.Size = new System.Drawing.Size(326, 22);
 			this.chkTrendMeanOn.Text = "Trend Mean On";
 			this.chkTrendMeanOn.CheckStateChanged += new System.EventHandler(this.chkTrendMeanOn_CheckStateChanged);
 			// 
@@ -3687,7 +3689,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelTrendMeanSeries.Controls.Add(this.labelTrendMeanSeries);
 			this.panelTrendMeanSeries.Name = "panelTrendMeanSeries";
 			this.panelTrendMeanSeries.Location = new System.Drawing.Point(6, 36);
-			this.panelTrendMeanSeries.Size = new System.Drawing.Size(316, 30);
+			this.panelTrendMeanSeries.Size = new System.Drawing.Size(326, 30);
 			// 
 			// cboTrendMeanSeries
 			// 
@@ -3702,7 +3704,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelTrendMeanSeries.Name = "labelTrendMeanSeries";
 			this.labelTrendMeanSeries.Location = new System.Drawing.Point(4, 7);
 			this.labelTrendMeanSeries.Size = new System.Drawing.Size(118, 18);
-			this.labelTrendMeanSeries.Text = "Trend Mean Series";
+			this.labelTrendMeanSeries.Text = "Series";
 			// 
 			// panelTrendMeanLineColor
 			// 
@@ -3710,7 +3712,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelTrendMeanLineColor.Controls.Add(this.labelTrendMeanLineColor);
 			this.panelTrendMeanLineColor.Name = "panelTrendMeanLineColor";
 			this.panelTrendMeanLineColor.Location = new System.Drawing.Point(6, 72);
-			this.panelTrendMeanLineColor.Size = new System.Drawing.Size(316, 30);
+			this.panelTrendMeanLineColor.Size = new System.Drawing.Size(326, 30);
 			// 
 			// colorPickerTrendMeanLineColor
 			// 
@@ -3724,7 +3726,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelTrendMeanLineColor.Name = "labelTrendMeanLineColor";
 			this.labelTrendMeanLineColor.Location = new System.Drawing.Point(4, 7);
 			this.labelTrendMeanLineColor.Size = new System.Drawing.Size(118, 18);
-			this.labelTrendMeanLineColor.Text = "Trend Mean Line Color";
+			this.labelTrendMeanLineColor.Text = "Line Color";
 			// 
 			// panelTrendMeanLineDashStyle
 			// 
@@ -3732,7 +3734,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelTrendMeanLineDashStyle.Controls.Add(this.labelTrendMeanLineDashStyle);
 			this.panelTrendMeanLineDashStyle.Name = "panelTrendMeanLineDashStyle";
 			this.panelTrendMeanLineDashStyle.Location = new System.Drawing.Point(6, 108);
-			this.panelTrendMeanLineDashStyle.Size = new System.Drawing.Size(316, 30);
+			this.panelTrendMeanLineDashStyle.Size = new System.Drawing.Size(326, 30);
 			// 
 			// cboTrendMeanLineDashStyle
 			// 
@@ -3747,7 +3749,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelTrendMeanLineDashStyle.Name = "labelTrendMeanLineDashStyle";
 			this.labelTrendMeanLineDashStyle.Location = new System.Drawing.Point(4, 7);
 			this.labelTrendMeanLineDashStyle.Size = new System.Drawing.Size(118, 18);
-			this.labelTrendMeanLineDashStyle.Text = "Trend Mean Line Dash Style";
+			this.labelTrendMeanLineDashStyle.Text = "Line Dash Style";
 			// 
 			// panelTrendMeanLineThickness
 			// 
@@ -3756,13 +3758,13 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelTrendMeanLineThickness.Controls.Add(this.labelTrendMeanLineThickness);
 			this.panelTrendMeanLineThickness.Name = "panelTrendMeanLineThickness";
 			this.panelTrendMeanLineThickness.Location = new System.Drawing.Point(6, 144);
-			this.panelTrendMeanLineThickness.Size = new System.Drawing.Size(316, 30);
+			this.panelTrendMeanLineThickness.Size = new System.Drawing.Size(326, 30);
 			// 
 			// sliderTrendMeanLineThickness
 			// 
 			this.sliderTrendMeanLineThickness.Name = "sliderTrendMeanLineThickness";
 			this.sliderTrendMeanLineThickness.Location = new System.Drawing.Point(126, 2);
-			this.sliderTrendMeanLineThickness.Size = new System.Drawing.Size(104, 26);
+			this.sliderTrendMeanLineThickness.Size = new System.Drawing.Size(90, 26);
 			this.sliderTrendMeanLineThickness.Minimum = 1;
 			this.sliderTrendMeanLineThickness.Maximum = 40;
 			this.sliderTrendMeanLineThickness.TickStyle = System.Windows.Forms.TickStyle.None;
@@ -3772,8 +3774,8 @@ namespace SolvoTro.IxsaVex.Designer
 			// txtTrendMeanLineThickness
 			// 
 			this.txtTrendMeanLineThickness.Name = "txtTrendMeanLineThickness";
-			this.txtTrendMeanLineThickness.Location = new System.Drawing.Point(234, 4);
-			this.txtTrendMeanLineThickness.Size = new System.Drawing.Size(46, 22);
+			this.txtTrendMeanLineThickness.Location = new System.Drawing.Point(220, 4);
+			this.txtTrendMeanLineThickness.Size = new System.Drawing.Size(40, 22);
 			this.txtTrendMeanLineThickness.Leave += new System.EventHandler(this.txtTrendMeanLineThickness_Leave);
 			// 
 			// labelTrendMeanLineThickness
@@ -3781,7 +3783,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelTrendMeanLineThickness.Name = "labelTrendMeanLineThickness";
 			this.labelTrendMeanLineThickness.Location = new System.Drawing.Point(4, 7);
 			this.labelTrendMeanLineThickness.Size = new System.Drawing.Size(118, 18);
-			this.labelTrendMeanLineThickness.Text = "Trend Mean Line Thickness";
+			this.labelTrendMeanLineThickness.Text = "Line Thickness";
 			// 
 			// panelTrendMeanTransparency
 			// 
@@ -3790,20 +3792,20 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelTrendMeanTransparency.Controls.Add(this.txtTrendMeanTransparency);
 			this.panelTrendMeanTransparency.Name = "panelTrendMeanTransparency";
 			this.panelTrendMeanTransparency.Location = new System.Drawing.Point(6, 180);
-			this.panelTrendMeanTransparency.Size = new System.Drawing.Size(316, 30);
+			this.panelTrendMeanTransparency.Size = new System.Drawing.Size(326, 30);
 			// 
 			// labelTrendMeanTransparency
 			// 
 			this.labelTrendMeanTransparency.Name = "labelTrendMeanTransparency";
 			this.labelTrendMeanTransparency.Location = new System.Drawing.Point(4, 7);
 			this.labelTrendMeanTransparency.Size = new System.Drawing.Size(118, 18);
-			this.labelTrendMeanTransparency.Text = "Trend Mean Transparency";
+			this.labelTrendMeanTransparency.Text = "Transparency";
 			// 
 			// sliderTrendMeanTransparency
 			// 
 			this.sliderTrendMeanTransparency.Name = "sliderTrendMeanTransparency";
 			this.sliderTrendMeanTransparency.Location = new System.Drawing.Point(126, 2);
-			this.sliderTrendMeanTransparency.Size = new System.Drawing.Size(104, 26);
+			this.sliderTrendMeanTransparency.Size = new System.Drawing.Size(90, 26);
 			this.sliderTrendMeanTransparency.Minimum = 0;
 			this.sliderTrendMeanTransparency.Maximum = 100;
 			this.sliderTrendMeanTransparency.TickStyle = System.Windows.Forms.TickStyle.None;
@@ -3813,8 +3815,8 @@ namespace SolvoTro.IxsaVex.Designer
 			// txtTrendMeanTransparency
 			// 
 			this.txtTrendMeanTransparency.Name = "txtTrendMeanTransparency";
-			this.txtTrendMeanTransparency.Location = new System.Drawing.Point(234, 4);
-			this.txtTrendMeanTransparency.Size = new System.Drawing.Size(46, 22);
+			this.txtTrendMeanTransparency.Location = new System.Drawing.Point(220, 4);
+			this.txtTrendMeanTransparency.Size = new System.Drawing.Size(40, 22);
 			this.txtTrendMeanTransparency.Leave += new System.EventHandler(this.txtTrendMeanTransparency_Leave);
 			// 
 			// panelStatisticsErrorBarX
@@ -3830,7 +3832,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelStatisticsErrorBarX.Controls.Add(this.panelErrorBarXPercentageBack);
 			this.panelStatisticsErrorBarX.Name = "panelStatisticsErrorBarX";
 			this.panelStatisticsErrorBarX.Location = new System.Drawing.Point(0, 0);
-			this.panelStatisticsErrorBarX.Size = new System.Drawing.Size(330, 480);
+			this.panelStatisticsErrorBarX.Size = new System.Drawing.Size(340, 480);
 			// 
 			// panelErrorBarXLineColor
 			// 
@@ -3838,7 +3840,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelErrorBarXLineColor.Controls.Add(this.labelErrorBarXLineColor);
 			this.panelErrorBarXLineColor.Name = "panelErrorBarXLineColor";
 			this.panelErrorBarXLineColor.Location = new System.Drawing.Point(6, 8);
-			this.panelErrorBarXLineColor.Size = new System.Drawing.Size(316, 30);
+			this.panelErrorBarXLineColor.Size = new System.Drawing.Size(326, 30);
 			// 
 			// colorPickerErrorBarXLineColor
 			// 
@@ -3852,7 +3854,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelErrorBarXLineColor.Name = "labelErrorBarXLineColor";
 			this.labelErrorBarXLineColor.Location = new System.Drawing.Point(4, 7);
 			this.labelErrorBarXLineColor.Size = new System.Drawing.Size(118, 18);
-			this.labelErrorBarXLineColor.Text = "Error Bar X Line Color";
+			this.labelErrorBarXLineColor.Text = "Line Color";
 			// 
 			// panelErrorBarXLineDashStyle
 			// 
@@ -3860,7 +3862,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelErrorBarXLineDashStyle.Controls.Add(this.labelErrorBarXLineDashStyle);
 			this.panelErrorBarXLineDashStyle.Name = "panelErrorBarXLineDashStyle";
 			this.panelErrorBarXLineDashStyle.Location = new System.Drawing.Point(6, 44);
-			this.panelErrorBarXLineDashStyle.Size = new System.Drawing.Size(316, 30);
+			this.panelErrorBarXLineDashStyle.Size = new System.Drawing.Size(326, 30);
 			// 
 			// cboErrorBarXLineDashStyle
 			// 
@@ -3875,7 +3877,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelErrorBarXLineDashStyle.Name = "labelErrorBarXLineDashStyle";
 			this.labelErrorBarXLineDashStyle.Location = new System.Drawing.Point(4, 7);
 			this.labelErrorBarXLineDashStyle.Size = new System.Drawing.Size(118, 18);
-			this.labelErrorBarXLineDashStyle.Text = "Error Bar X Line Dash Style";
+			this.labelErrorBarXLineDashStyle.Text = "Line Dash Style";
 			// 
 			// panelErrorBarXLineThickness
 			// 
@@ -3884,13 +3886,13 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelErrorBarXLineThickness.Controls.Add(this.labelErrorBarXLineThickness);
 			this.panelErrorBarXLineThickness.Name = "panelErrorBarXLineThickness";
 			this.panelErrorBarXLineThickness.Location = new System.Drawing.Point(6, 80);
-			this.panelErrorBarXLineThickness.Size = new System.Drawing.Size(316, 30);
+			this.panelErrorBarXLineThickness.Size = new System.Drawing.Size(326, 30);
 			// 
 			// sliderErrorBarXLineThickness
 			// 
 			this.sliderErrorBarXLineThickness.Name = "sliderErrorBarXLineThickness";
 			this.sliderErrorBarXLineThickness.Location = new System.Drawing.Point(126, 2);
-			this.sliderErrorBarXLineThickness.Size = new System.Drawing.Size(104, 26);
+			this.sliderErrorBarXLineThickness.Size = new System.Drawing.Size(90, 26);
 			this.sliderErrorBarXLineThickness.Minimum = 1;
 			this.sliderErrorBarXLineThickness.Maximum = 40;
 			this.sliderErrorBarXLineThickness.TickStyle = System.Windows.Forms.TickStyle.None;
@@ -3900,8 +3902,8 @@ namespace SolvoTro.IxsaVex.Designer
 			// txtErrorBarXLineThickness
 			// 
 			this.txtErrorBarXLineThickness.Name = "txtErrorBarXLineThickness";
-			this.txtErrorBarXLineThickness.Location = new System.Drawing.Point(234, 4);
-			this.txtErrorBarXLineThickness.Size = new System.Drawing.Size(46, 22);
+			this.txtErrorBarXLineThickness.Location = new System.Drawing.Point(220, 4);
+			this.txtErrorBarXLineThickness.Size = new System.Drawing.Size(40, 22);
 			this.txtErrorBarXLineThickness.Leave += new System.EventHandler(this.txtErrorBarXLineThickness_Leave);
 			// 
 			// labelErrorBarXLineThickness
@@ -3909,13 +3911,13 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelErrorBarXLineThickness.Name = "labelErrorBarXLineThickness";
 			this.labelErrorBarXLineThickness.Location = new System.Drawing.Point(4, 7);
 			this.labelErrorBarXLineThickness.Size = new System.Drawing.Size(118, 18);
-			this.labelErrorBarXLineThickness.Text = "Error Bar X Line Thickness";
+			this.labelErrorBarXLineThickness.Text = "Line Thickness";
 			// 
 			// chkErrorBarXPlusBar
 			// 
 			this.chkErrorBarXPlusBar.Name = "chkErrorBarXPlusBar";
 			this.chkErrorBarXPlusBar.Location = new System.Drawing.Point(6, 116);
-			this.chkErrorBarXPlusBar.Size = new System.Drawing.Size(316, 22);
+			this.chkErrorBarXPlusBar.Size = new System.Drawing.Size(326, 22);
 			this.chkErrorBarXPlusBar.Text = "Error Bar X Plus Bar";
 			this.chkErrorBarXPlusBar.CheckStateChanged += new System.EventHandler(this.chkErrorMarXPlusBar_CheckStateChanged);
 			// 
@@ -3923,7 +3925,7 @@ namespace SolvoTro.IxsaVex.Designer
 			// 
 			this.chkErrorBarXMinusBar.Name = "chkErrorBarXMinusBar";
 			this.chkErrorBarXMinusBar.Location = new System.Drawing.Point(6, 144);
-			this.chkErrorBarXMinusBar.Size = new System.Drawing.Size(316, 22);
+			this.chkErrorBarXMinusBar.Size = new System.Drawing.Size(326, 22);
 			this.chkErrorBarXMinusBar.Text = "Error Bar X Minus Bar";
 			this.chkErrorBarXMinusBar.CheckStateChanged += new System.EventHandler(this.chkErrorBarXMinusBar_CheckStateChanged);
 			// 
@@ -3933,7 +3935,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelErrorBarXTypeBack.Controls.Add(this.labelErrorBarTypeX);
 			this.panelErrorBarXTypeBack.Name = "panelErrorBarXTypeBack";
 			this.panelErrorBarXTypeBack.Location = new System.Drawing.Point(6, 172);
-			this.panelErrorBarXTypeBack.Size = new System.Drawing.Size(316, 30);
+			this.panelErrorBarXTypeBack.Size = new System.Drawing.Size(326, 30);
 			// 
 			// cboErrorBarXType
 			// 
@@ -3948,7 +3950,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelErrorBarTypeX.Name = "labelErrorBarTypeX";
 			this.labelErrorBarTypeX.Location = new System.Drawing.Point(4, 7);
 			this.labelErrorBarTypeX.Size = new System.Drawing.Size(118, 18);
-			this.labelErrorBarTypeX.Text = "Error Bar Type X";
+			this.labelErrorBarTypeX.Text = "Type X";
 			// 
 			// panelErrorBarXFixedValueBack
 			// 
@@ -3956,7 +3958,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelErrorBarXFixedValueBack.Controls.Add(this.lblErrorBarXFixedValue);
 			this.panelErrorBarXFixedValueBack.Name = "panelErrorBarXFixedValueBack";
 			this.panelErrorBarXFixedValueBack.Location = new System.Drawing.Point(6, 208);
-			this.panelErrorBarXFixedValueBack.Size = new System.Drawing.Size(316, 30);
+			this.panelErrorBarXFixedValueBack.Size = new System.Drawing.Size(326, 30);
 			// 
 			// txtErrorBarXFixedValue
 			// 
@@ -3970,7 +3972,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.lblErrorBarXFixedValue.Name = "lblErrorBarXFixedValue";
 			this.lblErrorBarXFixedValue.Location = new System.Drawing.Point(4, 7);
 			this.lblErrorBarXFixedValue.Size = new System.Drawing.Size(118, 18);
-			this.lblErrorBarXFixedValue.Text = "Error Bar X Fixed Value";
+			this.lblErrorBarXFixedValue.Text = "Fixed Value";
 			// 
 			// panelErrorBarXStandardDeviationBack
 			// 
@@ -3979,20 +3981,20 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelErrorBarXStandardDeviationBack.Controls.Add(this.labelErrorBarXStandardDeviation);
 			this.panelErrorBarXStandardDeviationBack.Name = "panelErrorBarXStandardDeviationBack";
 			this.panelErrorBarXStandardDeviationBack.Location = new System.Drawing.Point(6, 244);
-			this.panelErrorBarXStandardDeviationBack.Size = new System.Drawing.Size(316, 30);
+			this.panelErrorBarXStandardDeviationBack.Size = new System.Drawing.Size(326, 30);
 			// 
 			// txtErrorBarXStandardDeviation
 			// 
 			this.txtErrorBarXStandardDeviation.Name = "txtErrorBarXStandardDeviation";
 			this.txtErrorBarXStandardDeviation.Location = new System.Drawing.Point(126, 4);
-			this.txtErrorBarXStandardDeviation.Size = new System.Drawing.Size(46, 22);
+			this.txtErrorBarXStandardDeviation.Size = new System.Drawing.Size(40, 22);
 			this.txtErrorBarXStandardDeviation.Leave += new System.EventHandler(this.txtErrorBarXStandardDeviation_Leave);
 			// 
 			// sliderErrorBarXStandardDeviation
 			// 
 			this.sliderErrorBarXStandardDeviation.Name = "sliderErrorBarXStandardDeviation";
-			this.sliderErrorBarXStandardDeviation.Location = new System.Drawing.Point(176, 2);
-			this.sliderErrorBarXStandardDeviation.Size = new System.Drawing.Size(104, 26);
+			this.sliderErrorBarXStandardDeviation.Location = new System.Drawing.Point(170, 2);
+			this.sliderErrorBarXStandardDeviation.Size = new System.Drawing.Size(90, 26);
 			this.sliderErrorBarXStandardDeviation.Minimum = 1;
 			this.sliderErrorBarXStandardDeviation.Maximum = 10;
 			this.sliderErrorBarXStandardDeviation.TickStyle = System.Windows.Forms.TickStyle.None;
@@ -4004,7 +4006,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelErrorBarXStandardDeviation.Name = "labelErrorBarXStandardDeviation";
 			this.labelErrorBarXStandardDeviation.Location = new System.Drawing.Point(4, 7);
 			this.labelErrorBarXStandardDeviation.Size = new System.Drawing.Size(118, 18);
-			this.labelErrorBarXStandardDeviation.Text = "Error Bar X Standard Deviation";
+			this.labelErrorBarXStandardDeviation.Text = "Standard Deviation";
 			// 
 			// panelErrorBarXPercentageBack
 			// 
@@ -4013,13 +4015,13 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelErrorBarXPercentageBack.Controls.Add(this.sliderErrorBarXPercentage);
 			this.panelErrorBarXPercentageBack.Name = "panelErrorBarXPercentageBack";
 			this.panelErrorBarXPercentageBack.Location = new System.Drawing.Point(6, 280);
-			this.panelErrorBarXPercentageBack.Size = new System.Drawing.Size(316, 30);
+			this.panelErrorBarXPercentageBack.Size = new System.Drawing.Size(326, 30);
 			// 
 			// txtErrorBarXPercentage
 			// 
 			this.txtErrorBarXPercentage.Name = "txtErrorBarXPercentage";
 			this.txtErrorBarXPercentage.Location = new System.Drawing.Point(126, 4);
-			this.txtErrorBarXPercentage.Size = new System.Drawing.Size(46, 22);
+			this.txtErrorBarXPercentage.Size = new System.Drawing.Size(40, 22);
 			this.txtErrorBarXPercentage.Leave += new System.EventHandler(this.txtErrorBarXPercentage_Leave);
 			// 
 			// lblErrorBarXPercentage
@@ -4027,13 +4029,13 @@ namespace SolvoTro.IxsaVex.Designer
 			this.lblErrorBarXPercentage.Name = "lblErrorBarXPercentage";
 			this.lblErrorBarXPercentage.Location = new System.Drawing.Point(4, 7);
 			this.lblErrorBarXPercentage.Size = new System.Drawing.Size(118, 18);
-			this.lblErrorBarXPercentage.Text = "Error Bar X Percentage";
+			this.lblErrorBarXPercentage.Text = "Percentage";
 			// 
 			// sliderErrorBarXPercentage
 			// 
 			this.sliderErrorBarXPercentage.Name = "sliderErrorBarXPercentage";
-			this.sliderErrorBarXPercentage.Location = new System.Drawing.Point(176, 2);
-			this.sliderErrorBarXPercentage.Size = new System.Drawing.Size(104, 26);
+			this.sliderErrorBarXPercentage.Location = new System.Drawing.Point(170, 2);
+			this.sliderErrorBarXPercentage.Size = new System.Drawing.Size(90, 26);
 			this.sliderErrorBarXPercentage.Minimum = 0;
 			this.sliderErrorBarXPercentage.Maximum = 100;
 			this.sliderErrorBarXPercentage.TickStyle = System.Windows.Forms.TickStyle.None;
@@ -4053,7 +4055,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelStatisticsErrorBarY.Controls.Add(this.panelErrorBarYPercentage);
 			this.panelStatisticsErrorBarY.Name = "panelStatisticsErrorBarY";
 			this.panelStatisticsErrorBarY.Location = new System.Drawing.Point(0, 0);
-			this.panelStatisticsErrorBarY.Size = new System.Drawing.Size(330, 480);
+			this.panelStatisticsErrorBarY.Size = new System.Drawing.Size(340, 480);
 			// 
 			// panelErrorBarYLineColor
 			// 
@@ -4061,7 +4063,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelErrorBarYLineColor.Controls.Add(this.labelErrorBarYLineColor);
 			this.panelErrorBarYLineColor.Name = "panelErrorBarYLineColor";
 			this.panelErrorBarYLineColor.Location = new System.Drawing.Point(6, 8);
-			this.panelErrorBarYLineColor.Size = new System.Drawing.Size(316, 30);
+			this.panelErrorBarYLineColor.Size = new System.Drawing.Size(326, 30);
 			// 
 			// colorPickerErrorBarYLineColor
 			// 
@@ -4075,7 +4077,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelErrorBarYLineColor.Name = "labelErrorBarYLineColor";
 			this.labelErrorBarYLineColor.Location = new System.Drawing.Point(4, 7);
 			this.labelErrorBarYLineColor.Size = new System.Drawing.Size(118, 18);
-			this.labelErrorBarYLineColor.Text = "Error Bar Y Line Color";
+			this.labelErrorBarYLineColor.Text = "Line Color";
 			// 
 			// panelErrorBarYLineDashStyle
 			// 
@@ -4083,7 +4085,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelErrorBarYLineDashStyle.Controls.Add(this.labelErrorBarYLineDashStyle);
 			this.panelErrorBarYLineDashStyle.Name = "panelErrorBarYLineDashStyle";
 			this.panelErrorBarYLineDashStyle.Location = new System.Drawing.Point(6, 44);
-			this.panelErrorBarYLineDashStyle.Size = new System.Drawing.Size(316, 30);
+			this.panelErrorBarYLineDashStyle.Size = new System.Drawing.Size(326, 30);
 			// 
 			// cboErrorBarYLineDashStyle
 			// 
@@ -4098,7 +4100,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelErrorBarYLineDashStyle.Name = "labelErrorBarYLineDashStyle";
 			this.labelErrorBarYLineDashStyle.Location = new System.Drawing.Point(4, 7);
 			this.labelErrorBarYLineDashStyle.Size = new System.Drawing.Size(118, 18);
-			this.labelErrorBarYLineDashStyle.Text = "Error Bar Y Line Dash Style";
+			this.labelErrorBarYLineDashStyle.Text = "Line Dash Style";
 			// 
 			// panelErrorBarYLineThickness
 			// 
@@ -4107,13 +4109,13 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelErrorBarYLineThickness.Controls.Add(this.labelErrorBarYLineThickness);
 			this.panelErrorBarYLineThickness.Name = "panelErrorBarYLineThickness";
 			this.panelErrorBarYLineThickness.Location = new System.Drawing.Point(6, 80);
-			this.panelErrorBarYLineThickness.Size = new System.Drawing.Size(316, 30);
+			this.panelErrorBarYLineThickness.Size = new System.Drawing.Size(326, 30);
 			// 
 			// sliderErrorBarYLineThickness
 			// 
 			this.sliderErrorBarYLineThickness.Name = "sliderErrorBarYLineThickness";
 			this.sliderErrorBarYLineThickness.Location = new System.Drawing.Point(126, 2);
-			this.sliderErrorBarYLineThickness.Size = new System.Drawing.Size(104, 26);
+			this.sliderErrorBarYLineThickness.Size = new System.Drawing.Size(90, 26);
 			this.sliderErrorBarYLineThickness.Minimum = 1;
 			this.sliderErrorBarYLineThickness.Maximum = 40;
 			this.sliderErrorBarYLineThickness.TickStyle = System.Windows.Forms.TickStyle.None;
@@ -4123,8 +4125,8 @@ namespace SolvoTro.IxsaVex.Designer
 			// txtErrorBarYLineThickness
 			// 
 			this.txtErrorBarYLineThickness.Name = "txtErrorBarYLineThickness";
-			this.txtErrorBarYLineThickness.Location = new System.Drawing.Point(234, 4);
-			this.txtErrorBarYLineThickness.Size = new System.Drawing.Size(46, 22);
+			this.txtErrorBarYLineThickness.Location = new System.Drawing.Point(220, 4);
+			this.txtErrorBarYLineThickness.Size = new System.Drawing.Size(40, 22);
 			this.txtErrorBarYLineThickness.Leave += new System.EventHandler(this.txtErrorBarYLineThickness_Leave);
 			// 
 			// labelErrorBarYLineThickness
@@ -4132,13 +4134,13 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelErrorBarYLineThickness.Name = "labelErrorBarYLineThickness";
 			this.labelErrorBarYLineThickness.Location = new System.Drawing.Point(4, 7);
 			this.labelErrorBarYLineThickness.Size = new System.Drawing.Size(118, 18);
-			this.labelErrorBarYLineThickness.Text = "Error Bar Y Line Thickness";
+			this.labelErrorBarYLineThickness.Text = "Line Thickness";
 			// 
 			// chkErrorBarYPlusBar
 			// 
 			this.chkErrorBarYPlusBar.Name = "chkErrorBarYPlusBar";
 			this.chkErrorBarYPlusBar.Location = new System.Drawing.Point(6, 116);
-			this.chkErrorBarYPlusBar.Size = new System.Drawing.Size(316, 22);
+			this.chkErrorBarYPlusBar.Size = new System.Drawing.Size(326, 22);
 			this.chkErrorBarYPlusBar.Text = "Error Bar Y Plus Bar";
 			this.chkErrorBarYPlusBar.CheckStateChanged += new System.EventHandler(this.chkErrorBarYPlusBar_CheckStateChanged);
 			// 
@@ -4146,7 +4148,7 @@ namespace SolvoTro.IxsaVex.Designer
 			// 
 			this.chkErrorBarYMinusBar.Name = "chkErrorBarYMinusBar";
 			this.chkErrorBarYMinusBar.Location = new System.Drawing.Point(6, 144);
-			this.chkErrorBarYMinusBar.Size = new System.Drawing.Size(316, 22);
+			this.chkErrorBarYMinusBar.Size = new System.Drawing.Size(326, 22);
 			this.chkErrorBarYMinusBar.Text = "Error Bar Y Minus Bar";
 			this.chkErrorBarYMinusBar.CheckStateChanged += new System.EventHandler(this.chkErrorBarYMinusBar_CheckStateChanged);
 			// 
@@ -4156,7 +4158,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelErrorBarTypeYBack.Controls.Add(this.labelErrorBarTypeY);
 			this.panelErrorBarTypeYBack.Name = "panelErrorBarTypeYBack";
 			this.panelErrorBarTypeYBack.Location = new System.Drawing.Point(6, 172);
-			this.panelErrorBarTypeYBack.Size = new System.Drawing.Size(316, 30);
+			this.panelErrorBarTypeYBack.Size = new System.Drawing.Size(326, 30);
 			// 
 			// cboErrorBarTypeY
 			// 
@@ -4171,7 +4173,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelErrorBarTypeY.Name = "labelErrorBarTypeY";
 			this.labelErrorBarTypeY.Location = new System.Drawing.Point(4, 7);
 			this.labelErrorBarTypeY.Size = new System.Drawing.Size(118, 18);
-			this.labelErrorBarTypeY.Text = "Error Bar Type Y";
+			this.labelErrorBarTypeY.Text = "Type Y";
 			// 
 			// panelErrorBarYfixedValue
 			// 
@@ -4179,7 +4181,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelErrorBarYfixedValue.Controls.Add(this.lblErrorBarYFixedValue);
 			this.panelErrorBarYfixedValue.Name = "panelErrorBarYfixedValue";
 			this.panelErrorBarYfixedValue.Location = new System.Drawing.Point(6, 208);
-			this.panelErrorBarYfixedValue.Size = new System.Drawing.Size(316, 30);
+			this.panelErrorBarYfixedValue.Size = new System.Drawing.Size(326, 30);
 			// 
 			// txtErrorBarYFixedValue
 			// 
@@ -4193,7 +4195,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.lblErrorBarYFixedValue.Name = "lblErrorBarYFixedValue";
 			this.lblErrorBarYFixedValue.Location = new System.Drawing.Point(4, 7);
 			this.lblErrorBarYFixedValue.Size = new System.Drawing.Size(118, 18);
-			this.lblErrorBarYFixedValue.Text = "Error Bar Y Fixed Value";
+			this.lblErrorBarYFixedValue.Text = "Fixed Value";
 			// 
 			// panelErrorBarYStandardDeviation
 			// 
@@ -4202,20 +4204,20 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelErrorBarYStandardDeviation.Controls.Add(this.lblErrorBarYStandardDeviation);
 			this.panelErrorBarYStandardDeviation.Name = "panelErrorBarYStandardDeviation";
 			this.panelErrorBarYStandardDeviation.Location = new System.Drawing.Point(6, 244);
-			this.panelErrorBarYStandardDeviation.Size = new System.Drawing.Size(316, 30);
+			this.panelErrorBarYStandardDeviation.Size = new System.Drawing.Size(326, 30);
 			// 
 			// txtErrorBarYStandardDeviation
 			// 
 			this.txtErrorBarYStandardDeviation.Name = "txtErrorBarYStandardDeviation";
 			this.txtErrorBarYStandardDeviation.Location = new System.Drawing.Point(126, 4);
-			this.txtErrorBarYStandardDeviation.Size = new System.Drawing.Size(46, 22);
+			this.txtErrorBarYStandardDeviation.Size = new System.Drawing.Size(40, 22);
 			this.txtErrorBarYStandardDeviation.Leave += new System.EventHandler(this.txtErrorBarYStandardDeviation_Leave);
 			// 
 			// sliderErrorBarYStandardDeviation
 			// 
 			this.sliderErrorBarYStandardDeviation.Name = "sliderErrorBarYStandardDeviation";
-			this.sliderErrorBarYStandardDeviation.Location = new System.Drawing.Point(176, 2);
-			this.sliderErrorBarYStandardDeviation.Size = new System.Drawing.Size(104, 26);
+			this.sliderErrorBarYStandardDeviation.Location = new System.Drawing.Point(170, 2);
+			this.sliderErrorBarYStandardDeviation.Size = new System.Drawing.Size(90, 26);
 			this.sliderErrorBarYStandardDeviation.Minimum = 1;
 			this.sliderErrorBarYStandardDeviation.Maximum = 10;
 			this.sliderErrorBarYStandardDeviation.TickStyle = System.Windows.Forms.TickStyle.None;
@@ -4227,7 +4229,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.lblErrorBarYStandardDeviation.Name = "lblErrorBarYStandardDeviation";
 			this.lblErrorBarYStandardDeviation.Location = new System.Drawing.Point(4, 7);
 			this.lblErrorBarYStandardDeviation.Size = new System.Drawing.Size(118, 18);
-			this.lblErrorBarYStandardDeviation.Text = "Error Bar Y Standard Deviation";
+			this.lblErrorBarYStandardDeviation.Text = "Standard Deviation";
 			// 
 			// panelErrorBarYPercentage
 			// 
@@ -4236,13 +4238,13 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelErrorBarYPercentage.Controls.Add(this.sliderErrorBarYPercentage);
 			this.panelErrorBarYPercentage.Name = "panelErrorBarYPercentage";
 			this.panelErrorBarYPercentage.Location = new System.Drawing.Point(6, 280);
-			this.panelErrorBarYPercentage.Size = new System.Drawing.Size(316, 30);
+			this.panelErrorBarYPercentage.Size = new System.Drawing.Size(326, 30);
 			// 
 			// txtErrorBarYPercentage
 			// 
 			this.txtErrorBarYPercentage.Name = "txtErrorBarYPercentage";
 			this.txtErrorBarYPercentage.Location = new System.Drawing.Point(126, 4);
-			this.txtErrorBarYPercentage.Size = new System.Drawing.Size(46, 22);
+			this.txtErrorBarYPercentage.Size = new System.Drawing.Size(40, 22);
 			this.txtErrorBarYPercentage.Leave += new System.EventHandler(this.txtErrorBarYPercentage_Leave);
 			// 
 			// lblErrorBarYPercentage
@@ -4250,13 +4252,13 @@ namespace SolvoTro.IxsaVex.Designer
 			this.lblErrorBarYPercentage.Name = "lblErrorBarYPercentage";
 			this.lblErrorBarYPercentage.Location = new System.Drawing.Point(4, 7);
 			this.lblErrorBarYPercentage.Size = new System.Drawing.Size(118, 18);
-			this.lblErrorBarYPercentage.Text = "Error Bar Y Percentage";
+			this.lblErrorBarYPercentage.Text = "Percentage";
 			// 
 			// sliderErrorBarYPercentage
 			// 
 			this.sliderErrorBarYPercentage.Name = "sliderErrorBarYPercentage";
-			this.sliderErrorBarYPercentage.Location = new System.Drawing.Point(176, 2);
-			this.sliderErrorBarYPercentage.Size = new System.Drawing.Size(104, 26);
+			this.sliderErrorBarYPercentage.Location = new System.Drawing.Point(170, 2);
+			this.sliderErrorBarYPercentage.Size = new System.Drawing.Size(90, 26);
 			this.sliderErrorBarYPercentage.Minimum = 0;
 			this.sliderErrorBarYPercentage.Maximum = 100;
 			this.sliderErrorBarYPercentage.TickStyle = System.Windows.Forms.TickStyle.None;
@@ -4273,13 +4275,13 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelStatisticsMinMax.Controls.Add(this.panelMinMaxTransparencyBack);
 			this.panelStatisticsMinMax.Name = "panelStatisticsMinMax";
 			this.panelStatisticsMinMax.Location = new System.Drawing.Point(0, 0);
-			this.panelStatisticsMinMax.Size = new System.Drawing.Size(330, 480);
+			this.panelStatisticsMinMax.Size = new System.Drawing.Size(340, 480);
 			// 
 			// chkMinMaxOn
 			// 
 			this.chkMinMaxOn.Name = "chkMinMaxOn";
 			this.chkMinMaxOn.Location = new System.Drawing.Point(6, 8);
-			this.chkMinMaxOn.Size = new System.Drawing.Size(316, 22);
+			this.chkMinMaxOn.Size = new System.Drawing.Size(326, 22);
 			this.chkMinMaxOn.Text = "Min Max On";
 			this.chkMinMaxOn.CheckStateChanged += new System.EventHandler(this.chkMinMaxOn_CheckStateChanged);
 			// 
@@ -4289,7 +4291,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelMinMaxSeriesBack.Controls.Add(this.labelMinMaxSeries);
 			this.panelMinMaxSeriesBack.Name = "panelMinMaxSeriesBack";
 			this.panelMinMaxSeriesBack.Location = new System.Drawing.Point(6, 36);
-			this.panelMinMaxSeriesBack.Size = new System.Drawing.Size(316, 30);
+			this.panelMinMaxSeriesBack.Size = new System.Drawing.Size(326, 30);
 			// 
 			// cboMinMaxSeries
 			// 
@@ -4304,7 +4306,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelMinMaxSeries.Name = "labelMinMaxSeries";
 			this.labelMinMaxSeries.Location = new System.Drawing.Point(4, 7);
 			this.labelMinMaxSeries.Size = new System.Drawing.Size(118, 18);
-			this.labelMinMaxSeries.Text = "Min Max Series";
+			this.labelMinMaxSeries.Text = "Series";
 			// 
 			// panelMinMaxLineColorBack
 			// 
@@ -4312,7 +4314,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelMinMaxLineColorBack.Controls.Add(this.labelMinMaxLineColor);
 			this.panelMinMaxLineColorBack.Name = "panelMinMaxLineColorBack";
 			this.panelMinMaxLineColorBack.Location = new System.Drawing.Point(6, 72);
-			this.panelMinMaxLineColorBack.Size = new System.Drawing.Size(316, 30);
+			this.panelMinMaxLineColorBack.Size = new System.Drawing.Size(326, 30);
 			// 
 			// colorPickerMinMaxLineColor
 			// 
@@ -4326,7 +4328,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelMinMaxLineColor.Name = "labelMinMaxLineColor";
 			this.labelMinMaxLineColor.Location = new System.Drawing.Point(4, 7);
 			this.labelMinMaxLineColor.Size = new System.Drawing.Size(118, 18);
-			this.labelMinMaxLineColor.Text = "Min Max Line Color";
+			this.labelMinMaxLineColor.Text = "Line Color";
 			// 
 			// panelMinMaxLineDashStyleBack
 			// 
@@ -4334,7 +4336,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelMinMaxLineDashStyleBack.Controls.Add(this.labelMinMaxLineDashStyle);
 			this.panelMinMaxLineDashStyleBack.Name = "panelMinMaxLineDashStyleBack";
 			this.panelMinMaxLineDashStyleBack.Location = new System.Drawing.Point(6, 108);
-			this.panelMinMaxLineDashStyleBack.Size = new System.Drawing.Size(316, 30);
+			this.panelMinMaxLineDashStyleBack.Size = new System.Drawing.Size(326, 30);
 			// 
 			// cboMinMaxLineDashStyle
 			// 
@@ -4349,7 +4351,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelMinMaxLineDashStyle.Name = "labelMinMaxLineDashStyle";
 			this.labelMinMaxLineDashStyle.Location = new System.Drawing.Point(4, 7);
 			this.labelMinMaxLineDashStyle.Size = new System.Drawing.Size(118, 18);
-			this.labelMinMaxLineDashStyle.Text = "Min Max Line Dash Style";
+			this.labelMinMaxLineDashStyle.Text = "Line Dash Style";
 			// 
 			// panelMinMaxLineThicknessBack
 			// 
@@ -4358,13 +4360,13 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelMinMaxLineThicknessBack.Controls.Add(this.labelMinMaxLineThickness);
 			this.panelMinMaxLineThicknessBack.Name = "panelMinMaxLineThicknessBack";
 			this.panelMinMaxLineThicknessBack.Location = new System.Drawing.Point(6, 144);
-			this.panelMinMaxLineThicknessBack.Size = new System.Drawing.Size(316, 30);
+			this.panelMinMaxLineThicknessBack.Size = new System.Drawing.Size(326, 30);
 			// 
 			// sliderMinMaxLineThickness
 			// 
 			this.sliderMinMaxLineThickness.Name = "sliderMinMaxLineThickness";
 			this.sliderMinMaxLineThickness.Location = new System.Drawing.Point(126, 2);
-			this.sliderMinMaxLineThickness.Size = new System.Drawing.Size(104, 26);
+			this.sliderMinMaxLineThickness.Size = new System.Drawing.Size(90, 26);
 			this.sliderMinMaxLineThickness.Minimum = 1;
 			this.sliderMinMaxLineThickness.Maximum = 40;
 			this.sliderMinMaxLineThickness.TickStyle = System.Windows.Forms.TickStyle.None;
@@ -4374,8 +4376,8 @@ namespace SolvoTro.IxsaVex.Designer
 			// txtMinMaxLineThickness
 			// 
 			this.txtMinMaxLineThickness.Name = "txtMinMaxLineThickness";
-			this.txtMinMaxLineThickness.Location = new System.Drawing.Point(234, 4);
-			this.txtMinMaxLineThickness.Size = new System.Drawing.Size(46, 22);
+			this.txtMinMaxLineThickness.Location = new System.Drawing.Point(220, 4);
+			this.txtMinMaxLineThickness.Size = new System.Drawing.Size(40, 22);
 			this.txtMinMaxLineThickness.Leave += new System.EventHandler(this.txtMinMaxLineThickness_Leave);
 			// 
 			// labelMinMaxLineThickness
@@ -4383,7 +4385,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.labelMinMaxLineThickness.Name = "labelMinMaxLineThickness";
 			this.labelMinMaxLineThickness.Location = new System.Drawing.Point(4, 7);
 			this.labelMinMaxLineThickness.Size = new System.Drawing.Size(118, 18);
-			this.labelMinMaxLineThickness.Text = "Min Max Line Thickness";
+			this.labelMinMaxLineThickness.Text = "Line Thickness";
 			// 
 			// panelMinMaxTransparencyBack
 			// 
@@ -4392,20 +4394,20 @@ namespace SolvoTro.IxsaVex.Designer
 			this.panelMinMaxTransparencyBack.Controls.Add(this.txtMinMaxTransparency);
 			this.panelMinMaxTransparencyBack.Name = "panelMinMaxTransparencyBack";
 			this.panelMinMaxTransparencyBack.Location = new System.Drawing.Point(6, 180);
-			this.panelMinMaxTransparencyBack.Size = new System.Drawing.Size(316, 30);
+			this.panelMinMaxTransparencyBack.Size = new System.Drawing.Size(326, 30);
 			// 
 			// labelMinMaxTransparency
 			// 
 			this.labelMinMaxTransparency.Name = "labelMinMaxTransparency";
 			this.labelMinMaxTransparency.Location = new System.Drawing.Point(4, 7);
 			this.labelMinMaxTransparency.Size = new System.Drawing.Size(118, 18);
-			this.labelMinMaxTransparency.Text = "Min Max Transparency";
+			this.labelMinMaxTransparency.Text = "Transparency";
 			// 
 			// sliderMinMaxTransparency
 			// 
 			this.sliderMinMaxTransparency.Name = "sliderMinMaxTransparency";
 			this.sliderMinMaxTransparency.Location = new System.Drawing.Point(126, 2);
-			this.sliderMinMaxTransparency.Size = new System.Drawing.Size(104, 26);
+			this.sliderMinMaxTransparency.Size = new System.Drawing.Size(90, 26);
 			this.sliderMinMaxTransparency.Minimum = 0;
 			this.sliderMinMaxTransparency.Maximum = 100;
 			this.sliderMinMaxTransparency.TickStyle = System.Windows.Forms.TickStyle.None;
@@ -4415,8 +4417,8 @@ namespace SolvoTro.IxsaVex.Designer
 			// txtMinMaxTransparency
 			// 
 			this.txtMinMaxTransparency.Name = "txtMinMaxTransparency";
-			this.txtMinMaxTransparency.Location = new System.Drawing.Point(234, 4);
-			this.txtMinMaxTransparency.Size = new System.Drawing.Size(46, 22);
+			this.txtMinMaxTransparency.Location = new System.Drawing.Point(220, 4);
+			this.txtMinMaxTransparency.Size = new System.Drawing.Size(40, 22);
 			this.txtMinMaxTransparency.Leave += new System.EventHandler(this.txtMinMaxTransparency_Leave);
 			// 
 			// panelChart

@@ -11,15 +11,15 @@ namespace SolvoTro.IxsaVex.Charting.Designer
 	internal class VerticalTab
 	{
 		internal Rectangle propRectangle = new Rectangle();
-		internal Color   propFillColor = new Color();
-		internal Color   propBorderColor = new Color();
+		internal Color   propFillColor = Color.White;
+		internal Color   propBorderColor = Color.FromArgb(86, 148, 238);
 		internal int     propCornerWidth = 3;
 		internal int     propCornerHeight = 3;
-		internal int     propRotationAngle = 0;
-		internal Color propTextColor = new Color();
-		internal Font propTextFont; 
+		internal int     propRotationAngle = 270;
+		internal Color propTextColor = Color.Black;
+		internal Font propTextFont = new Font("Arial", 8); 
 		internal bool  propSelectedTab = false;
-		internal Color propSelectedFillColor;
+		internal Color propSelectedFillColor = Color.FromArgb(200, 220, 250);
 
 
 		public Rectangle Rectangle
