@@ -1,6 +1,6 @@
 // The chart wizard on a Chart: opens it on a small chart and, on Finish, exports the chart it wrote back.
 // The wizard's preview is a VBChartWin, which the licence check leaves without its Chart; like the tests,
-// this try begins behind that check and hands the preview the Chart its constructor would have held.
+// this try begins behind that check and hands the preview the Chart and context menu its constructor would have made.
 using System;
 using System.Drawing;
 using System.Reflection;
@@ -25,6 +25,7 @@ static class WizardDemo
 		VBChartWin preview = (VBChartWin)typeof(VBChartWizard).GetField("gsWizardChart", flags).GetValue(wizard);
 		Chart previewChart = new Chart();
 		typeof(VBChartWin).GetField("theChart", flags).SetValue(preview, previewChart);
+		preview.ContextMenu = new ContextMenu();
 		MethodInfo invalidate = typeof(VBChartWin).GetMethod("InvalidateChart", flags);
 		previewChart.ChartChangedEvent += (Chart.ChartChangedEventHandler)Delegate.CreateDelegate(typeof(Chart.ChartChangedEventHandler), preview, invalidate);
 		if (autoFinishSeconds > 0)

@@ -113,14 +113,13 @@ namespace SolvoTro.IxsaVex.Charting.Designer
 		public ChartTypeDropDown()
 		{
 			DropDownStyle = ComboBoxStyle.DropDownList;
-			foreach (string name in Enum.GetNames(typeof(ChartType)))
-				Items.Add(name);
+			Items.AddRange(SolvoTro.IxsaVex.Designer.ChartTypeNames.GetFirstNames());
 		}
 
 		public ChartType SelectedChartType
 		{
 			get { return SelectedItem == null ? ChartType.Line2D : (ChartType)Enum.Parse(typeof(ChartType), (string)SelectedItem); }
-			set { SelectedItem = Enum.GetName(typeof(ChartType), value); }
+			set { SelectedItem = SolvoTro.IxsaVex.Designer.ChartTypeNames.FirstName(value.ToString()); }
 		}
 	}
 
@@ -192,6 +191,41 @@ namespace SolvoTro.IxsaVex.Charting.Designer
 
 namespace SolvoTro.IxsaVex.Designer
 {
+	/// <summary>The chart types by their first declared names. Some values have a second name, and
+	/// Enum.ToString may give either; the wizard tests chart types by the first.</summary>
+	internal sealed class ChartTypeNames
+	{
+		private ChartTypeNames() { }
+
+		public static string[] GetFirstNames()
+		{
+			ArrayList names = new ArrayList();
+			ArrayList values = new ArrayList();
+			foreach (System.Reflection.FieldInfo field in typeof(ChartType).GetFields(System.Reflection.BindingFlags.Public | System.Reflection.BindingFlags.Static))
+			{
+				object value = field.GetValue(null);
+				if (!values.Contains(value))
+				{
+					values.Add(value);
+					names.Add(field.Name);
+				}
+			}
+			return (string[])names.ToArray(typeof(string));
+		}
+
+		/// <summary>The first declared name of the chart type a name (either name) stands for.</summary>
+		public static string FirstName(string name)
+		{
+			if (name == null || !Enum.IsDefined(typeof(ChartType), name))
+				return name;
+			ChartType type = (ChartType)Enum.Parse(typeof(ChartType), name);
+			foreach (string first in GetFirstNames())
+				if ((ChartType)Enum.Parse(typeof(ChartType), first) == type)
+					return first;
+			return name;
+		}
+	}
+
 	/// <summary>The base of the wizard: a form on a chart that keeps its window position in the registry
 	/// section the wizard names.</summary>
 	public class WizardBaseChartDesigner : Form
@@ -439,215 +473,90 @@ namespace SolvoTro.IxsaVex.Designer.Wizard
 		}
 	}
 
-	/// <summary>Saves the chart as a template file or loads one into it.</summary>
+	/// <summary>Saves the chart as a template file or opens one into it. A save or an open that succeeds
+	/// ends the dialog with Yes, and SaveDialogResult or LoadDialogResult says which was done.</summary>
 	public class SaveOpenTemplateDialog : Form
 	{
 		private Chart chart;
 		private DialogResult saveResult = DialogResult.None;
 		private DialogResult loadResult = DialogResult.None;
+		private Label lblFileName = new Label();
+		private TextBox txtFileName = new TextBox();
+		private Button btnBrowse = new Button();
+		private Button btnSave = new Button();
+		private Button btnOpen = new Button();
+		private Button btnClose = new Button();
 
 		public SaveOpenTemplateDialog(Chart chart)
 		{
 			this.chart = chart;
-			Text = "Templates";
-			Size = new Size(300, 120);
-			Button save = new Button();
-			save.Text = "Save template...";
-			save.Dock = DockStyle.Top;
-			save.Click += new EventHandler(SaveClicked);
-			Button load = new Button();
-			load.Text = "Load template...";
-			load.Dock = DockStyle.Top;
-			load.Click += new EventHandler(LoadClicked);
-			Controls.Add(load);
-			Controls.Add(save);
+			Text = "Chart Templates";
+			FormBorderStyle = FormBorderStyle.FixedDialog;
+			StartPosition = FormStartPosition.CenterParent;
+			MaximizeBox = false;
+			MinimizeBox = false;
+			ShowInTaskbar = false;
+			ClientSize = new Size(420, 90);
+			lblFileName.Text = "Template file";
+			lblFileName.SetBounds(8, 12, 90, 18);
+			txtFileName.SetBounds(100, 10, 230, 20);
+			btnBrowse.Text = "Browse...";
+			btnBrowse.SetBounds(336, 8, 76, 24);
+			btnSave.Text = "Save";
+			btnSave.SetBounds(170, 52, 76, 26);
+			btnOpen.Text = "Open";
+			btnOpen.SetBounds(252, 52, 76, 26);
+			btnClose.Text = "Close";
+			btnClose.SetBounds(336, 52, 76, 26);
+			btnClose.DialogResult = DialogResult.Cancel;
+			btnBrowse.Click += new EventHandler(btnBrowse_Click);
+			btnSave.Click += new EventHandler(btnSave_Click);
+			btnOpen.Click += new EventHandler(btnOpen_Click);
+			Controls.AddRange(new Control[] { lblFileName, txtFileName, btnBrowse, btnSave, btnOpen, btnClose });
+			CancelButton = btnClose;
 		}
 
 		public DialogResult SaveDialogResult { get { return saveResult; } }
 
 		public DialogResult LoadDialogResult { get { return loadResult; } }
 
-		private void SaveClicked(object sender, EventArgs e)
-		{
-			using (SaveFileDialog dlg = new SaveFileDialog())
-			{
-				dlg.Filter = "Chart templates (*.xml)|*.xml";
-				saveResult = dlg.ShowDialog(this);
-				if (saveResult == DialogResult.OK)
-					chart.WriteTemplate(dlg.FileName, new TemplateFlags());
-			}
-			DialogResult = saveResult;
-		}
-
-		private void LoadClicked(object sender, EventArgs e)
+		private void btnBrowse_Click(object sender, EventArgs e)
 		{
 			using (OpenFileDialog dlg = new OpenFileDialog())
 			{
 				dlg.Filter = "Chart templates (*.xml)|*.xml|All files (*.*)|*.*";
-				loadResult = dlg.ShowDialog(this);
-				if (loadResult == DialogResult.OK)
-					chart.ReadTemplate(dlg.FileName, new TemplateFlags());
+				dlg.CheckFileExists = false;
+				if (dlg.ShowDialog(this) == DialogResult.OK)
+					txtFileName.Text = dlg.FileName;
 			}
-			DialogResult = loadResult;
-		}
-	}
-
-	internal partial class DataDialog
-	{
-		private Chart parentChart;
-		private Chart gsWinChart;
-		private Chart gsCustomWinChart;
-		private SeriesDrawing selectedSeriesDrawing;
-		private DataTable datatable = new DataTable("CustomData");
-		private DataTable datatableXAxisLabels = new DataTable("CustomXLabels");
-		private DataSet datasetLabels = new DataSet();
-		private ResourceManager resourceManager = new ResourceManager("GSWizardResource", System.Reflection.Assembly.GetExecutingAssembly());
-		private ToolTip toolTip = new ToolTip();
-		private ArrayList _arrMarkersOn = new ArrayList();
-		private ArrayList _arrSymbolsOn = new ArrayList();
-		private bool isLoading, isPageLoad, isBindingTrue, isApplyClicked, isShownCustomWarningMsg;
-		private bool propIsModified, propIsCustomValue, propIsWizardAsApplication;
-		private string propConnectionString = "";
-
-		private DataGrid dgCustomData = new DataGrid();
-		private DataGrid dgCustomColumnLabel = new DataGrid();
-		private ListBox lbChartSeries = new ListBox();
-		private RadioButton radioDataConnection = new RadioButton();
-		private RadioButton radioCustomData = new RadioButton();
-		private Panel panelDataConnection = new Panel();
-		private Panel panelCustomData = new Panel();
-		private TextBox txtConnectionString = new TextBox();
-		private TextBox txtQueryStatement = new TextBox();
-		private ComboBox cboXValue = new ComboBox(), cboYValue = new ComboBox(), cboZValue = new ComboBox();
-		private ComboBox cboHighValue = new ComboBox(), cboLowValue = new ComboBox(), cboOpenValue = new ComboBox(), cboCloseValue = new ComboBox();
-		private ComboBox cboAngleValue = new ComboBox(), cboRadiusValue = new ComboBox(), cboXAxisLabels = new ComboBox();
-		private Label labelXValue = new Label(), labelYValue = new Label(), lblZValue = new Label();
-		private Label lblHighValue = new Label(), lblLowValue = new Label(), lblOpenValue = new Label(), lblCloseValue = new Label();
-		private Label lblAngleValue = new Label(), lblRadiusValue = new Label(), lblChartSeries = new Label();
-		private Label lblConnectionString = new Label(), lblQueryStatement = new Label(), lblCustomData = new Label();
-		private Button btnApply = new Button(), btnFinish = new Button(), btnCancel = new Button(), btnHelp = new Button();
-		private Button btnSeriesAdd = new Button(), btnSeriesDelete = new Button(), btnTestConnection = new Button();
-
-		/// <summary>The data dialog on the wizard's chart: the series are edited on it directly.</summary>
-		public DataDialog(Chart chart)
-		{
-			parentChart = chart;
-			gsWinChart = chart;
-			gsCustomWinChart = chart;
-			Text = "Chart Data";
-			Size = new Size(640, 480);
-			radioDataConnection.Text = "Data connection";
-			radioCustomData.Text = "Custom data";
-			btnApply.Text = "Apply";
-			btnFinish.Text = "Finish";
-			btnCancel.Text = "Cancel";
-			btnHelp.Text = "Help";
-			btnSeriesAdd.Text = "Add";
-			btnSeriesDelete.Text = "Delete";
-			btnTestConnection.Text = "Test";
-			btnApply.Click += new EventHandler(btnApply_Click);
-			btnFinish.Click += new EventHandler(btnFinish_Click);
-			btnCancel.Click += new EventHandler(btnCancel_Click);
-			btnHelp.Click += new EventHandler(btnHelp_Click);
-			btnSeriesAdd.Click += new EventHandler(btnSeriesAdd_Click);
-			btnSeriesDelete.Click += new EventHandler(btnSeriesDelete_Click);
-			btnTestConnection.Click += new EventHandler(btnTestConnection_Click);
-			radioDataConnection.CheckedChanged += new EventHandler(radioDataConnection_CheckedChanged);
-			cboXValue.SelectedIndexChanged += new EventHandler(cboXValue_SelectedIndexChanged);
-			cboYValue.SelectedIndexChanged += new EventHandler(cboYValue_SelectedIndexChanged);
-			cboZValue.SelectedIndexChanged += new EventHandler(cboZValue_SelectedIndexChanged);
-			cboHighValue.SelectedIndexChanged += new EventHandler(cboHighValue_SelectedIndexChanged);
-			cboLowValue.SelectedIndexChanged += new EventHandler(cboLowValue_SelectedIndexChanged);
-			cboOpenValue.SelectedIndexChanged += new EventHandler(cboOpenValue_SelectedIndexChanged);
-			cboCloseValue.SelectedIndexChanged += new EventHandler(cboCloseValue_SelectedIndexChanged);
-			cboAngleValue.SelectedIndexChanged += new EventHandler(cboAngleValue_SelectedIndexChanged);
-			cboRadiusValue.SelectedIndexChanged += new EventHandler(cboRadiusValue_SelectedIndexChanged);
-			cboXAxisLabels.SelectedIndexChanged += new EventHandler(cboXAxisLabels_SelectedIndexChanged);
-			txtConnectionString.Leave += new EventHandler(txtConnectionString_Leave);
-			txtQueryStatement.Leave += new EventHandler(txtQueryStatement_Leave);
-			lbChartSeries.SelectedIndexChanged += new EventHandler(lbChartSeries_SelectedIndexChanged);
-			FlowLayoutPanel layout = new FlowLayoutPanel();
-			layout.Dock = DockStyle.Fill;
-			panelDataConnection.AutoSize = true;
-			panelCustomData.AutoSize = true;
-			panelDataConnection.Controls.AddRange(new Control[] { lblConnectionString, txtConnectionString, lblQueryStatement, txtQueryStatement, btnTestConnection });
-			panelCustomData.Controls.AddRange(new Control[] { lblCustomData, dgCustomData, dgCustomColumnLabel });
-			layout.Controls.AddRange(new Control[] {
-				radioDataConnection, radioCustomData, panelDataConnection, panelCustomData, lblChartSeries, lbChartSeries, btnSeriesAdd, btnSeriesDelete,
-				labelXValue, cboXValue, labelYValue, cboYValue, lblZValue, cboZValue, lblHighValue, cboHighValue, lblLowValue, cboLowValue,
-				lblOpenValue, cboOpenValue, lblCloseValue, cboCloseValue, lblAngleValue, cboAngleValue, lblRadiusValue, cboRadiusValue, cboXAxisLabels,
-				btnApply, btnFinish, btnCancel, btnHelp });
-			Controls.Add(layout);
 		}
 
-		public bool IsModified { get { return propIsModified; } set { propIsModified = value; } }
-		public bool IsCustomValue { get { return propIsCustomValue; } set { propIsCustomValue = value; } }
-		public bool IsWizardAsApplication { get { return propIsWizardAsApplication; } set { propIsWizardAsApplication = value; } }
-		public string ConnectionString { get { return propConnectionString; } set { propConnectionString = value == null ? "" : value; } }
-
-		/// <summary>Binds the component of the selected series to the column chosen in the drop-down.</summary>
-		private void BindComponent(ComboBox comboBox, SeriesComponent component)
+		private void btnSave_Click(object sender, EventArgs e)
 		{
-			if (selectedSeriesDrawing == null)
-				return;
-			Series series = selectedSeriesDrawing.GetSeries();
-			if (comboBox.SelectedItem == null || comboBox.SelectedItem.ToString().Length == 0)
-				series.RemoveComponent(component);
-			else
-				series.BindComponent(component, gsWinChart.OleDBConnect.OleDBDataProvider, comboBox.SelectedItem.ToString());
-			gsWinChart.ReconcileDataAndRecalc();
-		}
-
-		/// <summary>The series drawing of the series selected in the list (the first when none is).</summary>
-		private void SetSelectedSeriesDrawing()
-		{
-			int index = Math.Max(0, lbChartSeries.SelectedIndex);
-			selectedSeriesDrawing = gsWinChart.GetSeriesDrawing(index);
-		}
-
-		/// <summary>Enables the drop-downs of the components the chart type reads.</summary>
-		private void SetDataBindingAsPerChartType()
-		{
-			ChartType type = gsWinChart.ChartType;
-			bool highLow = type == ChartType.HighLow2D || type == ChartType.CandleStick2D || type == ChartType.Range2D || type == ChartType.Gantt2D;
-			bool polar = type == ChartType.Polar2D;
-			cboHighValue.Enabled = cboLowValue.Enabled = highLow;
-			cboOpenValue.Enabled = cboCloseValue.Enabled = type == ChartType.CandleStick2D || type == ChartType.HighLow2D;
-			cboAngleValue.Enabled = cboRadiusValue.Enabled = polar || type == ChartType.Bubble2D;
-			cboZValue.Enabled = type == ChartType.Bubble2D || type.ToString().EndsWith("3D");
-			cboYValue.Enabled = !highLow && !polar;
-		}
-
-		/// <summary>Fills the drop-downs with the columns of the query.</summary>
-		private void BindAxisDropDowns()
-		{
-			ArrayList columns = new ArrayList();
-			columns.Add("");
 			try
 			{
-				DataTable table = gsWinChart.OleDBConnect.OleDBDataProvider.GetDataTable();
-				if (table != null)
-					foreach (DataColumn column in table.Columns)
-						columns.Add(column.ColumnName);
+				chart.WriteTemplate(txtFileName.Text, new TemplateFlags());
+				saveResult = DialogResult.Yes;
+				DialogResult = DialogResult.Yes;
 			}
 			catch (Exception ex)
 			{
-				MessageBox.Show(ex.Message);
-			}
-			foreach (ComboBox combo in new ComboBox[] { cboXValue, cboYValue, cboZValue, cboHighValue, cboLowValue, cboOpenValue, cboCloseValue, cboAngleValue, cboRadiusValue, cboXAxisLabels })
-			{
-				combo.Items.Clear();
-				combo.Items.AddRange(columns.ToArray());
+				MessageBox.Show(this, ex.Message, Text);
 			}
 		}
 
-		/// <summary>Stores the connection and query on the chart and reads the bound series again.</summary>
-		private void SaveDataConnectionAndSeriesSettings()
+		private void btnOpen_Click(object sender, EventArgs e)
 		{
-			parentChart.OleDBConnect.ConnectString = txtConnectionString.Text;
-			parentChart.OleDBConnect.SelectString = txtQueryStatement.Text;
-			ConnectionString = txtConnectionString.Text;
-			parentChart.ReconcileDataAndRecalc();
+			try
+			{
+				chart.ReadTemplate(txtFileName.Text, new TemplateFlags());
+				loadResult = DialogResult.Yes;
+				DialogResult = DialogResult.Yes;
+			}
+			catch (Exception ex)
+			{
+				MessageBox.Show(this, ex.Message, Text);
+			}
 		}
 	}
 }

@@ -143,7 +143,7 @@ namespace SolvoTro.IxsaVex.Designer
     // settings.
     if (GetTrendMeanObject() == null)
     {
-     TrendMean tm = new TrendMean(SeriesComponent.Percent);
+     TrendMean tm = new TrendMean(SeriesComponent.Y);
      gsWizardChart.Chart.GetSeriesDrawing(cboTrendMeanSeries.SelectedIndex).AddTrend(tm);
     }
     colorPickerTrendMeanLineColor.Enabled = true;
@@ -618,6 +618,7 @@ namespace SolvoTro.IxsaVex.Designer
   /// </summary>
   internal bool IsChart3D(string chartType)
   {
+  	chartType = ChartTypeNames.FirstName(chartType);
    // Any name not listed below also yields false.
    bool returnBool = false;
 

@@ -15,6 +15,7 @@ namespace SolvoTro.IxsaVex.Designer
         /// </summary>
         private bool IsAxisCategory(string chartType)
 		{
+			chartType = ChartTypeNames.FirstName(chartType);
 			// The switch sets this on every path, so the initial false never reaches the return.
 			bool retValue = false;
 
@@ -74,6 +75,7 @@ namespace SolvoTro.IxsaVex.Designer
         /// </summary>
         private bool IsAxisMinorTickCountCategory(string chartType)
 		{
+			chartType = ChartTypeNames.FirstName(chartType);
 			bool retValue = false;
 
 			switch (chartType)
@@ -113,6 +115,7 @@ namespace SolvoTro.IxsaVex.Designer
 		/// </summary>
 		private bool IsPatternSymbolCategory(string chartType)
 		{
+			chartType = ChartTypeNames.FirstName(chartType);
 			bool retValue = false;
 
 			switch (chartType)
@@ -154,6 +157,7 @@ namespace SolvoTro.IxsaVex.Designer
 		/// </summary>
 		private bool IsSymbolOnCategory(string chartType)
 		{
+			chartType = ChartTypeNames.FirstName(chartType);
 			bool retValue = false;
 
 			switch (chartType)
@@ -193,6 +197,7 @@ namespace SolvoTro.IxsaVex.Designer
 		/// </summary>
 		private bool IsStatisticsCategory(string chartType)
 		{
+			chartType = ChartTypeNames.FirstName(chartType);
 			bool retValue = false;
 
 			switch (chartType)
@@ -232,6 +237,7 @@ namespace SolvoTro.IxsaVex.Designer
 		/// </summary>
 		private bool IsMarkerColorCategory(string chartType)
 		{
+			chartType = ChartTypeNames.FirstName(chartType);
 			bool retValue = false;
 
 			switch (chartType)
@@ -289,6 +295,7 @@ namespace SolvoTro.IxsaVex.Designer
 		/// </summary>
 		private bool IsMarkerLineThicknessCategory(string chartType)
 		{
+			chartType = ChartTypeNames.FirstName(chartType);
 			bool retValue = false;
 
 			switch (chartType)

@@ -255,6 +255,7 @@ namespace SolvoTro.IxsaVex.Designer
 		/* PIE */
 		private bool IsPie2D( string chartType )
 		{
+			chartType = ChartTypeNames.FirstName(chartType);
 			switch(chartType)
 			{
 				case "Pie2D" :
@@ -266,6 +267,7 @@ namespace SolvoTro.IxsaVex.Designer
 		
 		private bool IsPie3D(string chartType)
 		{
+			chartType = ChartTypeNames.FirstName(chartType);
 			switch(chartType)
 			{
 				case "Pie3D":
@@ -279,6 +281,7 @@ namespace SolvoTro.IxsaVex.Designer
 		/* POLAR */
 		private bool IsPolar(string chartType)
 		{
+			chartType = ChartTypeNames.FirstName(chartType);
 			switch( chartType )
 			{		
 				case "Polar2D" :
@@ -436,10 +439,8 @@ namespace SolvoTro.IxsaVex.Designer
 
 			for( int i=0 ; i<paletteColorList.Count; i++)
 			{
-				// Colors are compared by Name, not by value. A color built with Color.FromArgb has
-				// a hex-style name, while a known color such as Color.Red has its own name, so Red
-				// and FromArgb(255, 0, 0) count as different even though their ARGB values match.
-				if( ((Color)paletteColorList[i]).Name != ((Color)gsWizardChart.Chart.SeriesDefaults.MarkerColorList[i]).Name)
+				// Colors are compared by their ARGB values, so Red and FromArgb(255, 0, 0) match.
+				if( ((Color)paletteColorList[i]).ToArgb() != ((Color)gsWizardChart.Chart.SeriesDefaults.MarkerColorList[i]).ToArgb())
 					return (true);
 			}
 			return false;

@@ -275,9 +275,7 @@ namespace SolvoTro.IxsaVex.Designer
 
                         if (!panelTitlesChartTitleBorder.Contains(borderChartTitleCtrl))
                         {
-                            // This border control is configured with the key "TitleBackground",
-                            // the same key passed to backgroundTitleCtrl above.
-                            borderChartTitleCtrl.SetControlProperties("TitleBackground", gsWizardChart.Chart);
+                            borderChartTitleCtrl.SetControlProperties("TitleBorder", gsWizardChart.Chart);
                             panelTitlesChartTitleBorder.Controls.Add(borderChartTitleCtrl);
                             panelTitlesChartTitleBorder.BackColor = Color.Transparent;
                         }

@@ -400,6 +400,7 @@ namespace SolvoTro.IxsaVex.Designer
 		private static System.Collections.Hashtable chartTypeTable;
 		private void SetChartType(string chartType)
 		{
+			chartType = ChartTypeNames.FirstName(chartType);
 			if (chartTypeTable == null)
 			{
 				// Built once and shared by all instances through the static field. The initial
@@ -768,9 +769,7 @@ namespace SolvoTro.IxsaVex.Designer
 		private void btnTemplate_Click(object sender, System.EventArgs e)
 		{
 			dlgTemplate = new SaveOpenTemplateDialog(gsWizardChart.Chart);
-			// Show does not block, so DialogResult is read right after the dialog opens, not after
-			// the user finishes with it.
-			dlgTemplate.Show();
+			dlgTemplate.ShowDialog(this);
 			if (dlgTemplate.DialogResult == DialogResult.Yes)
 			{
 				DialogResult returnResult = dlgTemplate.SaveDialogResult;

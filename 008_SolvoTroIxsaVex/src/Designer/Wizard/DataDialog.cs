@@ -216,21 +216,13 @@ namespace SolvoTro.IxsaVex.Designer.Wizard
 				for (int dataPointIndex = 0; dataPointIndex < datatable.Columns.Count; dataPointIndex++) 
 				{
 					// A cell shows "(null)" when the series has fewer points than the grid has
-					// columns, when the point is hidden, or when its Y value is zero. Saving
-					// treats "(null)" like a blank cell, so a zero value comes back as a hidden
-					// point.
+					// columns or when the point is hidden. Saving treats "(null)" like a blank
+					// cell.
 					if (dataPointIndex < gsCustomWinChart.GetSeriesDrawing(seriesIndex).GetSeries().DataPointCount(SeriesComponent.YValues))
 					{
 						if (gsCustomWinChart.GetSeriesDrawing(seriesIndex).IsDataPointVisible(dataPointIndex))
 						{
-							if (series.GetValue(SeriesComponent.YValues, dataPointIndex) != 0)
-							{
-								datatable.Rows[seriesIndex][dataPointIndex] = series.GetValue(SeriesComponent.YValues, dataPointIndex);
-							}
-							else // If it is zero
-							{
-								datatable.Rows[seriesIndex][dataPointIndex] = "(null)";
-							}
+							datatable.Rows[seriesIndex][dataPointIndex] = series.GetValue(SeriesComponent.YValues, dataPointIndex);
 						}
 						else // Data Point is Hidden
 						{
@@ -278,19 +270,18 @@ namespace SolvoTro.IxsaVex.Designer.Wizard
 		{
 			// rowIndex is reused by the second loop that copies series into the parent chart.
 			int rowIndex = 0;
-			int lastTokenIndex = 0;
+			int lastTokenIndex = -1;
 
 			// Reset the chart and Clear out all other series
 			this.gsCustomWinChart.SeriesDrawingList.Clear();
 				
 			for (rowIndex = 0; rowIndex < datatable.Rows.Count; rowIndex++) 
 			{
-				lastTokenIndex = 0;
+				lastTokenIndex = -1;
 				for (int i = 0; i < datatable.Columns.Count; i++) 
 				{
 					// lastTokenIndex ends as the highest column index in this row holding a value
-					// other than blank or "(null)". A row whose only value sits in the first
-					// column leaves it at 0, so that row is skipped below just like an empty row.
+					// other than blank or "(null)", or -1 for an empty row.
 					if (datatable.Rows[rowIndex].ItemArray.GetValue(i) != null 
 						&& datatable.Rows[rowIndex].ItemArray.GetValue(i).ToString().Trim() != ""
 						&& datatable.Rows[rowIndex].ItemArray.GetValue(i).ToString().Trim() != "(null)" && lastTokenIndex < i)
@@ -300,7 +291,7 @@ namespace SolvoTro.IxsaVex.Designer.Wizard
 				}
 
 				// Create and populate a series only for rows holding data
-				if (lastTokenIndex > 0)
+				if (lastTokenIndex >= 0)
 				{
 					// Create series here only when needed				
 					if (rowIndex >= this.gsCustomWinChart.SeriesDrawingList.Count) // Create a new series if it doesn't exist
@@ -546,6 +537,7 @@ namespace SolvoTro.IxsaVex.Designer.Wizard
 		/// <param name="chart">The chart control of the main GSControl/VBChart.</param>
         public void GetGSControl(SolvoTro.IxsaVex.Charting.VBChartWin chart)
         {
+            gsWinChart = chart.Chart;
         }
 		
 		
@@ -687,8 +679,8 @@ namespace SolvoTro.IxsaVex.Designer.Wizard
 
 		private void btnApply_Click(object sender, System.EventArgs e) 
 		{
-			// Set on every Apply, whichever data source is selected.
-			IsCustomValue = true;
+			// Custom values only when the custom grid is the source, as Finish sets it.
+			IsCustomValue = this.radioCustomData.Checked;
 
 			// Only the checked data source is saved; with neither radio button checked no series
 			// change is made, but the chart is still relaid out.
