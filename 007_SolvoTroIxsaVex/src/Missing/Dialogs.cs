@@ -259,7 +259,24 @@ namespace SolvoTro.IxsaVex.Designer
 			{
 				dlg.Filter = "Chart templates (*.xml)|*.xml";
 				if (dlg.ShowDialog(this) == DialogResult.OK)
+				{
 					chart.WriteTemplate(dlg.FileName, new TemplateFlags());
+					SetTemplateDirectory(System.IO.Path.GetDirectoryName(dlg.FileName));
+				}
+			}
+		}
+
+		/// <summary>Records the folder of the templates where the wizard lists them from (its template drop-down).</summary>
+		public static void SetTemplateDirectory(string directory)
+		{
+			try
+			{
+				using (Microsoft.Win32.RegistryKey key = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(GlobalConstants.RegistryHKLMProductName + @"Designers\ChartTemplateSelector\"))
+					key.SetValue("templateDirectory", directory);
+			}
+			catch (Exception ex)
+			{
+				MessageBox.Show(ex.Message);
 			}
 		}
 	}

@@ -227,7 +227,7 @@ namespace SolvoTro.IxsaVex.Designer
 	}
 
 	/// <summary>The base of the wizard: a form on a chart that keeps its window position in the registry
-	/// section the wizard names.</summary>
+	/// section the wizard names, under HKLM as the wizard's other settings (Mono keeps it in files).</summary>
 	public class WizardBaseChartDesigner : Form
 	{
 		private Chart propChart;
@@ -258,7 +258,7 @@ namespace SolvoTro.IxsaVex.Designer
 		{
 			try
 			{
-				using (RegistryKey key = Registry.CurrentUser.OpenSubKey(RegistryPath))
+				using (RegistryKey key = Registry.LocalMachine.OpenSubKey(RegistryPath))
 				{
 					if (key != null && key.GetValue("Left") != null)
 					{
@@ -277,7 +277,7 @@ namespace SolvoTro.IxsaVex.Designer
 		{
 			try
 			{
-				using (RegistryKey key = Registry.CurrentUser.CreateSubKey(RegistryPath))
+				using (RegistryKey key = Registry.LocalMachine.CreateSubKey(RegistryPath))
 				{
 					key.SetValue("Left", Location.X);
 					key.SetValue("Top", Location.Y);
@@ -416,6 +416,10 @@ namespace SolvoTro.IxsaVex.Designer.Wizard
 		private string borderKey = "";
 		private int propAnnotationIndex;
 		private ResourceManager resourceManager = new ResourceManager("GSWizardResource", System.Reflection.Assembly.GetExecutingAssembly());
+		private Panel panelBorderTypeBody = new Panel();
+		private Label lblGradientDropShadow = new Label(), lblGradientShadowDistance = new Label();
+		private Label lblRaisedLoweredColor = new Label(), lblRaisedLoweredEdge = new Label(), lblRaisedLoweredTransparency = new Label();
+		private Label lblFadedEdgeColor = new Label(), lblFadedEdgeDistance = new Label();
 		private SolvoTro.IxsaVex.Charting.Designer.GSTrackBar sliderGradientShadowDistance = new SolvoTro.IxsaVex.Charting.Designer.GSTrackBar();
 		private SolvoTro.IxsaVex.Charting.Designer.GSTrackBar sliderRaisedLoweredEdge = new SolvoTro.IxsaVex.Charting.Designer.GSTrackBar();
 		private SolvoTro.IxsaVex.Charting.Designer.GSTrackBar sliderRaisedLoweredTransparency = new SolvoTro.IxsaVex.Charting.Designer.GSTrackBar();
@@ -430,17 +434,74 @@ namespace SolvoTro.IxsaVex.Designer.Wizard
 
 		public WizardBorderStyle()
 		{
-			sliderGradientShadowDistance.Maximum = 30;
-			sliderRaisedLoweredEdge.Maximum = 30;
-			sliderRaisedLoweredTransparency.Maximum = 100;
-			sliderFadedEdgeDistance.Maximum = 40;
-			FlowLayoutPanel panel = new FlowLayoutPanel();
-			panel.Dock = DockStyle.Fill;
-			panel.Controls.AddRange(new Control[] {
-				colorPickerGradientDropShadow, sliderGradientShadowDistance, txtGradientShadowDistance,
-				colorPickerRaisedLoweredColor, sliderRaisedLoweredEdge, txtRaisedLoweredEdge, sliderRaisedLoweredTransparency, txtRaisedLoweredTransparency,
-				colorPickerFadedEdgeColor, sliderFadedEdgeDistance, txtFadedEdgeDistance });
-			Controls.Add(panel);
+			InitializeComponent();
+		}
+
+		/// <summary>One row per border setting: its label, then its colour picker or its slider and text box,
+		/// with the ranges the text handlers accept.</summary>
+		private void InitializeComponent()
+		{
+			SuspendLayout();
+			Size = new Size(300, 250);
+			panelBorderTypeBody.SetBounds(4, 4, 292, 242);
+			sliderGradientShadowDistance.SetRange(1, 30);
+			sliderRaisedLoweredEdge.SetRange(1, 30);
+			sliderRaisedLoweredTransparency.SetRange(0, 100);
+			sliderFadedEdgeDistance.SetRange(1, 30);
+			Control[][] rows = {
+				new Control[] { lblGradientDropShadow, colorPickerGradientDropShadow },
+				new Control[] { lblGradientShadowDistance, sliderGradientShadowDistance, txtGradientShadowDistance },
+				new Control[] { lblRaisedLoweredColor, colorPickerRaisedLoweredColor },
+				new Control[] { lblRaisedLoweredEdge, sliderRaisedLoweredEdge, txtRaisedLoweredEdge },
+				new Control[] { lblRaisedLoweredTransparency, sliderRaisedLoweredTransparency, txtRaisedLoweredTransparency },
+				new Control[] { lblFadedEdgeColor, colorPickerFadedEdgeColor },
+				new Control[] { lblFadedEdgeDistance, sliderFadedEdgeDistance, txtFadedEdgeDistance } };
+			string[] texts = { "Drop shadow colour", "Shadow distance", "Raised/lowered colour", "Edge amount", "Edge transparency", "Faded edge colour", "Faded edge distance" };
+			for (int i = 0; i < rows.Length; i++)
+			{
+				int y = 10 + i * 32;
+				rows[i][0].Text = texts[i];
+				rows[i][0].SetBounds(6, y + 4, 124, 18);
+				if (rows[i].Length == 2)
+					rows[i][1].SetBounds(134, y + 2, 60, 20);
+				else
+				{
+					((TrackBar)rows[i][1]).TickStyle = TickStyle.None;
+					((TrackBar)rows[i][1]).AutoSize = false;
+					rows[i][1].SetBounds(134, y, 100, 26);
+					rows[i][2].SetBounds(238, y + 2, 44, 20);
+				}
+				panelBorderTypeBody.Controls.AddRange(rows[i]);
+			}
+			Controls.Add(panelBorderTypeBody);
+			Paint += new PaintEventHandler(WizardBorderStyle_Paint);
+			panelBorderTypeBody.Paint += new PaintEventHandler(panelBorderTypeBody_Paint);
+			WireEvents(true);
+			ResumeLayout(false);
+		}
+
+		/// <summary>The editing handlers, detached while the controls show a border.</summary>
+		private void WireEvents(bool on)
+		{
+			EventHandler[] handlers = {
+				new EventHandler(colorPickerGradientDropShadow_ColorChanged), new EventHandler(sliderGradientShadowDistance_Scroll), new EventHandler(txtGradientShadowDistance_TextChanged),
+				new EventHandler(colorPickerRaisedLoweredColor_ColorChanged), new EventHandler(sliderRaisedLoweredEdge_Scroll), new EventHandler(txtRaisedLoweredEdge_TextChanged),
+				new EventHandler(sliderRaisedLoweredTransparency_Scroll), new EventHandler(txtRaisedLoweredTransparency_TextChanged),
+				new EventHandler(colorPickerFadedEdgeColor_ColorChanged), new EventHandler(sliderFadedEdgeDistance_Scroll), new EventHandler(txtFadedEdgeDistance_TextChanged) };
+			if (on)
+			{
+				colorPickerGradientDropShadow.ColorChanged += handlers[0]; sliderGradientShadowDistance.Scroll += handlers[1]; txtGradientShadowDistance.TextChanged += handlers[2];
+				colorPickerRaisedLoweredColor.ColorChanged += handlers[3]; sliderRaisedLoweredEdge.Scroll += handlers[4]; txtRaisedLoweredEdge.TextChanged += handlers[5];
+				sliderRaisedLoweredTransparency.Scroll += handlers[6]; txtRaisedLoweredTransparency.TextChanged += handlers[7];
+				colorPickerFadedEdgeColor.ColorChanged += handlers[8]; sliderFadedEdgeDistance.Scroll += handlers[9]; txtFadedEdgeDistance.TextChanged += handlers[10];
+			}
+			else
+			{
+				colorPickerGradientDropShadow.ColorChanged -= handlers[0]; sliderGradientShadowDistance.Scroll -= handlers[1]; txtGradientShadowDistance.TextChanged -= handlers[2];
+				colorPickerRaisedLoweredColor.ColorChanged -= handlers[3]; sliderRaisedLoweredEdge.Scroll -= handlers[4]; txtRaisedLoweredEdge.TextChanged -= handlers[5];
+				sliderRaisedLoweredTransparency.Scroll -= handlers[6]; txtRaisedLoweredTransparency.TextChanged -= handlers[7];
+				colorPickerFadedEdgeColor.ColorChanged -= handlers[8]; sliderFadedEdgeDistance.Scroll -= handlers[9]; txtFadedEdgeDistance.TextChanged -= handlers[10];
+			}
 		}
 
 		public int AnnotationIndex { get { return propAnnotationIndex; } set { propAnnotationIndex = value; } }
@@ -459,17 +520,19 @@ namespace SolvoTro.IxsaVex.Designer.Wizard
 			Border border = SelectBorderStyle();
 			if (border == null)
 				return;
+			WireEvents(false);
 			colorPickerGradientDropShadow.Color = border.GradientDropShadowColor;
-			sliderGradientShadowDistance.Value = Math.Min(sliderGradientShadowDistance.Maximum, Math.Max(0, border.GradientShadowDistance));
+			sliderGradientShadowDistance.Value = border.GradientShadowDistance;
 			txtGradientShadowDistance.Text = border.GradientShadowDistance.ToString();
 			colorPickerRaisedLoweredColor.Color = border.RaisedLoweredColor;
-			sliderRaisedLoweredEdge.Value = Math.Min(sliderRaisedLoweredEdge.Maximum, Math.Max(0, border.RaisedLoweredEdgeAmount));
+			sliderRaisedLoweredEdge.Value = border.RaisedLoweredEdgeAmount;
 			txtRaisedLoweredEdge.Text = border.RaisedLoweredEdgeAmount.ToString();
-			sliderRaisedLoweredTransparency.Value = Math.Min(100, Math.Max(0, border.RaisedLoweredTransparency));
+			sliderRaisedLoweredTransparency.Value = border.RaisedLoweredTransparency;
 			txtRaisedLoweredTransparency.Text = border.RaisedLoweredTransparency.ToString();
 			colorPickerFadedEdgeColor.Color = border.FadedEdgeColor;
-			sliderFadedEdgeDistance.Value = Math.Min(sliderFadedEdgeDistance.Maximum, Math.Max(0, border.FadedEdgeDistance));
+			sliderFadedEdgeDistance.Value = border.FadedEdgeDistance;
 			txtFadedEdgeDistance.Text = border.FadedEdgeDistance.ToString();
+			WireEvents(true);
 		}
 	}
 

@@ -11,8 +11,8 @@ namespace SolvoTro.IxsaVex.Charting.Designer
 	internal class RoundedBox
 	{
 		internal Rectangle propRectangle = new Rectangle();
-		internal Color propFillColor = new Color();
-		internal Color propBorderColor = new Color();
+		internal Color propFillColor = Color.White;
+		internal Color propBorderColor = Color.FromArgb(86, 148, 238);
 		internal int propCornerWidth = 3;
 		internal int propCornerHeight = 3;
 
