@@ -288,6 +288,25 @@ namespace SolvoTro.IxsaVex.Widgets
 		Background BackgroundFill { get; }
 	}
 
+	/// <summary>A band of the scale from one value to another, filled with a background.</summary>
+	public class FillCondition : IFillCondition
+	{
+		private double minValue, maxValue;
+		private Background fill;
+
+		public FillCondition(double minValue, double maxValue, Background fill)
+		{
+			this.minValue = minValue;
+			this.maxValue = maxValue;
+			this.fill = fill;
+		}
+
+		public bool IsVisible() { return fill != null; }
+		public double MinValue() { return minValue; }
+		public double MaxValue() { return maxValue; }
+		public Background BackgroundFill { get { return fill; } }
+	}
+
 	/// <summary>Which mouse events of the widget are raised.</summary>
 	[TypeConverter(typeof(ExpandableObjectConverter))]
 	public class WidgetEventWrapper : PropertyObject
@@ -428,30 +447,60 @@ namespace SolvoTro.IxsaVex.Widgets
 		}
 	}
 
+	public abstract partial class ScaleDeviceBase
+	{
+		/// <summary>The size of the widest and of the highest scale label (empty when labels are off).</summary>
+		internal SizeF LargestLabel()
+		{
+			SizeF label = new SizeF(0, 0);
+			if (propScaleLabelsOn && propMajorTicks >= 2)
+			{
+				using (Bitmap bitmap = new Bitmap(1, 1))
+				using (Graphics g = Graphics.FromImage(bitmap))
+				{
+					for (int i = 0; i < propMajorTicks; i++)
+					{
+						SizeF size = g.MeasureString(GetScaleLabel(propScaleValueMin + (propScaleValueMax - propScaleValueMin) * i / (propMajorTicks - 1)), propScaleLabelProperties.Font);
+						label = new SizeF(Math.Max(label.Width, size.Width + 2), Math.Max(label.Height, size.Height));
+					}
+				}
+			}
+			return label;
+		}
+	}
+
 	public abstract partial class LinearScaleDevice
 	{
 		protected LinearScaleDevice(string deviceName) : base(deviceName)
 		{
 		}
 
-		/// <summary>The scale is a band ScaleThickness wide at the side ScalePosition names; its extents run
-		/// along the band.</summary>
+		/// <summary>The scale is a band ScaleThickness thick, centred across the margin area and running its
+		/// length; the ticks stand on the band's edge at the side ScalePosition names.</summary>
 		protected void CalculateScaleRect()
 		{
-			float thickness = Math.Min(propScaleThickness, IsVertical() ? marginRect.Width : marginRect.Height);
+			PlaceScale(marginRect, 0);
+		}
+
+		/// <summary>Places the band in the area; labelRoom is kept beside the band's labelled edge and the
+		/// band and that room together are centred across the area.</summary>
+		private void PlaceScale(RectangleF area, float labelRoom)
+		{
+			float thickness = Math.Max(0, Math.Min(propScaleThickness, (IsVertical() ? area.Width : area.Height) - labelRoom));
+			float start = ((IsVertical() ? area.Width : area.Height) - thickness - labelRoom) / 2;
 			switch (ScalePosition)
 			{
 				case ScalePosition.Left:
-					scaleRect = new RectangleF(marginRect.X, marginRect.Y, thickness, marginRect.Height);
+					scaleRect = new RectangleF(area.X + start + labelRoom, area.Y, thickness, area.Height);
 					break;
 				case ScalePosition.Right:
-					scaleRect = new RectangleF(marginRect.Right - thickness, marginRect.Y, thickness, marginRect.Height);
+					scaleRect = new RectangleF(area.X + start, area.Y, thickness, area.Height);
 					break;
 				case ScalePosition.Top:
-					scaleRect = new RectangleF(marginRect.X, marginRect.Y, marginRect.Width, thickness);
+					scaleRect = new RectangleF(area.X, area.Y + start + labelRoom, area.Width, thickness);
 					break;
 				default:
-					scaleRect = new RectangleF(marginRect.X, marginRect.Bottom - thickness, marginRect.Width, thickness);
+					scaleRect = new RectangleF(area.X, area.Y + start, area.Width, thickness);
 					break;
 			}
 			scaleRectInt = Rectangle.Round(scaleRect);
@@ -459,10 +508,22 @@ namespace SolvoTro.IxsaVex.Widgets
 			maxWorldExtent = IsVertical() ? scaleRect.Bottom : scaleRect.Right;
 		}
 
-		/// <summary>With AutoSize the scale fills the margin area as it is.</summary>
+		/// <summary>Best fit: the scale and its labels fill the whole device, the margins aside; the ends of
+		/// the scale move in by half a label so that the end labels stay inside.</summary>
 		protected void AutoReSize()
 		{
-			OriginalReSizing();
+			SizeF label = LargestLabel();
+			RectangleF area = new RectangleF(0, 0, Size.Width, Size.Height);
+			float labelRoom = label.Width > 0 ? propScaleLabelOffset + (IsVertical() ? label.Width : label.Height) : 0;
+			if (IsVertical())
+				area.Inflate(0, -label.Height / 2 - 1);
+			else
+				area.Inflate(-label.Width / 2 - 1, 0);
+			PlaceScale(area, labelRoom);
+			if (scaleRect.Width <= 0 || scaleRect.Height <= 0)
+				transformRatio = 0;
+			else
+				transformRatio = (maxWorldExtent - minWorldExtent) / (float)(propScaleValueMax - propScaleValueMin);
 		}
 	}
 
@@ -472,50 +533,136 @@ namespace SolvoTro.IxsaVex.Widgets
 		{
 		}
 
-		/// <summary>The arc's centre and radius in the margin area, leaving room for the labels; a half circle
-		/// or less sits on the edge ScaleOffsetDirection names.</summary>
+		/// <summary>The circle of the scale: as large as the margin area allows, centred in it or pushed to the
+		/// side ScaleOffsetDirection names; scaleRect is the circle's bounding square.</summary>
 		protected void CalculateScaleRect()
 		{
-			scaleRect = marginRect;
-			float labelRoom = ScaleLabelsOn ? Math.Max(0, propScaleLabelOffset) + 15 : 0;
-			float radius = Math.Max(1, Math.Min(scaleRect.Width, scaleRect.Height) / 2 - labelRoom);
-			PointF centre = new PointF(scaleRect.X + scaleRect.Width / 2, scaleRect.Y + scaleRect.Height / 2);
-			if (propSweepAngle <= 180)
+			float radius = Math.Max(1, Math.Min(marginRect.Width, marginRect.Height) / 2);
+			PointF centre = new PointF(marginRect.X + marginRect.Width / 2, marginRect.Y + marginRect.Height / 2);
+			switch (propScaleOffsetDirection)
 			{
-				switch (propScaleOffsetDirection)
-				{
-					case ScaleOffsetDirection.Bottom: centre.Y = scaleRect.Bottom - labelRoom; break;
-					case ScaleOffsetDirection.Top: centre.Y = scaleRect.Top + labelRoom; break;
-					case ScaleOffsetDirection.Left: centre.X = scaleRect.Left + labelRoom; break;
-					case ScaleOffsetDirection.Right: centre.X = scaleRect.Right - labelRoom; break;
-				}
+				case ScaleOffsetDirection.Left: centre.X = marginRect.Left + radius; break;
+				case ScaleOffsetDirection.Right: centre.X = marginRect.Right - radius; break;
+				case ScaleOffsetDirection.Top: centre.Y = marginRect.Top + radius; break;
+				case ScaleOffsetDirection.Bottom: centre.Y = marginRect.Bottom - radius; break;
 			}
-			originWorldPoint = centre;
-			radiusToScale = radius;
+			SetScaleCircle(centre, radius);
 		}
 
-		protected void AutoReSize()
+		internal void SetScaleCircle(PointF centre, float radius)
 		{
-			CalculateScaleRect();
+			originWorldPoint = centre;
+			radiusToScale = radius;
+			scaleRect = new RectangleF(centre.X - radius, centre.Y - radius, 2 * radius, 2 * radius);
+		}
+
+		/// <summary>Best fit of the swept arc (with its labels) into the device.</summary>
+		protected abstract void AutoReSize();
+
+		/// <summary>How far labels and outside ticks reach beyond the scale's radius.</summary>
+		internal float LabelReach()
+		{
+			SizeF label = LargestLabel();
+			return TickReach() + (label.Width > 0 ? Math.Max(0, propScaleLabelOffset) + Math.Max(label.Width, label.Height) : 0);
+		}
+
+		private float TickReach()
+		{
+			return propTickDrawStyle == TickDrawStyle.OutsideAxis ? propTickSize : propTickDrawStyle == TickDrawStyle.ThroughAxis ? propTickSize / 2f : 0;
+		}
+
+		/// <summary>The points that bound the dial of the radius about (0, 0): the hub, both ends of the arc and
+		/// each quarter point it passes, and the corners of each label box, which lies outward from its
+		/// tick as the labels' automatic alignment puts it.</summary>
+		internal PointF[] DialPoints(float radius, float hub)
+		{
+			System.Collections.Generic.List<PointF> pts = new System.Collections.Generic.List<PointF>();
+			pts.Add(new PointF(-hub, -hub));
+			pts.Add(new PointF(hub, hub));
+			float tickOut = radius + TickReach();
+			System.Collections.Generic.List<float> angles = new System.Collections.Generic.List<float>();
+			angles.Add(propStartAngle);
+			angles.Add(propStartAngle + propSweepAngle);
+			for (int quarter = (propStartAngle / 90 + 1) * 90; quarter < propStartAngle + propSweepAngle; quarter += 90)
+				angles.Add(quarter);
+			foreach (float angle in angles)
+			{
+				double rad = angle * Math.PI / 180;
+				pts.Add(new PointF((float)(Math.Cos(rad) * tickOut), (float)(Math.Sin(rad) * tickOut)));
+			}
+			SizeF label = LargestLabel();
+			for (int i = 0; label.Width > 0 && i < propMajorTicks; i++)
+			{
+				double rad = (propStartAngle + (double)propSweepAngle * i / (propMajorTicks - 1)) * Math.PI / 180;
+				float cos = (float)Math.Cos(rad), sin = (float)Math.Sin(rad);
+				float r = tickOut + Math.Max(0, propScaleLabelOffset);
+				float x = cos * r, y = sin * r;
+				float left = cos > 0.01f ? x : cos < -0.01f ? x - label.Width : x - label.Width / 2;
+				float top = sin > 0.01f ? y : sin < -0.01f ? y - label.Height : y - label.Height / 2;
+				pts.Add(new PointF(left, top));
+				pts.Add(new PointF(left + label.Width, top + label.Height));
+			}
+			return pts.ToArray();
 		}
 	}
 
 	public partial class Meter
 	{
-		/// <summary>Adds to the path the arc of the scale, widened by the padding and bulging out at each major
-		/// tick around its label.</summary>
+		/// <summary>Makes the dial as large as the device holds, with its labels, and places it as
+		/// ScaleOffsetDirection says.</summary>
+		protected override void AutoReSize()
+		{
+			float widestBase = 0;
+			foreach (MeterNeedle needle in NeedleList)
+				widestBase = Math.Max(widestBase, needle.WidthAtBase / 100f);
+			float low = 1, high = Math.Max(Size.Width, Size.Height);
+			RectangleF box = Bounds(low, widestBase);
+			for (int step = 0; step < 30; step++)
+			{
+				float mid = (low + high) / 2;
+				RectangleF b = Bounds(mid, widestBase);
+				if (b.Width <= Size.Width && b.Height <= Size.Height)
+				{
+					low = mid;
+					box = b;
+				}
+				else
+					high = mid;
+			}
+			float left = (Size.Width - box.Width) / 2, top = (Size.Height - box.Height) / 2;
+			switch (propScaleOffsetDirection)
+			{
+				case ScaleOffsetDirection.Left: left = 0; break;
+				case ScaleOffsetDirection.Right: left = Size.Width - box.Width; break;
+				case ScaleOffsetDirection.Top: top = 0; break;
+				case ScaleOffsetDirection.Bottom: top = Size.Height - box.Height; break;
+			}
+			SetScaleCircle(new PointF(left - box.X, top - box.Y), low);
+		}
+
+		/// <summary>The box round the dial of the radius, about (0, 0).</summary>
+		private RectangleF Bounds(float radius, float widestBase)
+		{
+			PointF[] pts = DialPoints(radius, radius * widestBase);
+			double maxDist = 0;
+			float minX = float.MaxValue, maxX = float.MinValue, minY = float.MaxValue, maxY = float.MinValue;
+			PointF origin = originWorldPoint;
+			originWorldPoint = PointF.Empty;
+			for (int i = 0; i < pts.Length; i++)
+				DetermineMinMax(pts, ref maxDist, ref minX, ref maxX, ref minY, ref maxY, i);
+			originWorldPoint = origin;
+			return RectangleF.FromLTRB(minX, minY, maxX, maxY);
+		}
+
+		/// <summary>Adds to the path the arc round the scale and its labels, the padding beyond them, from a
+		/// little before the first tick to a little past the last.</summary>
 		private void CreatArcPath(GraphicsPath outlinePath, int padding, Graphics g, float radianInterval, double scaleInterval, ref float startRadians)
 		{
-			float radius = Radius + propScaleLabelOffset + padding;
-			for (int tick = 0; tick < propMajorTicks; tick++)
-			{
-				string label = GetScaleLabel(propScaleValueMin + tick * scaleInterval);
-				SizeF size = g.MeasureString(label, propScaleLabelProperties.Font);
-				float r = radius + Math.Max(size.Width, size.Height);
-				float angle = startRadians + tick * radianInterval;
-				outlinePath.AddLine(Origin.X + (float)Math.Cos(angle) * r, Origin.Y + (float)Math.Sin(angle) * r,
-					Origin.X + (float)Math.Cos(angle + radianInterval / 2) * r, Origin.Y + (float)Math.Sin(angle + radianInterval / 2) * r);
-			}
+			float radius = Radius + LabelReach() + padding;
+			float extra = (float)(Math.Atan2(LabelReach() / 2 + padding, radius) * 180 / Math.PI);
+			float start = startRadians * 180f / (float)Math.PI - extra;
+			float sweep = Math.Min(360, propSweepAngle + 2 * extra);
+			outlinePath.AddArc(Origin.X - radius, Origin.Y - radius, 2 * radius, 2 * radius, start, sweep);
 			startRadians += radianInterval * Math.Max(0, propMajorTicks - 1);
 		}
 	}
@@ -548,45 +695,58 @@ namespace SolvoTro.IxsaVex.Widgets
 		}
 	}
 
+	public abstract partial class LinearScaleDevice
+	{
+		/// <summary>A lane along the whole scale, across from cross to cross + width, and the part of it from
+		/// the scale's minimum up to the value.</summary>
+		internal void LaneRects(float cross, float width, double value, out Rectangle lane, out Rectangle fill)
+		{
+			PointF valuePt = TransformValueToScreenPoint(Math.Max(ScaleValueMin, Math.Min(ScaleValueMax, value)));
+			if (IsVertical())
+			{
+				lane = Rectangle.Round(new RectangleF(cross, scaleRect.Top, width, scaleRect.Height));
+				fill = ReverseScale
+					? Rectangle.Round(new RectangleF(cross, scaleRect.Top, width, valuePt.Y - scaleRect.Top))
+					: Rectangle.Round(new RectangleF(cross, valuePt.Y, width, scaleRect.Bottom - valuePt.Y));
+			}
+			else
+			{
+				lane = Rectangle.Round(new RectangleF(scaleRect.Left, cross, scaleRect.Width, width));
+				fill = ReverseScale
+					? Rectangle.Round(new RectangleF(valuePt.X, cross, scaleRect.Right - valuePt.X, width))
+					: Rectangle.Round(new RectangleF(scaleRect.Left, cross, valuePt.X - scaleRect.Left, width));
+			}
+		}
+	}
+
 	public partial class Thermometer
 	{
 		public Thermometer() : this("Thermometer") { }
 
 		public Thermometer(string deviceName) : base(deviceName)
 		{
-			propThermometerBackground = new Background(0, Color.White);
-			propThermometerFill = new Background(0, Color.Red);
-			propThermometerWidth = 12;
+			needle = new SliderNeedle();
+			CommonConstructor();
+			propThermometerFill.Color = Color.Red;
+			propThermometerWidth = 10;
 			propThermometerOffset = 10;
 			propBorderLabelName = "";
-			propLabelFormatMask = "n";
-			needle = new SliderNeedle();
-			needle.LinearScaleDevice = this;
-			propThermometerBackground.PropertyChangedEvent += new PropertyObject.PropertyChangedEventHandler(PropertyChangedHandler);
-			propThermometerFill.PropertyChangedEvent += new PropertyObject.PropertyChangedEventHandler(PropertyChangedHandler);
+			propLabelFormatMask = "";
 		}
 
-		/// <summary>The tube beside the scale and the part of it filled up to the value.</summary>
+		/// <summary>The tube ThermometerOffset inside the scale's tick edge, and the part of it filled up to
+		/// the value (the scale itself is laid out by the base class).</summary>
 		private new void OriginalReSizing()
 		{
-			base.OriginalReSizing();
-			PointF valuePt = TransformValueToScreenPoint(Math.Max(ScaleValueMin, Math.Min(ScaleValueMax, propValue)));
-			if (IsVertical())
+			float cross;
+			switch (ScalePosition)
 			{
-				float x = ScalePosition == ScalePosition.Left ? scaleRect.Right + propThermometerOffset : scaleRect.Left - propThermometerOffset - propThermometerWidth;
-				thermometerRect = Rectangle.Round(new RectangleF(x, scaleRect.Top, propThermometerWidth, scaleRect.Height));
-				thermometerFillRect = ReverseScale
-					? Rectangle.Round(new RectangleF(x, scaleRect.Top, propThermometerWidth, valuePt.Y - scaleRect.Top))
-					: Rectangle.Round(new RectangleF(x, valuePt.Y, propThermometerWidth, scaleRect.Bottom - valuePt.Y));
+				case ScalePosition.Left: cross = scaleRect.Left + propThermometerOffset; break;
+				case ScalePosition.Right: cross = scaleRect.Right - propThermometerOffset - propThermometerWidth; break;
+				case ScalePosition.Top: cross = scaleRect.Top + propThermometerOffset; break;
+				default: cross = scaleRect.Bottom - propThermometerOffset - propThermometerWidth; break;
 			}
-			else
-			{
-				float y = ScalePosition == ScalePosition.Top ? scaleRect.Bottom + propThermometerOffset : scaleRect.Top - propThermometerOffset - propThermometerWidth;
-				thermometerRect = Rectangle.Round(new RectangleF(scaleRect.Left, y, scaleRect.Width, propThermometerWidth));
-				thermometerFillRect = ReverseScale
-					? Rectangle.Round(new RectangleF(valuePt.X, y, scaleRect.Right - valuePt.X, propThermometerWidth))
-					: Rectangle.Round(new RectangleF(scaleRect.Left, y, valuePt.X - scaleRect.Left, propThermometerWidth));
-			}
+			LaneRects(cross, propThermometerWidth, propValue, out thermometerRect, out thermometerFillRect);
 		}
 
 		private void AutoReSizing()
@@ -601,38 +761,18 @@ namespace SolvoTro.IxsaVex.Widgets
 
 		public Slider(string deviceName) : base(deviceName)
 		{
-			propSliderBackground = new Background(0, Color.LightGray);
-			propNeedleFill = new Background(0, Color.SteelBlue);
-			propNeedleFillEnabled = true;
-			propSliderWidth = 8;
-			propNeedle = new SliderNeedle();
-			propNeedle.LinearScaleDevice = this;
-			propSliderBackground.PropertyChangedEvent += new PropertyObject.PropertyChangedEventHandler(PropertyChangedHandler);
-			propNeedleFill.PropertyChangedEvent += new PropertyObject.PropertyChangedEventHandler(PropertyChangedHandler);
-			propNeedle.PropertyChangedEvent += new PropertyObject.PropertyChangedEventHandler(PropertyChangedHandler);
+			CommonConstructor();
+			propSliderBackground.Color = Color.LightGray;
+			propNeedleFill.Color = Color.SteelBlue;
+			propSliderWidth = 22;
 		}
 
 		/// <summary>The slot along the middle of the scale and the part of it filled up to the needle.</summary>
 		protected override void CalculateLayout()
 		{
 			base.CalculateLayout();
-			PointF valuePt = TransformValueToScreenPoint(Math.Max(ScaleValueMin, Math.Min(ScaleValueMax, propNeedle.Value)));
-			if (IsVertical())
-			{
-				float x = scaleRect.Left + (scaleRect.Width - propSliderWidth) / 2;
-				sliderRect = Rectangle.Round(new RectangleF(x, scaleRect.Top, propSliderWidth, scaleRect.Height));
-				needleFillRect = ReverseScale
-					? Rectangle.Round(new RectangleF(x, scaleRect.Top, propSliderWidth, valuePt.Y - scaleRect.Top))
-					: Rectangle.Round(new RectangleF(x, valuePt.Y, propSliderWidth, scaleRect.Bottom - valuePt.Y));
-			}
-			else
-			{
-				float y = scaleRect.Top + (scaleRect.Height - propSliderWidth) / 2;
-				sliderRect = Rectangle.Round(new RectangleF(scaleRect.Left, y, scaleRect.Width, propSliderWidth));
-				needleFillRect = ReverseScale
-					? Rectangle.Round(new RectangleF(valuePt.X, y, scaleRect.Right - valuePt.X, propSliderWidth))
-					: Rectangle.Round(new RectangleF(scaleRect.Left, y, valuePt.X - scaleRect.Left, propSliderWidth));
-			}
+			float cross = IsVertical() ? scaleRect.Left + (scaleRect.Width - propSliderWidth) / 2 : scaleRect.Top + (scaleRect.Height - propSliderWidth) / 2;
+			LaneRects(cross, propSliderWidth, propNeedle.Value, out sliderRect, out needleFillRect);
 		}
 	}
 
@@ -642,43 +782,51 @@ namespace SolvoTro.IxsaVex.Widgets
 
 		public LinearNeedle(string needleName) : base(needleName)
 		{
-			propNeedlePosition = NeedlePosition.Outside;
+			propNeedlePosition = NeedlePosition.Inside;
 			propNeedleType = NeedleType.Arrow;
-			propWidth = 10;
-			propHeight = 10;
-			needlePath = new GraphicsPath();
+			propWidth = 30;
+			propHeight = 15;
+		}
+
+		/// <summary>Width is the needle's size along the screen's x axis and Height along y, whichever way it
+		/// points: the length from the point back and the breadth across.</summary>
+		private float Length(NeedleLocation location)
+		{
+			return location == NeedleLocation.Left || location == NeedleLocation.Right ? propWidth : propHeight;
+		}
+
+		private float Breadth(NeedleLocation location)
+		{
+			return location == NeedleLocation.Left || location == NeedleLocation.Right ? propHeight : propWidth;
 		}
 
 		/// <summary>A triangle pointing at the point from the side the needle sits on.</summary>
 		private void CreateArrowPath(PointF p, NeedleLocation location)
 		{
-			PointF back = Back(p, location, propHeight);
-			PointF[] tri = Side(back, location, propWidth / 2f);
+			PointF[] back = Side(Back(p, location, Length(location)), location, Breadth(location) / 2);
 			needlePath = new GraphicsPath();
-			needlePath.AddPolygon(new PointF[] { p, tri[0], tri[1] });
-			labelPoint = Back(p, location, propHeight + LabelOffset);
+			needlePath.AddPolygon(new PointF[] { p, back[0], back[1] });
+			labelPoint = Back(p, location, Length(location) + LabelOffset);
 		}
 
 		/// <summary>A bar from the point away from the scale.</summary>
 		private void CreateBarPath(PointF p, NeedleLocation location)
 		{
-			PointF[] near = Side(p, location, propWidth / 2f);
-			PointF back = Back(p, location, propHeight);
-			PointF[] far = Side(back, location, propWidth / 2f);
+			PointF[] near = Side(p, location, Breadth(location) / 2);
+			PointF[] far = Side(Back(p, location, Length(location)), location, Breadth(location) / 2);
 			needlePath = new GraphicsPath();
 			needlePath.AddPolygon(new PointF[] { near[0], near[1], far[1], far[0] });
-			labelPoint = Back(p, location, propHeight + LabelOffset);
+			labelPoint = Back(p, location, Length(location) + LabelOffset);
 		}
 
-		/// <summary>A bar with a notch cut to the point.</summary>
+		/// <summary>A bar with a V notch cut into its end at the point, a third of its length deep.</summary>
 		private void CreateNotchPath(PointF p, NeedleLocation location)
 		{
-			PointF back = Back(p, location, propHeight);
-			PointF[] far = Side(back, location, propWidth / 2f);
-			PointF[] mid = Side(Back(p, location, propHeight / 3f), location, propWidth / 2f);
+			PointF[] near = Side(p, location, Breadth(location) / 2);
+			PointF[] far = Side(Back(p, location, Length(location)), location, Breadth(location) / 2);
 			needlePath = new GraphicsPath();
-			needlePath.AddPolygon(new PointF[] { p, mid[0], far[0], far[1], mid[1] });
-			labelPoint = Back(p, location, propHeight + LabelOffset);
+			needlePath.AddPolygon(new PointF[] { near[0], Back(p, location, Length(location) / 3), near[1], far[1], far[0] });
+			labelPoint = Back(p, location, Length(location) + LabelOffset);
 		}
 
 		/// <summary>The point the distance away from p, on the side of the scale the needle sits.</summary>
@@ -740,16 +888,19 @@ namespace SolvoTro.IxsaVex.Widgets
 	public partial class MeterZone
 	{
 
-		/// <summary>The ring sector of the meter from ValueStart to ValueEnd, ThicknessPercent of the radius
-		/// deep.</summary>
+		/// <summary>The ring sector of the meter from ValueStart to ValueEnd, reaching in from the scale
+		/// ThicknessPercent of the way to the hub (the base of the widest needle).</summary>
 		public void Paint(PaintEventArgs e, Meter meter)
 		{
 			try
 			{
 				if (!IsVisible || meter.Radius <= 0)
 					return;
+				float hub = 0;
+				foreach (MeterNeedle needle in meter.NeedleList)
+					hub = Math.Max(hub, meter.Radius * needle.WidthAtBase / 100f);
 				float outer = meter.Radius;
-				float inner = outer * (1f - Math.Max(0, Math.Min(100, ThicknessPercent)) / 100f);
+				float inner = outer - (outer - hub) * ThicknessPercent / 100f;
 				float a1 = meter.TransformValueToAngle(ValueStart), a2 = meter.TransformValueToAngle(ValueEnd);
 				PointF c = meter.Origin;
 				zonePath = new GraphicsPath();
@@ -784,11 +935,11 @@ namespace SolvoTro.IxsaVex.Widgets
 		}
 	}
 
-	/// <summary>A stop light or row of lamps: bulbs side by side, each lit or not.</summary>
+	/// <summary>A stop light or row of lamps: bulbs in a column (or a row, when the margin area is wider
+	/// than high), each lit or not.</summary>
 	public class StopLight : DeviceBase
 	{
 		private BulbList propBulbList = new BulbList();
-		private bool propVertical = true;
 
 		public StopLight() : this("StopLight") { }
 
@@ -797,18 +948,17 @@ namespace SolvoTro.IxsaVex.Widgets
 			propBulbList.SetDeviceBackPointer(this);
 		}
 
-		[DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
+		[Description("Press the button to pop up the bulb list dialog."), Category("Appearance")]
+		[Editor(typeof(BulbListEditor), typeof(System.Drawing.Design.UITypeEditor))]
+		[PersistenceMode(PersistenceMode.InnerProperty), DesignerSerializationVisibility(DesignerSerializationVisibility.Content)]
 		public BulbList BulbList { get { return propBulbList; } }
-
-		[DefaultValue(true)]
-		public bool Vertical { get { return propVertical; } set { propVertical = value; FireChangedEvent(); } }
 
 		public override DeviceType GetDeviceType()
 		{
 			return DeviceType.StopLight;
 		}
 
-		/// <summary>The index of the bulb at the point, or -1.</summary>
+		/// <summary>The index of the bulb whose cell holds the point, or -1.</summary>
 		public override double GetScaleValue(PointF p)
 		{
 			for (int i = 0; i < propBulbList.Count; i++)
@@ -819,12 +969,22 @@ namespace SolvoTro.IxsaVex.Widgets
 			return -1;
 		}
 
-		/// <summary>The cell of the bulb: the margin area split evenly along the light.</summary>
+		protected override bool IsPointInSubObject(Point p, WidgetMouseEventArgs widgetArgs)
+		{
+			for (int i = propBulbList.Count - 1; i >= 0; i--)
+			{
+				if (((Bulb)propBulbList[i]).IsPointInBulb(p, widgetArgs))
+					return true;
+			}
+			return false;
+		}
+
+		/// <summary>The cell of the bulb: the margin area split evenly along its longer side.</summary>
 		internal RectangleF GetBulbRect(int index)
 		{
 			CalculateMarginRect();
 			int count = Math.Max(1, propBulbList.Count);
-			if (propVertical)
+			if (marginRect.Height >= marginRect.Width)
 			{
 				float h = marginRect.Height / count;
 				return new RectangleF(marginRect.X, marginRect.Y + index * h, marginRect.Width, h);
@@ -836,16 +996,12 @@ namespace SolvoTro.IxsaVex.Widgets
 		protected override void PaintDevice(PaintEventArgs e)
 		{
 			for (int i = 0; i < propBulbList.Count; i++)
-			{
-				Bulb bulb = (Bulb)propBulbList[i];
-				if (bulb.IsVisible)
-					bulb.PaintBulb(e, GetBulbRect(i));
-			}
+				((Bulb)propBulbList[i]).PaintBulb(e, GetBulbRect(i));
 		}
 
 		protected override void WriteDeviceToXmlNode(XmlDocument doc, TemplateWidgetFlags flags, XmlElement element)
 		{
-			XmlHelper.WriteElementString(doc, element, "vertical", propVertical.ToString());
+			base.WriteDeviceToXmlNode(doc, flags, element);
 			XmlElement bulbs = propBulbList.WriteProperties(doc, flags, "bulbList");
 			if (bulbs != null)
 				element.AppendChild(bulbs);
@@ -853,15 +1009,18 @@ namespace SolvoTro.IxsaVex.Widgets
 
 		protected override void ReadDeviceFromXmlNode(XmlNode node, TemplateWidgetFlags flags)
 		{
-			if (XmlHelper.DoesElementExist(node, "vertical")) propVertical = XmlHelper.ReadElementBoolean(node, "vertical");
-			XmlNode bulbs = XmlHelper.GetChildNode(node, "bulbList");
-			if (bulbs != null)
-				propBulbList.ReadProperties(bulbs, flags);
+			base.ReadDeviceFromXmlNode(node, flags);
+			if (XmlHelper.DoesElementExist(node, "bulbList"))
+				propBulbList.ReadProperties(XmlHelper.GetChildNode(node, "bulbList"), flags);
 		}
 
 		public override void WriteImageMapInfo(HtmlTextWriter output)
 		{
-			propBulbList.WriteImageMapInfo(output, Location);
+			if (IsVisible)
+			{
+				propBulbList.WriteImageMapInfo(output, Location);
+				base.WriteImageMapInfo(output);
+			}
 		}
 	}
 }

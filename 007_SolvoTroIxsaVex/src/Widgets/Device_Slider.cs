@@ -151,11 +151,10 @@ namespace SolvoTro.IxsaVex.Widgets
 				}
 	
 				
-				// The rectangles are relative to the device, so the device location is added for
-				// the border, which is drawn in absolute coordinates.
+				// The rectangles are relative to the device, as are the coordinates Paint has set up.
 				ControlPaint.DrawBorder3D(e.Graphics, 
-					this.sliderRect.X + this.Location.X,
-					this.sliderRect.Y + this.Location.Y, 
+					this.sliderRect.X,
+					this.sliderRect.Y, 
 					this.sliderRect.Width, 
 					this.sliderRect.Height, 
 					Border3DStyle.Sunken);

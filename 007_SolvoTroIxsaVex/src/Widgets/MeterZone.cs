@@ -64,7 +64,7 @@ namespace SolvoTro.IxsaVex.Widgets
 			}
 		}
 		// Holds the tooltip text
-		internal string		propTooltipText	= "";
+		internal string		propTooltipText	= "Zone";
 		/// <summary>
 		/// Indicates the text to display in the popup tooltip.
 		/// </summary>

@@ -292,10 +292,9 @@ namespace SolvoTro.IxsaVex.Widgets
                 // Fill conditions are painted after the plain fill so they can cover it, and
                 // before the border so the border stays on top.
                 PaintFillConditions(e, thermometerFillRect);
-                // The fills get thermometerRect as it is, but the sunken border is drawn at that
-                // rectangle shifted by Location, so both rectangles are held relative to the
-                // device.
-                ControlPaint.DrawBorder3D(e.Graphics, thermometerRect.X + Location.X, thermometerRect.Y + Location.Y, thermometerRect.Width, thermometerRect.Height, Border3DStyle.Sunken);
+                // The sunken border goes round thermometerRect in the device coordinates that Paint
+                // has already set up.
+                ControlPaint.DrawBorder3D(e.Graphics, thermometerRect.X, thermometerRect.Y, thermometerRect.Width, thermometerRect.Height, Border3DStyle.Sunken);
                 // The caller's smoothing mode is put back before the label is updated; the catch
                 // block restores it too, so a failed paint does not leave the Graphics changed.
                 e.Graphics.SmoothingMode = sm;
@@ -389,7 +388,7 @@ namespace SolvoTro.IxsaVex.Widgets
                 }
                 if (Charting.XmlHelper.DoesElementExist(node, "value"))
                 {
-                    Value = Charting.XmlHelper.ReadElementInt(node, "value");					
+                    Value = Charting.XmlHelper.ReadElementDouble(node, "value");					
                 }
                 if (Charting.XmlHelper.DoesElementExist(node, "thermometerOffset"))
                 {
