@@ -137,8 +137,8 @@ namespace SolvoTro.IxsaVex.Charting
                 double dY = (double)(newSize.Height - oldSize.Height);
                 int locX = Location.X;
                 int locY = Location.Y;
-                int newX = internalSize.Width;
-                int newY = internalSize.Height;
+                int newX = Size.Width;
+                int newY = Size.Height;
                 // Any value that has no case here, including TopLeft, leaves location and size
                 // unchanged, which keeps a TopLeft-anchored object fixed.
                 switch (Anchor) {

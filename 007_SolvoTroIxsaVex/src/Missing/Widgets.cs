@@ -32,7 +32,7 @@ namespace SolvoTro.IxsaVex.Widgets
 		public Widget()
 		{
 			propSize = new Size(600, 400);
-			propSmoothingMode = SmoothingMode.AntiAlias;
+			propSmoothingMode = SmoothingMode.HighQuality;
 			propImageMapUrl = "";
 			propTooltipText = "";
 			propImageMapExtraString = "";
@@ -1048,7 +1048,7 @@ namespace SolvoTro.IxsaVex.Designer
 
 namespace SolvoTro.IxsaVex.Designer
 {
-	/// <summary>Adds a device of the chosen type to a widget.</summary>
+	/// <summary>Adds a device of the chosen type to a widget, filling it.</summary>
 	public class DeviceSelector : BaseWidgetDesigner
 	{
 		private ListBox types = new ListBox();
@@ -1056,40 +1056,57 @@ namespace SolvoTro.IxsaVex.Designer
 		public DeviceSelector(SolvoTro.IxsaVex.Widgets.Widget widget) : base(widget)
 		{
 			Text = "Device Selector";
+			FormBorderStyle = FormBorderStyle.FixedDialog;
+			MinimizeBox = MaximizeBox = false;
+			StartPosition = FormStartPosition.CenterParent;
+			ClientSize = new Size(240, 200);
 			types.Dock = DockStyle.Fill;
 			foreach (SolvoTro.IxsaVex.Widgets.DeviceType type in Enum.GetValues(typeof(SolvoTro.IxsaVex.Widgets.DeviceType)))
 			{
 				if (type != SolvoTro.IxsaVex.Widgets.DeviceType.Custom)
 					types.Items.Add(type);
 			}
+			types.SelectedIndex = 0;
 			types.DoubleClick += new EventHandler(TypeChosen);
 			Controls.Add(types);
+			Panel buttons = new Panel();
+			buttons.Dock = DockStyle.Bottom;
+			buttons.Height = 32;
+			Button ok = new Button();
+			ok.Text = "OK";
+			ok.DialogResult = DialogResult.OK;
+			ok.Location = new Point(76, 5);
+			ok.Click += new EventHandler(TypeChosen);
+			Button cancel = new Button();
+			cancel.Text = "Cancel";
+			cancel.DialogResult = DialogResult.Cancel;
+			cancel.Location = new Point(158, 5);
+			buttons.Controls.Add(ok);
+			buttons.Controls.Add(cancel);
+			Controls.Add(buttons);
+			AcceptButton = ok;
+			CancelButton = cancel;
 		}
 
 		private void TypeChosen(object sender, EventArgs e)
 		{
 			if (types.SelectedItem == null)
 				return;
-			Widget.DeviceList.Add(SolvoTro.IxsaVex.Widgets.DeviceBase.CreateDeviceClass((SolvoTro.IxsaVex.Widgets.DeviceType)types.SelectedItem));
+			SolvoTro.IxsaVex.Widgets.DeviceBase device = SolvoTro.IxsaVex.Widgets.DeviceBase.CreateDeviceClass((SolvoTro.IxsaVex.Widgets.DeviceType)types.SelectedItem);
+			device.Location = new Point(0, 0);
+			device.Size = Widget.Size;
+			Widget.DeviceList.Add(device);
 			DialogResult = DialogResult.OK;
 		}
 	}
 
-	/// <summary>Edits where the devices of a widget sit.</summary>
-	public class WidgetLayoutDesigner : BaseWidgetDesigner
+	/// <summary>Moves and resizes the devices (and annotations) of a copy of the widget with the mouse; OK
+	/// copies the layout back.</summary>
+	public class WidgetLayoutDesigner : WidgetPreviewDesigner
 	{
 		public WidgetLayoutDesigner(SolvoTro.IxsaVex.Widgets.Widget widget) : base(widget)
 		{
-			Text = "Widget Layout";
-			PropertyGrid grid = new PropertyGrid();
-			grid.Dock = DockStyle.Fill;
-			grid.SelectedObjects = widget.DeviceList.ToArray();
-			Controls.Add(grid);
-			Button ok = new Button();
-			ok.Text = "OK";
-			ok.Dock = DockStyle.Bottom;
-			ok.DialogResult = DialogResult.OK;
-			Controls.Add(ok);
+			Text = "Widget Layout Designer";
 		}
 	}
 }

@@ -90,9 +90,8 @@ using SolvoTro.IxsaVex.Designer;
                 
         
         /// <summary>
-        /// Setting Width while auto-size is on may resize the widget. It does so only when Height
-        /// is zero or less and also greater than zero, which can never both hold. It also marks the
-        /// designer dirty when a height exists.
+        /// Setting Width while auto-size is on resizes the widget and marks the designer dirty
+        /// when a height exists.
         /// </summary>
         public override Unit Width 
         {
@@ -108,6 +107,7 @@ using SolvoTro.IxsaVex.Designer;
                     if (this.Height.Value > 0)
                     {
                         newSize = new Size((int) base.Width.Value , (int)base.Height.Value);                        
+                        if (this.theWidget != null) this.theWidget.Size = newSize;
                         if (this.controlDesigner != null) this.controlDesigner.IsDirty = true;
                     }
                     else
@@ -143,6 +143,7 @@ using SolvoTro.IxsaVex.Designer;
                     if (this.Width.Value > 0)
                     {
                         newSize = new Size((int) base.Width.Value , (int)base.Height.Value);                        
+                        if (this.theWidget != null) this.theWidget.Size = newSize;
                         if (this.controlDesigner != null) this.controlDesigner.IsDirty = true;
                     }
                     else
