@@ -559,14 +559,8 @@ namespace SolvoTro.IxsaVex.Widgets
 		/// <summary>Best fit of the swept arc (with its labels) into the device.</summary>
 		protected abstract void AutoReSize();
 
-		/// <summary>How far labels and outside ticks reach beyond the scale's radius.</summary>
-		internal float LabelReach()
-		{
-			SizeF label = LargestLabel();
-			return TickReach() + (label.Width > 0 ? Math.Max(0, propScaleLabelOffset) + Math.Max(label.Width, label.Height) : 0);
-		}
-
-		private float TickReach()
+		/// <summary>How far outside ticks reach beyond the scale's radius.</summary>
+		internal float TickReach()
 		{
 			return propTickDrawStyle == TickDrawStyle.OutsideAxis ? propTickSize : propTickDrawStyle == TickDrawStyle.ThroughAxis ? propTickSize / 2f : 0;
 		}
@@ -654,16 +648,26 @@ namespace SolvoTro.IxsaVex.Widgets
 			return RectangleF.FromLTRB(minX, minY, maxX, maxY);
 		}
 
-		/// <summary>Adds to the path the arc round the scale and its labels, the padding beyond them, from a
-		/// little before the first tick to a little past the last.</summary>
+		/// <summary>Adds to the path, tick by tick from the first, an arc outside each major tick's label (the
+		/// padding beyond it) reaching half way to the next tick; the first and last reach past their label.
+		/// startRadians ends at the last tick.</summary>
 		private void CreatArcPath(GraphicsPath outlinePath, int padding, Graphics g, float radianInterval, double scaleInterval, ref float startRadians)
 		{
-			float radius = Radius + LabelReach() + padding;
-			float extra = (float)(Math.Atan2(LabelReach() / 2 + padding, radius) * 180 / Math.PI);
-			float start = startRadians * 180f / (float)Math.PI - extra;
-			float sweep = Math.Min(360, propSweepAngle + 2 * extra);
-			outlinePath.AddArc(Origin.X - radius, Origin.Y - radius, 2 * radius, 2 * radius, start, sweep);
-			startRadians += radianInterval * Math.Max(0, propMajorTicks - 1);
+			float toLabel = Radius + TickReach() + Math.Max(0, propScaleLabelOffset);
+			float half = radianInterval / 2;
+			for (int i = 0; i < propMajorTicks; i++)
+			{
+				double value = propReverseScale ? propScaleValueMax - scaleInterval * i : propScaleValueMin + scaleInterval * i;
+				SizeF size = propScaleLabelsOn ? g.MeasureString(GetScaleLabel(value), propScaleLabelProperties.Font) : SizeF.Empty;
+				float cos = Math.Abs((float)Math.Cos(startRadians)), sin = Math.Abs((float)Math.Sin(startRadians));
+				float radius = toLabel + cos * size.Width + sin * size.Height + padding;
+				float reach = (float)Math.Atan2((sin * size.Width + cos * size.Height) / 2 + padding, radius);
+				float from = i == 0 ? startRadians - reach : startRadians - half;
+				float to = i == propMajorTicks - 1 ? startRadians + reach : startRadians + half;
+				outlinePath.AddArc(Origin.X - radius, Origin.Y - radius, 2 * radius, 2 * radius, from * 180 / (float)Math.PI, (to - from) * 180 / (float)Math.PI);
+				if (i < propMajorTicks - 1)
+					startRadians += radianInterval;
+			}
 		}
 	}
 
