@@ -11,12 +11,14 @@ Public Class Connection
 
     ''' <summary>
     ''' Opens an ODBC-style string such as "DRIVER={SQL Server};SERVER=127.0.0.1;UID=lfsa;PWD=p;DATABASE=lfEvents".
-    ''' Key names are read in any case. SERVER may carry a port as "host,port".
+    ''' Key names are read in any case. SERVER may carry a port as "host,port". Trusted_Connection=yes (Windows
+    ''' authentication) logs in as the OS user, through PostgreSQL's local socket when SERVER is this machine.
     ''' </summary>
     Public Sub Open(Optional ByVal ConnectionString As String = Nothing, Optional ByVal UserID As Object = Nothing, Optional ByVal Password As Object = Nothing, Optional ByVal Options As Object = Nothing)
         If ConnectionString IsNot Nothing Then Me.ConnectionString = ConnectionString
         Dim b As New NpgsqlConnectionStringBuilder()
         Dim database As String = "master"
+        Dim trusted As Boolean
         b.Database = If(Environment.GetEnvironmentVariable("ADODB_PGDATABASE"), "sqlserver")
         For Each part As String In Me.ConnectionString.Split(";"c)
             Dim i As Integer = part.IndexOf("="c)
@@ -30,10 +32,16 @@ Public Class Connection
                 Case "UID", "USER ID" : b.Username = value
                 Case "PWD", "PASSWORD" : b.Password = value
                 Case "DATABASE", "INITIAL CATALOG" : database = value
+                Case "TRUSTED_CONNECTION" : trusted = {"yes", "true", "sspi"}.Contains(value.ToLowerInvariant())
             End Select
         Next
         If UserID IsNot Nothing Then b.Username = CStr(UserID)
         If Password IsNot Nothing Then b.Password = CStr(Password)
+        If trusted Then
+            b.Username = Environment.UserName
+            b.Password = Nothing
+            If {"127.0.0.1", "localhost", ".", "(local)", Environment.MachineName.ToLowerInvariant()}.Contains(If(b.Host, "").ToLowerInvariant()) Then b.Host = "/var/run/postgresql"
+        End If
         Db = New NpgsqlConnection(b.ConnectionString)
         Db.Open()
         ' Dates come as text in the client's culture; names resolve in the database's schema first.

@@ -190,6 +190,15 @@ BEGIN
       WHERE FQDN = p_FQDN AND LogDisplayName = p_LogDisplayName;
   END$p$;
 
+  -- exec <database>..sp_fulltext_database 'enable': text-search indexes behind contains() over the message texts.
+  CREATE FUNCTION sp_fulltext_database(p_Action varchar) RETURNS void LANGUAGE plpgsql SET search_path FROM CURRENT AS $p$
+  BEGIN
+    IF lower(p_Action) = 'enable' THEN
+      CREATE INDEX IF NOT EXISTS lfMessage_String_ft ON lfMessage USING gin (to_tsvector('simple', String));
+      CREATE INDEX IF NOT EXISTS lfMessageNS_String_ft ON lfMessageNS USING gin (to_tsvector('simple', String));
+    END IF;
+  END$p$;
+
   PERFORM sqlserver_sysviews();
 END$lf$;
 
@@ -197,6 +206,9 @@ END$lf$;
 CREATE SCHEMA master;
 SET search_path = master, public;
 SELECT sqlserver_sysviews();
+-- The databases of the server: every schema but PostgreSQL's own.
+CREATE VIEW sysdatabases AS SELECT nspname::citext AS name, oid::bigint AS dbid FROM pg_namespace
+  WHERE nspname !~ '^pg_' AND nspname NOT IN ('public', 'information_schema');
 
 -- DATABASE lfEvents
 CREATE SCHEMA lfEvents;

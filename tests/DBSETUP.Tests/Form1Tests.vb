@@ -3,7 +3,7 @@ Imports Xunit
 
 Public Class Form1Tests
 
-    Private Shared Function Find(Of T As Control)(ByVal f As Form, ByVal name As String) As T
+    Friend Shared Function Find(Of T As Control)(ByVal f As Form, ByVal name As String) As T
         Return CType(f.Controls.Find(name, True)(0), T)
     End Function
 
