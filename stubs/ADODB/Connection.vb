@@ -32,7 +32,7 @@ Public Class Connection
                 Case "UID", "USER ID" : b.Username = value
                 Case "PWD", "PASSWORD" : b.Password = value
                 Case "DATABASE", "INITIAL CATALOG" : database = value
-                Case "TRUSTED_CONNECTION" : trusted = {"yes", "true", "sspi"}.Contains(value.ToLowerInvariant())
+                Case "TRUSTED_CONNECTION" : trusted = value.ToLowerInvariant() = "yes"
             End Select
         Next
         If UserID IsNot Nothing Then b.Username = CStr(UserID)
