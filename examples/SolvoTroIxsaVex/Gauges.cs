@@ -81,6 +81,6 @@ static class Gauges
 		device.Size = widget.Size;
 		widget.DeviceList.Add(device);
 		widget.Export(file);
-		Console.WriteLine("wrote " + file);
+		Console.WriteLine(file);
 	}
 }

@@ -1,6 +1,8 @@
 // The widget (gauge) classes and halves the first commit lacks: the Widget constructor, the device,
 // needle, border-label and meter-needle lists, the border outline, the scale layout of linear and
-// angular devices, the stop light, the event args and event switches, and the image map helpers.
+// angular devices (with their best fit when AutoSize is on), the thermometer and slider lanes, the needle
+// shapes, the meter zones and outline, the stop light, a fill condition, the event args and event switches,
+// the image map helpers, and the widget design dialogs (device selector, layout designer).
 using System;
 using System.Collections;
 using System.ComponentModel;
