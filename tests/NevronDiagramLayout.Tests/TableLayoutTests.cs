@@ -34,6 +34,24 @@ namespace NevronDiagramLayout.Tests
 		}
 
 		[Fact]
+		public void AnimatedLayoutEndsInPlaceAsOneUndoableStep()
+		{
+			Drawing d = new Drawing();
+			NShape[] s = Five(d);
+			NTableLayout layout = new NTableLayout(d.Document);
+			layout.Animate = true;
+			layout.AnimationFrames = 4;
+
+			Assert.True(layout.Layout(Drawing.List(s)));
+
+			Drawing.AssertAt(s[2], 215, 5);
+			Drawing.AssertAt(s[4], 110, 60);
+			Assert.Single(d.Document.HistoryService.UndoDescriptions);
+			d.Document.HistoryService.Undo();
+			Drawing.AssertAt(s[2], 250, 250);
+		}
+
+		[Fact]
 		public void DimensionModeWrapsAfterMaxColumnCount()
 		{
 			Drawing d = new Drawing();

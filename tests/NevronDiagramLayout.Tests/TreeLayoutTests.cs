@@ -82,6 +82,39 @@ namespace NevronDiagramLayout.Tests
 		}
 
 		[Fact]
+		public void ContainmentSchemeGivesParentsTheSpanOfTheirChildren()
+		{
+			Drawing d = new Drawing();
+			NShape[] s = Tree(d);
+			NTreeLayout layout = new NTreeLayout(d.Document);
+			layout.LoadScheme(TreeLayoutScheme.Containment);
+
+			Assert.True(layout.Layout(Drawing.List(s)));
+
+			// A spans C and D (0..100), R spans A and B (0..160)
+			Assert.Equal(100, s[1].Bounds.Width, 2);
+			Assert.Equal(160, s[0].Bounds.Width, 2);
+			Drawing.AssertAt(s[0], 5, 5);
+			Drawing.AssertAt(s[1], 5, 55);
+		}
+
+		[Fact]
+		public void MeasurementUnitConvertsTheSpacingsAndCloneKeepsThem()
+		{
+			Drawing d = new Drawing();
+			NTreeLayout layout = new NTreeLayout(d.Document);
+
+			layout.MeasurementUnit = Nevron.GraphicsCore.NGraphicsUnit.Inch;
+			NTreeLayout clone = (NTreeLayout)layout.Clone();
+			clone.ItemLayout.HorizontalSpacing = 1;
+
+			Assert.Equal(30f / 96, layout.ExpandSpacing, 4);
+			Assert.Equal(5f / 96, layout.ItemLayout.HorizontalSpacing, 4);
+			Assert.Equal(20f / 96, clone.SpanSpacing, 4);
+			Assert.Same(d.Document, clone.Document);
+		}
+
+		[Fact]
 		public void PreserveRootsPositionKeepsTheRootCentre()
 		{
 			Drawing d = new Drawing();

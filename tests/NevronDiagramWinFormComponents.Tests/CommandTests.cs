@@ -168,6 +168,20 @@ namespace NevronDiagramWinFormComponents.Tests
 		}
 
 		[Fact]
+		public void NewDrawingReplacesAnUnmodifiedDocument()
+		{
+			Program p = new Program();
+			p.Select(p.A);
+
+			Assert.True(p.Run(DiagramCommand.FileNew));
+
+			Assert.NotSame(p.Document, p.View.Document);
+			Assert.Same(p.View.Document, p.Commander.Document);
+			Assert.Equal(0, p.View.Document.ActiveLayer.Children.Count);
+			Assert.Equal(0, p.View.Selection.Count);
+		}
+
+		[Fact]
 		public void LayoutDialogCommandMeetsTheLicenceRefusal()
 		{
 			Program p = new Program();
@@ -189,6 +203,12 @@ namespace NevronDiagramWinFormComponents.Tests
 			Assert.Equal("New library", browser.ExpandedGroup.Text);
 			Assert.Equal(LibraryViewStyle.List, browser.ViewStyle);
 			Assert.True(p.Checked(DiagramCommand.LibraryViewStyleList));
+			browser.ExpandedGroup.Document.Info.Title = "Flowchart";
+			Assert.Equal("Flowchart", browser.ExpandedGroup.Text);
+			string file = System.IO.Path.GetTempFileName();
+			Assert.True(browser.ExpandedGroup.SaveLibrary(file));
+			Assert.Equal("Flowchart", System.IO.File.ReadAllLines(file)[0]);
+			System.IO.File.Delete(file);
 			p.Run(DiagramCommand.CloseLibrary);
 			Assert.Null(browser.ExpandedGroup);
 		}

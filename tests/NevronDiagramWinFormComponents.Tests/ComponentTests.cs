@@ -55,6 +55,7 @@ namespace NevronDiagramWinFormComponents.Tests
 			Assert.True(manager.ExecuteContext(manager.Contexts.ContextFromID((int)DiagramCommand.AlignLefts)));
 			Program.AssertBounds(p.B, 10, 50, 60, 30);
 			Assert.Equal(9, manager.Toolbars[0].Commands.Count);
+			Assert.Equal(7, manager.Contexts.ContextFromID((int)DiagramCommand.SubmenuAlign).Contexts.Count);
 		}
 
 		[Fact]
