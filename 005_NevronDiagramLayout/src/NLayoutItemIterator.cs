@@ -258,8 +258,8 @@ namespace Nevron.Diagram.Layout
 				if(HorzExpand)
 				{
 					// The search starts with one item per line and adds one per step until the
-					// table is at least as wide as the limit, remembering the last size that still
-					// fit.
+					// table is at least as wide as the limit or has more columns than items,
+					// remembering the last size that still fit.
 					maxRowCount = colCount = 1;
 					maxColCount = rowCount = (uint)Math.Ceiling((float)itemsCount / (float)colCount);
 					this.PrepareTable(rowCount, colCount);
