@@ -24,6 +24,27 @@ namespace NevronDiagramLayout.Tests
 		}
 
 		[Fact]
+		public void AnimatedRunEndsWhereThePlainRunDoes()
+		{
+			Nevron.GraphicsCore.NRectangleF[] plain = Chain(false), animated = Chain(true);
+
+			Assert.Equal(plain, animated);
+		}
+
+		private static Nevron.GraphicsCore.NRectangleF[] Chain(bool animate)
+		{
+			Drawing d = new Drawing();
+			NShape a = d.Shape(0, 0, 20, 20), b = d.Shape(10, 0, 20, 20), c = d.Shape(20, 5, 20, 20);
+			d.Connect(a, b);
+			d.Connect(b, c);
+			NForceDirectedLayout layout = new NForceDirectedLayout(d.Document);
+			layout.Animate = animate;
+			layout.AnimationFrames = 5;
+			Assert.True(layout.Layout(Drawing.List(a, b, c)));
+			return new Nevron.GraphicsCore.NRectangleF[] { a.Bounds, b.Bounds, c.Bounds };
+		}
+
+		[Fact]
 		public void LockedNodesStayAndTheOthersComeCloser()
 		{
 			Drawing d = new Drawing();
