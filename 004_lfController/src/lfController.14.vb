@@ -171,6 +171,7 @@ Partial Public Class lfController
             strAlertCategory = Rs3.Fields(8).Value
             strAlertColor = Rs3.Fields(9).Value
             intLogCount = Rs3.Fields(10).Value
+            strCommand = Rs3.Fields(11).Value & ""
             If strCommand <> "" Then
 
                 If UCase(Left(strCommand, 13)) = "C:\LCSCRIPTS\" Then

@@ -66,7 +66,7 @@ Partial Public Class lfController
                 sAlertCategory = rsAlert(8).Value
                 strKill = rsAlert(9).Value
                 lLogCount = rsAlert(10).Value
-
+                sCommand = rsAlert(11).Value & ""
                 If sCommand <> "" Then
                     If UCase$(Left(sCommand, 13)) = "C:\LCSCRIPTS\" Then
                         sCommand = Replace(Replace(Replace(rsAlert(11).Value, "..", ""), "|", ""), "\\", "\")

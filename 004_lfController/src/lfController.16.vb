@@ -83,7 +83,7 @@ Partial Public Class lfController
         arrStrFields(15) = "l.[String]" 'lfGUID.Param(GUID)
         arrStrFields(16) = "m.[String]" 'lfDN.ParamDN,
         arrStrFields(17) = "p.[String]"
-        arrStrFields(18) = ""
+        arrStrFields(18) = "q.[String]" 'lfString.IPaddress
         arrStrFields(19) = "q.[String]" 'lfString.IPaddress
 
         intAccountType = GetAccountInfo(intOwnerID, "Control")

@@ -91,8 +91,8 @@ Partial Public Class lfController
         rsAlert.Open(strQueryCheck, cnAlert)
 
         If Not rsAlert.BOF And Not rsAlert.EOF Then
-            If Not iLoop = 3 And Not iLoop = 5 And Not iLoop = 6 And Not iLoop = 9 And Not iLoop = 10 Then
-                For iLoop = 0 To 12
+            For iLoop = 0 To 12
+                If Not iLoop = 3 And Not iLoop = 5 And Not iLoop = 6 And Not iLoop = 9 And Not iLoop = 10 Then
                     If aFilterArray(iLoop) = 0 Then
                         If rsAlert.Fields(iLoop).Value <> "" Then
                             strWhere = strWhere & " and " & aFilterField(iLoop) & " = '" & Replace(rsAlert.Fields(iLoop).Value, "'", "''") & "'"
@@ -102,8 +102,8 @@ Partial Public Class lfController
                             strWhere = strWhere & " and " & aFilterField(iLoop) & " = " & CStr(CLng(rsAlert.Fields(iLoop).Value))
                         End If
                     End If
-                Next iLoop
-            End If
+                End If
+            Next iLoop
         End If
 
         rsAlert.Close()

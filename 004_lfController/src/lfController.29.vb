@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.IO.File
 Imports System.ServiceProcess
 Imports System.Configuration.Install
 Imports microsoft.win32
@@ -139,6 +138,8 @@ Partial Public Class lfController
             ' Drops the first 7 characters, which assumes the query begins with "select ". For
             ' example, "select * from t" with "100" becomes "select top 100 * from t".
             MakeQuery = "select top " & strMaxResults & " " & Right(strQuery, Len(strQuery) - 7)
+        Else
+            MakeQuery = strQuery
         End If
 
     End Function

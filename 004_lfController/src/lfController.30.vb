@@ -21,9 +21,8 @@ Partial Public Class lfController
         Do While Not objRecordSet.EOF And Not objRecordSet.BOF
             ' Rows with an empty address are skipped and do not set intNewLast.
             If objRecordSet.Fields(2).Value <> "" Then
-                ' Rows come in descending ID order, so this ends as the lowest ID among rows that
-                ' have an address.
-                intNewLast = objRecordSet.Fields(0).Value
+                ' Rows come in descending ID order, so the first row with an address has the highest ID.
+                If intNewLast = 0 Then intNewLast = objRecordSet.Fields(0).Value
                 If objRecordSet.Fields(6).Value = 1 Then
                     strMessage = "Ticket Number: " & objRecordSet.Fields(0).Value & vbCrLf & "Go to Alert Manager: " & strWebServer & GetSystem("LogClarityLocation") & "alertdetail.asp?key=" & objRecordSet.Fields(5).Value & vbCrLf & vbCrLf
                     strMessage = strMessage & objRecordSet.Fields(4).Value
