@@ -190,8 +190,86 @@ BEGIN
       WHERE FQDN = p_FQDN AND LogDisplayName = p_LogDisplayName;
   END$p$;
 
+  PERFORM lf_controller();
   PERFORM sqlserver_sysviews();
 END$lf$;
+
+-- lfController (004): in the current schema, what the controller's jobs read and write beyond the tables above.
+CREATE OR REPLACE FUNCTION public.lf_controller() RETURNS void LANGUAGE plpgsql AS $lfc$
+BEGIN
+  -- These columns hold IDs of lfString, as the controller's joins read them; lfLogStats/lfLoginStats keep IDs too.
+  ALTER TABLE lfLogs ALTER COLUMN CallerLogonID TYPE int USING NULL;
+  ALTER TABLE lfLogins ALTER COLUMN LogonID TYPE int USING NULL, ALTER COLUMN IPAddress TYPE int USING NULL;
+  ALTER TABLE lfLogStats ALTER COLUMN Name TYPE int USING NULL, ALTER COLUMN Domain TYPE int USING NULL, ALTER COLUMN DN TYPE int USING NULL;
+  ALTER TABLE lfLoginStats ALTER COLUMN Name TYPE int USING NULL, ALTER COLUMN Domain TYPE int USING NULL, ALTER COLUMN DN TYPE int USING NULL;
+
+  -- lfinsertevent: one directory-change row into lfLogs, each name interned in its lookup table (lfString, lfLimited,
+  -- lfGUID, lfDN) and the agent looked up, or added, by FQDN. The time is shifted by p_Offset hours, as lfinsertsyslog2's.
+  CREATE FUNCTION lfinsertevent(p_CallerLogonID varchar, p_TimeCollected timestamp, p_Offset int, p_IndexNumber bigint, p_SorF int,
+    p_EventID int, p_TimeGenerated timestamp, p_FQDN varchar, p_Description varchar, p_Client varchar, p_ClientDomain varchar,
+    p_ClientGUID varchar, p_ClientDN varchar, p_Target varchar, p_TargetDomain varchar, p_TargetGUID varchar, p_TargetDN varchar,
+    p_TargetObjectType varchar, p_TargetODN varchar, p_Attribute varchar, p_Param varchar, p_ParamGUID varchar, p_ParamDN varchar)
+    RETURNS void LANGUAGE plpgsql SET search_path FROM CURRENT AS $p$
+  BEGIN
+    INSERT INTO lfLogs (CallerLogonID, TimeCollected, IndexNumber, SorF, EventID, TimeGenerated, Agent, Description, Client, ClientDomain,
+      ClientGUID, ClientDN, Target, TargetDomain, TargetGUID, TargetDN, TargetObjectType, TargetODN, Attribute, Param, ParamGUID, ParamDN)
+    VALUES (lf_intern('lfString', p_CallerLogonID), p_TimeCollected, p_IndexNumber, p_SorF, p_EventID,
+      p_TimeGenerated + make_interval(hours => p_Offset), lf_agent(p_FQDN), lf_intern('lfLimited', p_Description),
+      lf_intern('lfString', p_Client), lf_intern('lfLimited', p_ClientDomain), lf_intern('lfGUID', p_ClientGUID), lf_intern('lfDN', p_ClientDN),
+      lf_intern('lfString', p_Target), lf_intern('lfLimited', p_TargetDomain), lf_intern('lfGUID', p_TargetGUID), lf_intern('lfDN', p_TargetDN),
+      lf_intern('lfLimited', p_TargetObjectType), lf_intern('lfDN', p_TargetODN), lf_intern('lfLimited', p_Attribute),
+      lf_intern('lfString', p_Param), lf_intern('lfGUID', p_ParamGUID), lf_intern('lfDN', p_ParamDN));
+  END$p$;
+
+  -- lfinsertlogins: one logon row into lfLogins, as lfinsertevent; p_TimeCollected has no column in lfLogins.
+  CREATE FUNCTION lfinsertlogins(p_Param varchar, p_ParamGUID varchar, p_ParamDN varchar, p_LogonID varchar, p_ClientGUID varchar,
+    p_ClientDN varchar, p_ComputerGUID varchar, p_ComputerDN varchar, p_TimeCollected timestamp, p_Offset int, p_IndexNumber bigint,
+    p_SorF int, p_EventID int, p_TimeGenerated timestamp, p_FQDN varchar, p_Type varchar, p_Client varchar, p_ClientDomain varchar,
+    p_IPAddress varchar, p_Computer varchar, p_ComputerDomain varchar) RETURNS void LANGUAGE plpgsql SET search_path FROM CURRENT AS $p$
+  BEGIN
+    INSERT INTO lfLogins (IndexNumber, SorF, EventID, TimeGenerated, Agent, Type, Client, ClientDomain, ClientGUID, ClientDN, Computer,
+      ComputerDomain, ComputerGUID, ComputerDN, Param, ParamGUID, ParamDN, LogonID, IPAddress)
+    VALUES (p_IndexNumber, p_SorF, p_EventID, p_TimeGenerated + make_interval(hours => p_Offset), lf_agent(p_FQDN),
+      lf_intern('lfLimited', p_Type), lf_intern('lfString', p_Client), lf_intern('lfString', p_ClientDomain), lf_intern('lfGUID', p_ClientGUID),
+      lf_intern('lfDN', p_ClientDN), lf_intern('lfString', p_Computer), lf_intern('lfLimited', p_ComputerDomain),
+      lf_intern('lfGUID', p_ComputerGUID), lf_intern('lfDN', p_ComputerDN), lf_intern('lfString', p_Param), lf_intern('lfGUID', p_ParamGUID),
+      lf_intern('lfDN', p_ParamDN), lf_intern('lfString', p_LogonID), lf_intern('lfString', p_IPAddress));
+  END$p$;
+
+  CREATE FUNCTION lf_agent(p_FQDN varchar) RETURNS int LANGUAGE plpgsql SET search_path FROM CURRENT AS $p$
+  DECLARE v_Id int;
+  BEGIN
+    v_Id := (SELECT ID FROM lfAgent WHERE FQDN = p_FQDN ORDER BY ID LIMIT 1);
+    IF v_Id IS NULL THEN INSERT INTO lfAgent (Agent, FQDN) VALUES (p_FQDN, p_FQDN) RETURNING ID INTO v_Id; END IF;
+    RETURN v_Id;
+  END$p$;
+
+  -- lfGenerateStats: the day's counts under a BaseDN (every DN when it is empty) into lfStats, the types the charts read:
+  -- object edits by class (14 user, 16 group, 18 computer, 20 organizationalUnit, 22 groupPolicyContainer, 24 contact)
+  -- and logons (26 successful, SorF 8; 28 failed).
+  CREATE FUNCTION lfGenerateStats(p_BaseDN varchar) RETURNS void LANGUAGE plpgsql SET search_path FROM CURRENT AS $p$
+  DECLARE v_Class record;
+  BEGIN
+    FOR v_Class IN SELECT * FROM (VALUES (14, 'user'), (16, 'group'), (18, 'computer'), (20, 'organizationalUnit'),
+      (22, 'groupPolicyContainer'), (24, 'contact')) c(Type, Name) LOOP
+      INSERT INTO lfStats (Type, TStamp, Count, DNReference)
+        SELECT v_Class.Type, getutcdate(), count(*), p_BaseDN FROM lfLogs a JOIN lfLimited o ON o.ID = a.TargetObjectType
+          JOIN lfDN t ON t.ID = a.TargetDN
+          WHERE lower(o.String) = lower(v_Class.Name) AND a.TimeGenerated > getutcdate() - 1 AND t.String ILIKE '%' || p_BaseDN;
+    END LOOP;
+    INSERT INTO lfStats (Type, TStamp, Count, DNReference)
+      SELECT CASE WHEN a.SorF = 8 THEN 26 ELSE 28 END, getutcdate(), count(*), p_BaseDN FROM lfLogins a JOIN lfDN c ON c.ID = a.ClientDN
+        WHERE a.TimeGenerated > getutcdate() - 1 AND c.String ILIKE '%' || p_BaseDN GROUP BY a.SorF = 8;
+  END$p$;
+END$lfc$;
+
+-- LastContact <> 0: a datetime compared with a number counts days from 1900-01-01, as in T-SQL.
+CREATE OR REPLACE FUNCTION public.datetime_ne_days(timestamp, integer) RETURNS boolean LANGUAGE sql IMMUTABLE AS $$SELECT $1 <> timestamp '1900-01-01' + $2 * interval '1 day'$$;
+DO $$BEGIN
+  IF NOT EXISTS (SELECT 1 FROM pg_operator WHERE oprname = '<>' AND oprleft = 'timestamp'::regtype AND oprright = 'integer'::regtype) THEN
+    CREATE OPERATOR public.<> (LEFTARG = timestamp, RIGHTARG = integer, FUNCTION = public.datetime_ne_days);
+  END IF;
+END$$;
 
 -- DATABASE master
 CREATE SCHEMA master;
