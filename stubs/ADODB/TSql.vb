@@ -28,6 +28,8 @@ Friend Module TSql
         code = Regex.Replace(code, "\[(\w+)\]", "$1")
         code = code.Replace("..", ".")
         code = Top(code)
+        Dim maintenance As String = Global.ADODB.Maintenance.Rewrite(code)
+        If maintenance IsNot Nothing Then Return maintenance
         ' exec proc a, b  ->  select * from proc(a, b)
         code = Regex.Replace(code, "^\s*exec(?:ute)?\s+([\w.]+)\s*(.*?)\s*$", "select * from $1($2)", Opts)
         ' ALTER COLUMN c int NOT NULL  ->  ALTER COLUMN c TYPE int, ALTER COLUMN c SET NOT NULL

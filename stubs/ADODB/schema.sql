@@ -203,6 +203,14 @@ BEGIN
   ALTER TABLE lfLogStats ALTER COLUMN Name TYPE int USING NULL, ALTER COLUMN Domain TYPE int USING NULL, ALTER COLUMN DN TYPE int USING NULL;
   ALTER TABLE lfLoginStats ALTER COLUMN Name TYPE int USING NULL, ALTER COLUMN Domain TYPE int USING NULL, ALTER COLUMN DN TYPE int USING NULL;
 
+  -- sysfiles: the data file (groupid 1, its size in 8 KB pages) and the log (groupid 0), which PostgreSQL keeps for the
+  -- whole server, so it counts no pages here. No drive letter heads the names.
+  EXECUTE format($v$CREATE VIEW %1$I.sysfiles AS
+    SELECT 1 AS fileid, 1 AS groupid, (SELECT coalesce(sum(pg_total_relation_size(c.oid)), 0) / 8192 FROM pg_class c
+      WHERE c.relnamespace = %1$L::regnamespace AND c.relkind = 'r')::int AS size, -1 AS maxsize, 10 AS growth, 2 AS status, 0 AS perf,
+      'lf_data'::varchar AS name, (%1$L || '_data')::varchar AS filename
+    UNION ALL SELECT 2, 0, 0, -1, 10, 1048642, 0, 'lf_log', %1$L || '_log'$v$, current_schema());
+
   -- lfinsertevent: one directory-change row into lfLogs, each name interned in its lookup table (lfString, lfLimited,
   -- lfGUID, lfDN) and the agent looked up, or added, by FQDN. The time is shifted by p_Offset hours, as lfinsertsyslog2's.
   CREATE FUNCTION lfinsertevent(p_CallerLogonID varchar, p_TimeCollected timestamp, p_Offset int, p_IndexNumber bigint, p_SorF int,

@@ -42,7 +42,7 @@ Public Class ControllerHost
         End Using
         Dim conn As Object = CreateObject("ADODB.Connection")
         conn.Open(Dsn("master"))
-        For Each database As String In {"lfEvents", "lfEventsArchive", "lfEventsSQL", "lfEventsSyslog"}
+        For Each database As String In {"master", "lfEvents", "lfEventsArchive", "lfEventsSQL", "lfEventsSyslog"}
             CreateObject("ADODB.Recordset").Open("CREATE DATABASE " & database, conn)
         Next
         conn.Close()
@@ -72,8 +72,8 @@ Public Class ControllerHost
         key.SetValue("Port", "8443")
         key.Close()
 
-        Execute("insert into lfEvents.lfSystem (WebServer, LogClarityLocation, GraphLocation, GraphLocationWeb, Server, EMail, SMTPPort, UseSSL, DeleteLogs, DeleteArchiveLogs, ArchiveLogs)" &
-                " values ('lf.example.test', '/logclarity4.0/', @p0, '/logclarity4.0/graphs/', @p1, 'controller@example.test', @p2, 0, 0, 0, 0)",
+        Execute("insert into lfEvents.lfSystem (WebServer, LogClarityLocation, GraphLocation, GraphLocationWeb, Server, EMail, Username, Password, SMTPPort, UseSSL, DeleteLogs, DeleteArchiveLogs, ArchiveLogs)" &
+                " values ('lf.example.test', '/logclarity4.0/', @p0, '/logclarity4.0/graphs/', @p1, 'controller@example.test', '', '', @p2, 0, 0, 0, 0)",
                 GraphFolder, Server, CType(smtp.LocalEndpoint, IPEndPoint).Port)
         Execute("insert into lfEvents.lfUsers (ID, BaseDN, Control, TimeZone, EMail, Username) values (1, '', 0, 0, 'admin@example.test', 'admin')")
         Execute("insert into lfEvents.lfConfig (Name, String, Number) values ('SAWInterval', '1', 0), ('SAWDisabled', '1', 0)")
@@ -109,9 +109,11 @@ Public Class ControllerHost
         SetField(service, "strBadAgents", ",")
         SetField(service, "int41", 1S)
         SetField(service, "tmrMain", New Timers.Timer())
+        ' As InitializeComponent lays them out: 390 x 260, 3D bars and lines.
         For Each name As String In {"_VbChartWin1", "_VbChartWin3"}
-            Dim control As New VBChartWin()
-            GetType(VBChartWin).GetField("theChart", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(control, New Chart())
+            Dim control As New VBChartWin() With {.Size = New Drawing.Size(390, 260)}
+            Dim chart As New Chart() With {.Size = control.Size, .ChartType = If(name = "_VbChartWin1", ChartType.Bar3D, ChartType.Line)}
+            GetType(VBChartWin).GetField("theChart", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(control, chart)
             SetField(service, name, control)
         Next
         Return service

@@ -52,6 +52,91 @@ Public Class ControllerTests
         Host.Execute("truncate lfEvents.lfLogs, lfEvents.lfLogins, lfEventsArchive.lfLogs, lfEventsArchive.lfLogins")
     End Sub
 
+    ''' <summary>
+    ''' The daily step: lfGenerateStats counts the day's edits and logons per BaseDN, the syslog dashboard alert
+    ''' (type 9) stores its counts, and each user's two charts are exported as PNGs and listed in lfViews.
+    ''' </summary>
+    <Fact>
+    Public Sub DailyStepWritesStatisticsDashboardChartsAndViews()
+        Host.LogRow("lfEvents", 0.1, "u1", "user")
+        Host.LogRow("lfEvents", 0.1, "u2", "user")
+        Host.LogRow("lfEvents", 0.1, "g1", "group")
+        Host.LogRow("lfEvents", 3, "u3", "user")
+        Host.LoginRow("lfEvents", 0.1, "erin", 8)
+        Host.LoginRow("lfEvents", 0.1, "erin", 8)
+        Host.LoginRow("lfEvents", 0.1, "frank", 16)
+        For Each text As String In {"deny tcp", "deny udp", "permit tcp"}
+            Host.Execute("select lfEventsSyslog.lfinsertsyslog2(getutcdate()::timestamp, 4, 2, 'fw1', @p0, 0, md5(@p0 || random()), md5(@p0))", text)
+        Next
+        Host.Execute("insert into lfEvents.lfAlerts (Name, Type, Enabled, Suppression, EMail, LastProcessed, OwnerID, Severity, AlertCategory, Color, LogCount, Command, Target, ClientDNCE, TargetDNCE, NextRun)" &
+                     " values ('Firewall', 9, 1, 0, '', 0, 1, 1, 'Dashboard', '#FF0000', 0, '', 'fw1', '4', '2', getdate())")
+        For Each file As String In IO.Directory.GetFiles(Host.GraphFolder)
+            IO.File.Delete(file)
+        Next
+
+        ControllerHost.Pass(ControllerHost.NewService())
+
+        Assert.Equal("14=2,16=1,26=2,28=1", CStr(Host.Execute("select string_agg(Type || '=' || Count, ',' order by Type) from lfEvents.lfStats where Type < 100 and Count > 0 and DNReference = ''")))
+        Assert.Equal("OWNERID=1,3,3,Firewall,fw1,4,2,,", CStr(Host.Execute("select DNReference from lfEvents.lfStats where Type = 109")))
+        Dim pictures() As String = IO.Directory.GetFiles(Host.GraphFolder, "*.png")
+        Assert.Equal(2, pictures.Length)
+        For Each picture As String In pictures
+            Using image As New Drawing.Bitmap(picture)
+                Assert.True(image.Width > 100 AndAlso image.Height > 100)
+            End Using
+            Assert.Equal(1L, Host.Execute("select count(*) from lfEvents.lfViews where DNReference = '1' and Part2 like @p0", "%src=""/logclarity/graphs/" & IO.Path.GetFileName(picture) & """%"))
+        Next
+        Host.Execute("truncate lfEvents.lfLogs, lfEvents.lfLogins, lfEvents.lfAlerts, lfEvents.lfStats, lfEventsSyslog.lfSyslog")
+    End Sub
+
+    ''' <summary>Reassigned alerts are mailed to their new owner once, with the assigner from the latest note.</summary>
+    <Fact>
+    Public Sub ReassignedAlertsAreMailedOnce()
+        Host.Execute("insert into lfEvents.lfUsers (ID, BaseDN, Control, EMail, Username) values (7, 'DC=example,DC=test', 1, 'gina@example.test', 'gina')")
+        Host.Execute("insert into lfEvents.lfMessages (ID, OwnerID, Subject, Message, VKey, EmailSend) values" &
+                     " (501, 7, 'Alert Triggered: Disk', 'disk text', 'K501', 1), (502, 7, 'Alert Triggered: Lockout', 'lockout text', 'K502', 1)")
+        Host.Execute("insert into lfEvents.lfNotes (MessagesID, Note) values (502, 'Alert assigned to gina by admin')")
+        Dim service As Global.lfController.lfController = ControllerHost.NewService()
+
+        ControllerHost.Pass(service)
+        ControllerHost.Pass(service)
+
+        Assert.Single(Host.MailsWith("Subject: Alert Assigned: Disk"))
+        Dim lockout As String = Assert.Single(Host.MailsWith("Subject: Alert Assigned by admin: Lockout"))
+        Assert.Contains("gina@example.test", lockout)
+        Assert.Contains("alertdetail.asp?key=K502", lockout)
+        Assert.Equal(0L, Host.Execute("select count(*) from lfEvents.lfMessages where EmailSend <> 0"))
+        Host.Execute("delete from lfEvents.lfUsers where ID = 7; truncate lfEvents.lfMessages, lfEvents.lfNotes")
+    End Sub
+
+    ''' <summary>An agent silent for over 15 minutes raises one system alert, mailed to account 1, until it reports again.</summary>
+    <Fact>
+    Public Sub SilentAgentRaisesOneAlertAndMail()
+        Host.Execute("insert into lfEvents.lfAgent (Agent, FQDN, Type, LastContact) values ('dc9', 'dc9.example.test', 1, localtimestamp - interval '20 minutes')," &
+                     " ('dc8', 'dc8.example.test', 1, localtimestamp - interval '1 minute')")
+        Dim service As Global.lfController.lfController = ControllerHost.NewService()
+        ControllerHost.Pass(service)
+        ControllerHost.SetField(service, "dtAgentTrack", Now)
+        ControllerHost.Pass(service)
+
+        Dim text As String = CStr(Host.Execute("select Message from lfEvents.lfMessages where Subject = 'Agents Not Responding'"))
+        Assert.Contains("Agent: dc9.example.test", text)
+        Assert.DoesNotContain("dc8", text)
+        Dim mail As String = Assert.Single(Host.MailsWith("Subject: System Alert Triggered: Agents Not Responding"))
+        Assert.Contains("admin@example.test", mail)
+        Host.Execute("truncate lfEvents.lfAgent, lfEvents.lfMessages")
+    End Sub
+
+    ''' <summary>After many grooming steps the logs are shrunk; the log files then hold nothing, so grooming goes on.</summary>
+    <Fact>
+    Public Sub ShrinkRunsWhenGroomingHasGrown()
+        Dim service As Global.lfController.lfController = ControllerHost.NewService()
+        ControllerHost.SetField(service, "intShrink", 501)
+        ControllerHost.Pass(service)
+        Assert.Equal(0, CInt(ControllerHost.GetField(service, "intShrink")))
+        Assert.Equal(Now.AddDays(1).Date, CDate(ControllerHost.GetField(service, "dtStepA")))
+    End Sub
+
     Private Function Targets(ByVal database As String) As String
         Return CStr(Host.Execute("select string_agg(t.String, ',' order by t.String) from " & database & ".lfLogs a join " & database & ".lfString t on t.ID = a.Target"))
     End Function
