@@ -163,6 +163,15 @@ Public Class ControllerHost
                 daysOld, client, sorf, ipAddress)
     End Sub
 
+    ''' <summary>An enabled alert of account 1, due now, mailing sec@example.test; assignments set its filter columns.</summary>
+    Public Sub AddAlert(ByVal name As String, ByVal type As Integer, ByVal assignments As String)
+        Dim id As Object = Execute("insert into lfEvents.lfAlerts (Name, Type, Enabled, Suppression, EMail, LastProcessed, OwnerID, Severity, AlertCategory, Color, LogCount, Command, NextRun," &
+                                   " SorF, EventID, Agent, Description, Client, ClientDomain, ClientGUID, ClientDN, Target, TargetDomain, TargetGUID, TargetDN, TargetObjectType, Attribute," &
+                                   " Param, ParamGUID, ParamDN, IPAddress, ClientDNCE, TargetDNCE) values (@p0, @p1, 1, 15, 'sec@example.test', 0, 1, 2, 'Security', '#FF0000', 1, ''," &
+                                   " getdate() - interval '1 minute', '0', '0', '0', '', '', '', '', '', '', '', '', '', '0', '0', '', '', '', '', '', '') returning ID", name, type)
+        Execute("update lfEvents.lfAlerts set " & assignments & " where ID = @p0", id)
+    End Sub
+
     ''' <summary>Mails received whose text holds this part.</summary>
     Public Function MailsWith(ByVal part As String) As List(Of String)
         SyncLock Mails

@@ -137,6 +137,40 @@ Public Class ControllerTests
         Assert.Equal(Now.AddDays(1).Date, CDate(ControllerHost.GetField(service, "dtStepA")))
     End Sub
 
+    ''' <summary>
+    ''' Each event alert type raises one message with the matching events only, and mails it: directory changes (1),
+    ''' logons by IP address (2), event logs by user, with its domain column left aside (5), syslog by host (6).
+    ''' </summary>
+    <Fact>
+    Public Sub EventAlertsRaiseMessagesAndMails()
+        Host.AddAlert("Directory watch", 1, "Target = 'watched'")
+        Host.AddAlert("Logon watch", 2, "IPAddress = '10.9.9.9'")
+        Host.AddAlert("Event log watch", 5, "Client = 'jack', ClientDomain = 'EXAMPLE'")
+        Host.AddAlert("Syslog watch", 6, "Target = 'fw2', ClientDNCE = '4', TargetDNCE = '2'")
+        Host.LogRow("lfEvents", 0.01, "watched")
+        Host.LogRow("lfEvents", 0.01, "ignored")
+        Host.LoginRow("lfEvents", 0.01, "henry", 8, "10.9.9.9")
+        Host.LoginRow("lfEvents", 0.01, "ivan", 8, "10.1.1.1")
+        For Each user As String In {"jack", "kim"}
+            Host.Execute("select lfEvents.lfinserteventlogsns2('Security', 1, 'dc1.example.test', 'Security', 1, 16, 'Logon', 4625, localtimestamp, localtimestamp, @p0, 'ws1', 'bad password for ' || @p0, md5(@p0), md5(@p0))", user)
+        Next
+        For Each device As String In {"fw2", "fw3"}
+            Host.Execute("select lfEventsSyslog.lfinsertsyslog2(getutcdate()::timestamp, 4, 2, @p0, 'link down on ' || @p0, 0, md5(@p0), md5(@p0))", device)
+        Next
+
+        ControllerHost.Pass(ControllerHost.NewService())
+
+        For Each alert As String() In {New String() {"Directory watch", "Target: EXAMPLE\watched", "ignored"}, New String() {"Logon watch", "henry", "ivan"},
+                                       New String() {"Event log watch", "bad password for jack", "kim"}, New String() {"Syslog watch", "link down on fw2", "fw3"}}
+            Dim text As String = CStr(Host.Execute("select Message from lfEvents.lfMessages where Subject = @p0", "Alert Triggered: " & alert(0)))
+            Assert.True(text IsNot Nothing, alert(0))
+            Assert.Contains(alert(1), text)
+            Assert.DoesNotContain(alert(2), text)
+            Assert.Contains("sec@example.test", Assert.Single(Host.MailsWith("Subject: Alert Triggered: " & alert(0))))
+        Next
+        Host.Execute("truncate lfEvents.lfLogs, lfEvents.lfLogins, lfEvents.lfEventLogsNS, lfEvents.lfAlerts, lfEvents.lfMessages, lfEventsSyslog.lfSyslog")
+    End Sub
+
     Private Function Targets(ByVal database As String) As String
         Return CStr(Host.Execute("select string_agg(t.String, ',' order by t.String) from " & database & ".lfLogs a join " & database & ".lfString t on t.ID = a.Target"))
     End Function
