@@ -82,7 +82,7 @@ Public Class Connection
                 End If
                 ReDim names(reader.FieldCount - 1)
                 For i As Integer = 0 To reader.FieldCount - 1
-                    names(i) = reader.GetName(i)
+                    names(i) = ColumnNames.Spelled(sql, reader.GetName(i))
                 Next
                 Dim rows As New List(Of Object())
                 While reader.Read()

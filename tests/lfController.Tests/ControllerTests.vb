@@ -171,6 +171,36 @@ Public Class ControllerTests
         Host.Execute("truncate lfEvents.lfLogs, lfEvents.lfLogins, lfEvents.lfEventLogsNS, lfEvents.lfAlerts, lfEvents.lfMessages, lfEventsSyslog.lfSyslog")
     End Sub
 
+    ''' <summary>
+    ''' Due reports run: a standard one is stored for download (lfConfig, Number 10) and its link mailed; an advanced
+    ''' one, with no MaxResults, mails the rows of its query since the last run, without the Hidden columns. Both are
+    ''' moved to their next run.
+    ''' </summary>
+    <Fact>
+    Public Sub DueReportsAreStoredOrMailedAndRescheduled()
+        Host.LogRow("lfEvents", 1, "recent1")
+        Host.LogRow("lfEvents", 3, "old1")
+        Dim query As Object = Host.Execute("insert into lfEvents.lfMessage (String) values ('[MaxResults][MaxResults][ReportSecurity]select t.[String] as Target, a.[ID] as HiddenID" &
+                                           " from lfLogs a inner join lfString t on a.[Target] = t.[ID] where a.[EventID] = 5136 order by a.[ID][ReportSecurity][ReportLogins][ReportLogins]" &
+                                           "[ReportSQL][ReportSQL][ReportAS][ReportAS][ReportSyslog][ReportSyslog]') returning ID")
+        Host.Execute("insert into lfEvents.lfReports (Name, Period, BaseDN, EMail, ActivityBy, ActivityTo, IndirectActivity, Logins, OwnerID, NextRun, LastRun, Enabled) values" &
+                     " ('Weekly changes', 1, 'DC=example,DC=test', 'boss@example.test', 1, 0, 0, 0, 1, localtimestamp - interval '1 minute', localtimestamp - interval '2 days', 1)," &
+                     " ('Edits', 1, '[Advanced]' || @p0, 'boss@example.test', 7, 0, 0, 0, 1, localtimestamp - interval '1 minute', localtimestamp - interval '2 days', 1)", CInt(query))
+
+        ControllerHost.Pass(ControllerHost.NewService())
+
+        Dim stored As String = CStr(Host.Execute("select Name || ' ' || String from lfEvents.lfConfig where Number = 10"))
+        Assert.Contains("[Name]Weekly changes[Name][BaseDN]DC=example,DC=test[BaseDN][ActivityBy]1[ActivityBy]", stored)
+        Dim notice As String = Assert.Single(Host.MailsWith("Subject: LogClarity Report Notification: Weekly changes"))
+        Assert.Contains("getreport.asp?id=" & stored.Split(" "c)(0), notice)
+        Dim report As String = Assert.Single(Host.MailsWith("Subject: LogClarity Report: Edits"))
+        Assert.Contains("Target: recent1", report)
+        Assert.DoesNotContain("old1", report)
+        Assert.DoesNotContain("HiddenID", report)
+        Assert.Equal(0L, Host.Execute("select count(*) from lfEvents.lfReports where NextRun < localtimestamp"))
+        Host.Execute("truncate lfEvents.lfLogs, lfEvents.lfReports, lfEvents.lfMessage")
+    End Sub
+
     Private Function Targets(ByVal database As String) As String
         Return CStr(Host.Execute("select string_agg(t.String, ',' order by t.String) from " & database & ".lfLogs a join " & database & ".lfString t on t.ID = a.Target"))
     End Function
