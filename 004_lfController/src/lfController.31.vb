@@ -61,7 +61,6 @@ Partial Public Class lfController
         ' The bounds must match the nine array entries. Index 8 is the SQL query handled by the
         ' ElseIf branch.
         For intParam = 0 To 8
-            intColumns = 0
             strQuery = arrQueries(intParam)
 
             If intParam < 8 Then

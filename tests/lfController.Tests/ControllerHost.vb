@@ -76,7 +76,6 @@ Public Class ControllerHost
                 " values ('lf.example.test', '/logclarity4.0/', @p0, '/logclarity4.0/graphs/', @p1, 'controller@example.test', '', '', @p2, 0, 0, 0, 0)",
                 GraphFolder, Server, CType(smtp.LocalEndpoint, IPEndPoint).Port)
         Execute("insert into lfEvents.lfUsers (ID, BaseDN, Control, TimeZone, EMail, Username) values (1, '', 0, 0, 'admin@example.test', 'admin')")
-        Execute("insert into lfEvents.lfConfig (Name, String, Number) values ('SAWInterval', '1', 0), ('SAWDisabled', '1', 0)")
     End Sub
 
     Private Shared Function FreePort() As Integer

@@ -201,6 +201,32 @@ Public Class ControllerTests
         Host.Execute("truncate lfEvents.lfLogs, lfEvents.lfReports, lfEvents.lfMessage")
     End Sub
 
+    ''' <summary>
+    ''' When the watch is due, an account that logs on more often than SAWThreshold within SAWInterval hours is put in
+    ''' quarantine: added to its filter and quarantine lists, posted as a quarantine message, and reported to account 1.
+    ''' </summary>
+    <Fact>
+    Public Sub ServiceAccountWatchQuarantinesBusyAccounts()
+        Host.Execute("insert into lfEvents.lfConfig (Name, String, Number) values ('SAWThreshold', '2', 2)")
+        For i As Integer = 1 To 3
+            Host.LoginRow("lfEvents", 0.01, "svc_backup", 8, "10.0.0." & i)
+        Next
+        Host.LoginRow("lfEvents", 0.01, "lena", 8)
+        Dim service As Global.lfController.lfController = ControllerHost.NewService()
+        ControllerHost.Pass(service)
+        ControllerHost.SetField(service, "dtNextServiceAccounts", Now.AddMinutes(-1))
+        ControllerHost.Pass(service)
+
+        Assert.Equal("svc_backup", CStr(Host.Execute("select ClientLoginFilter from lfEvents.lfFilter where Type = 'Agent'")))
+        Assert.Equal("svc_backup", CStr(Host.Execute("select ClientLoginFilter from lfEvents.lfFilter where Type = 'AgentQ'")))
+        Assert.Equal("Generated 3 logs in the last 6 hour(s).", CStr(Host.Execute("select Message from lfEvents.lfMessages where Subject = 'Client: svc_backup' and AlertCategory = 'Logins Quarantine' and Acknowledged = 10")))
+        Assert.Equal(0L, Host.Execute("select count(*) from lfEvents.lfMessages where Subject like '%lena%'"))
+        Dim report As String = Assert.Single(Host.MailsWith("Subject: New Quarantine Report"))
+        Assert.Contains("admin@example.test", report)
+        Assert.Contains("item=Logins%3aClient%3asvc_backup", report)
+        Host.Execute("truncate lfEvents.lfLogins, lfEvents.lfMessages, lfEvents.lfFilter; delete from lfEvents.lfConfig where Name = 'SAWThreshold'")
+    End Sub
+
     Private Function Targets(ByVal database As String) As String
         Return CStr(Host.Execute("select string_agg(t.String, ',' order by t.String) from " & database & ".lfLogs a join " & database & ".lfString t on t.ID = a.Target"))
     End Function
