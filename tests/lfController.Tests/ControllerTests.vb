@@ -58,6 +58,7 @@ Public Class ControllerTests
     ''' </summary>
     <Fact>
     Public Sub DailyStepWritesStatisticsDashboardChartsAndViews()
+        Host.Execute("truncate lfEvents.lfStats")
         Host.LogRow("lfEvents", 0.1, "u1", "user")
         Host.LogRow("lfEvents", 0.1, "u2", "user")
         Host.LogRow("lfEvents", 0.1, "g1", "group")
