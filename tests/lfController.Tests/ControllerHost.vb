@@ -149,10 +149,11 @@ Public Class ControllerHost
     End Function
 
     ''' <summary>A directory-change row in lfLogs of a database, as old as given, through its lfinsertevent.</summary>
-    Public Sub LogRow(ByVal database As String, ByVal daysOld As Double, ByVal target As String, Optional ByVal objectClass As String = "user", Optional ByVal targetDN As String = "CN=x,OU=Staff,DC=example,DC=test")
-        Execute("select " & database & ".lfinsertevent('S-1-5-21', getutcdate(), 0, 7, 8, 5136, getutcdate() - make_interval(secs => @p0 * 86400), 'dc1.example.test', 'Object modified'," &
+    Public Sub LogRow(ByVal database As String, ByVal daysOld As Double, ByVal target As String, Optional ByVal objectClass As String = "user", Optional ByVal targetDN As String = "CN=x,OU=Staff,DC=example,DC=test",
+                      Optional ByVal eventID As Integer = 5136, Optional ByVal description As String = "Object modified")
+        Execute("select " & database & ".lfinsertevent('S-1-5-21', getutcdate(), 0, 7, 8, @p4, getutcdate() - make_interval(secs => @p0 * 86400), 'dc1.example.test', @p5," &
                 " 'alice', 'EXAMPLE', '{A}', 'CN=alice,OU=Staff,DC=example,DC=test', @p1, 'EXAMPLE', '{B}', @p2, @p3, @p2, 'description', 'x', '{C}', 'CN=x')",
-                daysOld, target, targetDN, objectClass)
+                daysOld, target, targetDN, objectClass, eventID, description)
     End Sub
 
     ''' <summary>A logon row in lfLogins of a database (SorF 8 succeeded, else failed), through its lfinsertlogins.</summary>

@@ -140,7 +140,8 @@ Public Class ControllerTests
 
     ''' <summary>
     ''' Each event alert type raises one message with the matching events only, and mails it: directory changes (1),
-    ''' logons by IP address (2), event logs by user, with its domain column left aside (5), syslog by host (6).
+    ''' logons by IP address (2), file access by event ID (3), SQL tracking in lfEventsSQL (4), event logs by user,
+    ''' with its domain column left aside (5), syslog by host (6).
     ''' </summary>
     <Fact>
     Public Sub EventAlertsRaiseMessagesAndMails()
@@ -148,8 +149,13 @@ Public Class ControllerTests
         Host.AddAlert("Logon watch", 2, "IPAddress = '10.9.9.9'")
         Host.AddAlert("Event log watch", 5, "Client = 'jack', ClientDomain = 'EXAMPLE'")
         Host.AddAlert("Syslog watch", 6, "Target = 'fw2', ClientDNCE = '4', TargetDNCE = '2'")
+        Host.AddAlert("File watch", 3, "EventID = '4663'")
+        Host.AddAlert("SQL watch", 4, "Description = 'Login'")
         Host.LogRow("lfEvents", 0.01, "watched")
         Host.LogRow("lfEvents", 0.01, "ignored")
+        Host.LogRow("lfEvents", 0.01, "share1", eventID:=4663)
+        Host.LogRow("lfEventsSQL", 0.01, "dbuser1", eventID:=1001, description:="SQL Tracking Login")
+        Host.LogRow("lfEventsSQL", 0.01, "dbuser2", eventID:=1002, description:="SQL Tracking Logout")
         Host.LoginRow("lfEvents", 0.01, "henry", 8, "10.9.9.9")
         Host.LoginRow("lfEvents", 0.01, "ivan", 8, "10.1.1.1")
         For Each user As String In {"jack", "kim"}
@@ -162,14 +168,15 @@ Public Class ControllerTests
         ControllerHost.Pass(ControllerHost.NewService())
 
         For Each alert As String() In {New String() {"Directory watch", "Target: EXAMPLE\watched", "ignored"}, New String() {"Logon watch", "henry", "ivan"},
-                                       New String() {"Event log watch", "bad password for jack", "kim"}, New String() {"Syslog watch", "link down on fw2", "fw3"}}
+                                       New String() {"Event log watch", "bad password for jack", "kim"}, New String() {"Syslog watch", "link down on fw2", "fw3"},
+                                       New String() {"File watch", "share1", "watched"}, New String() {"SQL watch", "Description: SQL Tracking Login", "Logout"}}
             Dim text As String = CStr(Host.Execute("select Message from lfEvents.lfMessages where Subject = @p0", "Alert Triggered: " & alert(0)))
             Assert.True(text IsNot Nothing, alert(0))
             Assert.Contains(alert(1), text)
             Assert.DoesNotContain(alert(2), text)
             Assert.Contains("sec@example.test", Assert.Single(Host.MailsWith("Subject: Alert Triggered: " & alert(0))))
         Next
-        Host.Execute("truncate lfEvents.lfLogs, lfEvents.lfLogins, lfEvents.lfEventLogsNS, lfEvents.lfAlerts, lfEvents.lfMessages, lfEventsSyslog.lfSyslog")
+        Host.Execute("truncate lfEvents.lfLogs, lfEvents.lfLogins, lfEvents.lfEventLogsNS, lfEvents.lfAlerts, lfEvents.lfMessages, lfEventsSyslog.lfSyslog, lfEventsSQL.lfLogs")
     End Sub
 
     ''' <summary>
