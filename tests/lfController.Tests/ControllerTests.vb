@@ -9,12 +9,16 @@ Public Class ControllerTests
         Me.Host = host
     End Sub
 
+    ''' <summary>The first pass upgrades the schema and the paths to 4.5, takes the public address from the page the registry names, and records the client licence status.</summary>
     <Fact>
-    Public Sub FirstPassUpgradesAndRefreshesTheAddress()
+    Public Sub FirstPassUpgradesRefreshesTheAddressAndRecordsTheLicenceStatus()
         Dim service As Global.lfController.lfController = ControllerHost.NewService()
         ControllerHost.Pass(service)
         Assert.Equal("https://" & Host.AddressPage & ":8443", CStr(Host.Execute("select WebServer from lfEvents.lfSystem")))
         Assert.Equal("/logclarity/graphs/", CStr(Host.Execute("select GraphLocationWeb from lfEvents.lfSystem")))
+        Assert.Equal(1L, Host.Execute("select count(*) from pg_indexes where schemaname = 'lfeventsarchive' and indexname = 'lfeventsarchive_lfhashsyslog2_string_ind'"))
+        ' No client licence is stored: the status message is empty.
+        Assert.Equal("", CStr(Host.Execute("select String from lfEvents.lfConfig where Name = 'CELicenseMessage' and Number = 2")))
     End Sub
 
     ''' <summary>
@@ -233,6 +237,23 @@ Public Class ControllerTests
         Assert.Contains("admin@example.test", report)
         Assert.Contains("item=Logins%3aClient%3asvc_backup", report)
         Host.Execute("truncate lfEvents.lfLogins, lfEvents.lfMessages, lfEvents.lfFilter; delete from lfEvents.lfConfig where Name = 'SAWThreshold'")
+    End Sub
+
+    ''' <summary>
+    ''' Started as its users start it, the service stops in its constructor: the two chart controls it builds find no
+    ''' licence, hold no chart, and the designer code fails on them.
+    ''' </summary>
+    <Fact>
+    Public Sub ServiceDoesNotStartWithoutAChartLicence()
+        Dim bin As String = AppDomain.CurrentDomain.BaseDirectory
+        Dim start As New Diagnostics.ProcessStartInfo("mono-service", "--debug -l:" & IO.Path.Combine(Host.Root, "lfController.lock") & " -d:" & bin & " lfController.exe") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        start.EnvironmentVariables("MONO_ENV_OPTIONS") = "--trace=E:System.ComponentModel.LicenseException"
+        Using service As Diagnostics.Process = Diagnostics.Process.Start(start)
+            Dim trace As String = service.StandardOutput.ReadToEnd()
+            Assert.True(service.WaitForExit(60000), "service still running")
+            Assert.Equal(1, service.ExitCode)
+            Assert.Contains("LicenseException: No licence for VBChartWin is installed", trace)
+        End Using
     End Sub
 
     Private Function Targets(ByVal database As String) As String
