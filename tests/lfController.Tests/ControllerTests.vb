@@ -23,8 +23,8 @@ Public Class ControllerTests
 
     ''' <summary>
     ''' A day later: live rows past DeleteLogs are purged, rows past ArchiveLogs move to lfEventsArchive through
-    ''' lfinsertevent/lfinsertlogins, archive rows past DeleteArchiveLogs go. A batch of fewer than 101 keeps its
-    ''' newest row for the next run.
+    ''' lfinsertevent/lfinsertlogins, also when a name they refer to is gone, archive rows past DeleteArchiveLogs go.
+    ''' A batch of fewer than 101 keeps its newest row for the next run.
     ''' </summary>
     <Fact>
     Public Sub ArchivePassPurgesMovesAndPurgesTheArchive()
@@ -33,6 +33,8 @@ Public Class ControllerTests
         Next
         Host.LogRow("lfEvents", 40, "move1")
         Host.LogRow("lfEvents", 40, "move2")
+        ' An agent gone from lfAgent leaves its rows to be archived all the same.
+        Host.Execute("update lfEvents.lfLogs set Agent = 0 where Target = (select ID from lfEvents.lfString where String = 'move1')")
         Host.LogRow("lfEvents", 1, "stay1")
         Host.LoginRow("lfEvents", 40, "carol", 8)
         Host.LoginRow("lfEvents", 40, "dave", 8)
