@@ -140,6 +140,7 @@ Public Class ControllerTests
         Dim service As Global.lfController.lfController = ControllerHost.NewService()
         ControllerHost.SetField(service, "intShrink", 501)
         ControllerHost.Pass(service)
+        Assert.Equal(1S, ControllerHost.GetField(service, "intRunOnce"))
         Assert.Equal(0, CInt(ControllerHost.GetField(service, "intShrink")))
         Assert.Equal(Now.AddDays(1).Date, CDate(ControllerHost.GetField(service, "dtStepA")))
     End Sub
