@@ -9,7 +9,10 @@ Public Class ControllerTests
         Me.Host = host
     End Sub
 
-    ''' <summary>The first pass upgrades the schema and the paths to 4.5, takes the public address from the page the registry names, and records the client licence status.</summary>
+    ''' <summary>
+    ''' The first pass upgrades the schema and the paths to 4.5, takes the public address from the page the registry
+    ''' names, and records the client licence status.
+    ''' </summary>
     <Fact>
     Public Sub FirstPassUpgradesRefreshesTheAddressAndRecordsTheLicenceStatus()
         Dim service As Global.lfController.lfController = ControllerHost.NewService()
