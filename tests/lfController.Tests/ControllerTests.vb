@@ -63,7 +63,8 @@ Public Class ControllerTests
 
     ''' <summary>
     ''' The daily step: lfGenerateStats counts the day's edits and logons per BaseDN, the syslog dashboard alert
-    ''' (type 9) stores its counts, and each user's two charts are exported as PNGs and listed in lfViews.
+    ''' (type 9) stores its counts, the privileged-user alert (type 12) its day and week activity, and each user's two
+    ''' charts are exported as PNGs and listed in lfViews.
     ''' </summary>
     <Fact>
     Public Sub DailyStepWritesStatisticsDashboardChartsAndViews()
@@ -78,8 +79,8 @@ Public Class ControllerTests
         For Each text As String In {"deny tcp", "deny udp", "permit tcp"}
             Host.Execute("select lfEventsSyslog.lfinsertsyslog2(getutcdate()::timestamp, 4, 2, 'fw1', @p0, 0, md5(@p0 || random()), md5(@p0))", text)
         Next
-        Host.Execute("insert into lfEvents.lfAlerts (Name, Type, Enabled, Suppression, EMail, LastProcessed, OwnerID, Severity, AlertCategory, Color, LogCount, Command, Target, ClientDNCE, TargetDNCE, NextRun)" &
-                     " values ('Firewall', 9, 1, 0, '', 0, 1, 1, 'Dashboard', '#FF0000', 0, '', 'fw1', '4', '2', getdate())")
+        Host.AddAlert("Firewall", 9, "Target = 'fw1', ClientDNCE = '4', TargetDNCE = '2'")
+        Host.AddAlert("alice", 12, "OwnerID = 1")
         For Each file As String In IO.Directory.GetFiles(Host.GraphFolder)
             IO.File.Delete(file)
         Next
@@ -88,6 +89,8 @@ Public Class ControllerTests
 
         Assert.Equal("14=2,16=1,26=2,28=1", CStr(Host.Execute("select string_agg(Type || '=' || Count, ',' order by Type) from lfEvents.lfStats where Type < 100 and Count > 0 and DNReference = ''")))
         Assert.Equal("OWNERID=1,3,3,Firewall,fw1,4,2,,", CStr(Host.Execute("select DNReference from lfEvents.lfStats where Type = 109")))
+        Assert.StartsWith("3[LCBR]", CStr(Host.Execute("select AlertCategory from lfEvents.lfAlerts where Name = 'alice'")))
+        Assert.StartsWith("4[LCBR]", CStr(Host.Execute("select LastRun from lfEvents.lfAlerts where Name = 'alice'")))
         Dim pictures() As String = IO.Directory.GetFiles(Host.GraphFolder, "*.png")
         Assert.Equal(2, pictures.Length)
         For Each picture As String In pictures
