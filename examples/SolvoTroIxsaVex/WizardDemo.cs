@@ -32,11 +32,19 @@ static class WizardDemo
 		{
 			string[] pages = { "picBoxAxisWhite", "picBoxMarkersWhite", "picBoxLegendsWhite", "picBoxTitlesWhite", "picBoxBackgroundWhite",
 				"picBoxStatisticsWhite", "picBoxAnnotationWhite", "picBox3DWhite", "picBoxGeneralWhite", "pictureBoxFinish" };
-			int step = 0;
+			int step = -1;
 			Timer timer = new Timer();
-			timer.Interval = autoFinishSeconds * 1000 / pages.Length + 1;
+			timer.Interval = autoFinishSeconds * 1000 / (pages.Length + 1) + 1;
 			timer.Tick += delegate
 			{
+				if (step < 0)
+				{
+					// the choices, made on the General page as a person types and picks them
+					((TextBox)typeof(VBChartWizard).GetField("txtChartTitle", flags).GetValue(wizard)).Text = "Made by the wizard";
+					((SolvoTro.IxsaVex.Charting.Designer.ChartTypeDropDown)typeof(VBChartWizard).GetField("cboChartType", flags).GetValue(wizard)).SelectedChartType = ChartType.Bar2D;
+					step++;
+					return;
+				}
 				MethodInfo click = typeof(VBChartWizard).GetMethod(pages[step] == "pictureBoxFinish" ? "button19_Click" : pages[step] + "_Click", flags);
 				Console.WriteLine("wizard: " + pages[step]);
 				if (++step == pages.Length)
@@ -49,7 +57,7 @@ static class WizardDemo
 		{
 			string file = "wizard-chart.png";
 			chart.Export(file);
-			Console.WriteLine("Finish: chart type " + chart.ChartType + ", title \"" + chart.ChartTitle.Text + "\", " + chart.GetSeriesCount() + " series; exported to " + file);
+			Console.WriteLine("Finish: chart type " + chart.ChartType + " (" + (int)chart.ChartType + "), title \"" + chart.ChartTitle.Text + "\", " + chart.GetSeriesCount() + " series; exported to " + file);
 		}
 		else
 			Console.WriteLine("The wizard was closed without Finish.");

@@ -150,6 +150,17 @@ namespace SolvoTro.IxsaVex.Charting.Designer
 		public DataGridTextBoxColumnStyle()
 		{
 			TextBox.TextChanged += new EventHandler(EditTextChanged);
+			TextBox.KeyPress += new KeyPressEventHandler(EditKeyPress);
+		}
+
+		/// <summary>False for a column of free text (labels); true for one of numbers.</summary>
+		protected virtual bool IsNumeric { get { return true; } }
+
+		/// <summary>A number column takes digits, signs and separators only.</summary>
+		private void EditKeyPress(object sender, KeyPressEventArgs e)
+		{
+			if (IsNumeric && !char.IsControl(e.KeyChar) && !char.IsDigit(e.KeyChar) && "+-.,eE".IndexOf(e.KeyChar) < 0)
+				e.Handled = true;
 		}
 
 		private void EditTextChanged(object sender, EventArgs e)
@@ -166,6 +177,7 @@ namespace SolvoTro.IxsaVex.Charting.Designer
 	/// <summary>The same column for labels, which need not be numbers.</summary>
 	public class DataGridNonNumericTextBoxColumnStyle : DataGridTextBoxColumnStyle
 	{
+		protected override bool IsNumeric { get { return false; } }
 	}
 
 	/// <summary>A data-grid column of colour names; a click on a cell picks a colour and reports it.</summary>
