@@ -619,6 +619,7 @@ namespace SolvoTro.IxsaVex.Designer
 				this.txtLagendIconWidth.Focus();
 			}
 			this.gsWizardChart.Chart.RecalcLayout();
+			this.SetIsDirty(true);
 		}
 
 		private void txtLegendIconHeight_TextChanged(object sender, System.EventArgs e)
@@ -630,6 +631,7 @@ namespace SolvoTro.IxsaVex.Designer
 				{
 					// Height must be 1 to 45. The width is carried over from the current BoxSize.
 					gsWizardChart.Chart.Legend.BoxSize = new Size(gsWizardChart.Chart.Legend.BoxSize.Width,i);
+					this.sliderIconHeight.Value = i;
 				}
 				else
 				{

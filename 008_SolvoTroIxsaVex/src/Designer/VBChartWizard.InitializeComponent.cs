@@ -1107,8 +1107,8 @@ namespace SolvoTro.IxsaVex.Designer
 			this.sliderPieAxis3DThickness.Name = "sliderPieAxis3DThickness";
 			this.sliderPieAxis3DThickness.Location = new System.Drawing.Point(170, 2);
 			this.sliderPieAxis3DThickness.Size = new System.Drawing.Size(90, 26);
-			this.sliderPieAxis3DThickness.Minimum = 0;
-			this.sliderPieAxis3DThickness.Maximum = 100;
+			this.sliderPieAxis3DThickness.Minimum = 1;
+			this.sliderPieAxis3DThickness.Maximum = 10;
 			this.sliderPieAxis3DThickness.TickStyle = System.Windows.Forms.TickStyle.None;
 			this.sliderPieAxis3DThickness.AutoSize = false;
 			this.sliderPieAxis3DThickness.Scroll += new System.EventHandler(this.sliderPieAxis3DThickness_Scroll);
@@ -1142,7 +1142,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.sliderPieAxis3DRotation.Location = new System.Drawing.Point(170, 2);
 			this.sliderPieAxis3DRotation.Size = new System.Drawing.Size(90, 26);
 			this.sliderPieAxis3DRotation.Minimum = 0;
-			this.sliderPieAxis3DRotation.Maximum = 359;
+			this.sliderPieAxis3DRotation.Maximum = 89;
 			this.sliderPieAxis3DRotation.TickStyle = System.Windows.Forms.TickStyle.None;
 			this.sliderPieAxis3DRotation.AutoSize = false;
 			this.sliderPieAxis3DRotation.Scroll += new System.EventHandler(this.sliderPieAxis3DRotation_Scroll);
@@ -2344,7 +2344,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.sliderSymbolSize.Location = new System.Drawing.Point(170, 2);
 			this.sliderSymbolSize.Size = new System.Drawing.Size(90, 26);
 			this.sliderSymbolSize.Minimum = 1;
-			this.sliderSymbolSize.Maximum = 40;
+			this.sliderSymbolSize.Maximum = 45;
 			this.sliderSymbolSize.TickStyle = System.Windows.Forms.TickStyle.None;
 			this.sliderSymbolSize.AutoSize = false;
 			this.sliderSymbolSize.Scroll += new System.EventHandler(this.sliderSymbolSize_Scroll);
@@ -2579,7 +2579,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.sliderIconHeight.Location = new System.Drawing.Point(126, 2);
 			this.sliderIconHeight.Size = new System.Drawing.Size(90, 26);
 			this.sliderIconHeight.Minimum = 1;
-			this.sliderIconHeight.Maximum = 40;
+			this.sliderIconHeight.Maximum = 45;
 			this.sliderIconHeight.TickStyle = System.Windows.Forms.TickStyle.None;
 			this.sliderIconHeight.AutoSize = false;
 			this.sliderIconHeight.Scroll += new System.EventHandler(this.sliderIconHeight_Scroll);
@@ -2613,7 +2613,7 @@ namespace SolvoTro.IxsaVex.Designer
 			this.sliderIconWidth.Location = new System.Drawing.Point(126, 2);
 			this.sliderIconWidth.Size = new System.Drawing.Size(90, 26);
 			this.sliderIconWidth.Minimum = 1;
-			this.sliderIconWidth.Maximum = 40;
+			this.sliderIconWidth.Maximum = 45;
 			this.sliderIconWidth.TickStyle = System.Windows.Forms.TickStyle.None;
 			this.sliderIconWidth.AutoSize = false;
 			this.sliderIconWidth.Scroll += new System.EventHandler(this.sliderIconWidth_Scroll);
