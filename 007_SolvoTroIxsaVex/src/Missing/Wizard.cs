@@ -38,9 +38,39 @@ namespace SolvoTro.IxsaVex.Charting
 
 namespace SolvoTro.IxsaVex.Charting.Designer
 {
-	public class GSPanel : Panel { }
-	public class GSPanelLarge : Panel { }
-	public class GSSubTabPanel : Panel { }
+	/// <summary>A row of the General page: a rounded white box (the art of the wizard's rows is missing).</summary>
+	public class GSPanel : Panel
+	{
+		public GSPanel()
+		{
+			BackColor = Color.FromArgb(246, 249, 255);
+		}
+
+		protected override void OnPaint(PaintEventArgs e)
+		{
+			base.OnPaint(e);
+			RoundedBox box = new RoundedBox();
+			box.Rectangle = new Rectangle(0, 0, Width + 1, Height + 1);
+			box.FillColor = BackColor;
+			box.PaintBox(e);
+		}
+	}
+
+	/// <summary>A row of a sub-page, drawn as the General page's rows.</summary>
+	public class GSPanelLarge : GSPanel { }
+
+	/// <summary>A sub-page: a rounded frame beside its vertical tabs.</summary>
+	public class GSSubTabPanel : Panel
+	{
+		protected override void OnPaint(PaintEventArgs e)
+		{
+			base.OnPaint(e);
+			RoundedBox box = new RoundedBox();
+			box.Rectangle = new Rectangle(0, 0, Width + 1, Height + 1);
+			box.FillColor = Color.Transparent;
+			box.PaintBox(e);
+		}
+	}
 	/// <summary>A track bar whose Value keeps to its range, as the chart's values may lie outside it. Mono's
 	/// track bar raises Scroll when its window is made; the wizard's handlers expect it only from the user.</summary>
 	public class GSTrackBar : TrackBar
@@ -93,6 +123,14 @@ namespace SolvoTro.IxsaVex.Charting.Designer
 				if (ColorChanged != null)
 					ColorChanged(this, EventArgs.Empty);
 			}
+		}
+
+		/// <summary>The colour and its name, as a drop-down shows its value.</summary>
+		protected override void OnPaint(PaintEventArgs e)
+		{
+			base.OnPaint(e);
+			using (SolidBrush text = new SolidBrush(propColor.GetBrightness() < 0.5f && propColor.A > 127 ? Color.White : Color.Black))
+				e.Graphics.DrawString(propColor.IsNamedColor ? propColor.Name : propColor.R + "," + propColor.G + "," + propColor.B, Font, text, 2, 2);
 		}
 
 		protected override void OnClick(EventArgs e)
