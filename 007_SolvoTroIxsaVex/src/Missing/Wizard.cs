@@ -422,12 +422,14 @@ namespace SolvoTro.IxsaVex.Designer.Wizard
 	public class TextFormatStyle : UserControl
 	{
 		private PropertyGrid grid = new PropertyGrid();
+		private Chart chart;
 		private int propAnnotationIndex;
 
 		public TextFormatStyle()
 		{
 			Size = new Size(300, 340);
 			grid.Dock = DockStyle.Fill;
+			grid.PropertyValueChanged += new PropertyValueChangedEventHandler(grid_PropertyValueChanged);
 			Controls.Add(grid);
 		}
 
@@ -435,7 +437,15 @@ namespace SolvoTro.IxsaVex.Designer.Wizard
 
 		public void SetControlProperties(string key, Chart chart)
 		{
+			this.chart = chart;
 			grid.SelectedObject = WizardKeys.GetTextPainter(key, chart, propAnnotationIndex);
+		}
+
+		/// <summary>The preview shows each change at once.</summary>
+		private void grid_PropertyValueChanged(object sender, PropertyValueChangedEventArgs e)
+		{
+			if (chart != null)
+				chart.RecalcLayout();
 		}
 	}
 
@@ -443,12 +453,14 @@ namespace SolvoTro.IxsaVex.Designer.Wizard
 	public class BackgroundStyle : UserControl
 	{
 		private PropertyGrid grid = new PropertyGrid();
+		private Chart chart;
 		private int propAnnotationIndex;
 
 		public BackgroundStyle()
 		{
 			Size = new Size(300, 340);
 			grid.Dock = DockStyle.Fill;
+			grid.PropertyValueChanged += new PropertyValueChangedEventHandler(grid_PropertyValueChanged);
 			Controls.Add(grid);
 		}
 
@@ -456,7 +468,15 @@ namespace SolvoTro.IxsaVex.Designer.Wizard
 
 		public void SetControlProperties(string key, Chart chart)
 		{
+			this.chart = chart;
 			grid.SelectedObject = WizardKeys.GetBackground(key, chart, propAnnotationIndex);
+		}
+
+		/// <summary>The preview shows each change at once.</summary>
+		private void grid_PropertyValueChanged(object sender, PropertyValueChangedEventArgs e)
+		{
+			if (chart != null)
+				chart.RecalcLayout();
 		}
 	}
 
