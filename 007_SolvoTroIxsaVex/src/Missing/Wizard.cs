@@ -418,68 +418,6 @@ namespace SolvoTro.IxsaVex.Designer.Wizard
 		}
 	}
 
-	/// <summary>Edits the text painter the key names in a PropertyGrid.</summary>
-	public class TextFormatStyle : UserControl
-	{
-		private PropertyGrid grid = new PropertyGrid();
-		private Chart chart;
-		private int propAnnotationIndex;
-
-		public TextFormatStyle()
-		{
-			Size = new Size(300, 340);
-			grid.Dock = DockStyle.Fill;
-			grid.PropertyValueChanged += new PropertyValueChangedEventHandler(grid_PropertyValueChanged);
-			Controls.Add(grid);
-		}
-
-		public int AnnotationIndex { get { return propAnnotationIndex; } set { propAnnotationIndex = value; } }
-
-		public void SetControlProperties(string key, Chart chart)
-		{
-			this.chart = chart;
-			grid.SelectedObject = WizardKeys.GetTextPainter(key, chart, propAnnotationIndex);
-		}
-
-		/// <summary>The preview shows each change at once.</summary>
-		private void grid_PropertyValueChanged(object sender, PropertyValueChangedEventArgs e)
-		{
-			if (chart != null)
-				chart.RecalcLayout();
-		}
-	}
-
-	/// <summary>Edits the background the key names in a PropertyGrid.</summary>
-	public class BackgroundStyle : UserControl
-	{
-		private PropertyGrid grid = new PropertyGrid();
-		private Chart chart;
-		private int propAnnotationIndex;
-
-		public BackgroundStyle()
-		{
-			Size = new Size(300, 340);
-			grid.Dock = DockStyle.Fill;
-			grid.PropertyValueChanged += new PropertyValueChangedEventHandler(grid_PropertyValueChanged);
-			Controls.Add(grid);
-		}
-
-		public int AnnotationIndex { get { return propAnnotationIndex; } set { propAnnotationIndex = value; } }
-
-		public void SetControlProperties(string key, Chart chart)
-		{
-			this.chart = chart;
-			grid.SelectedObject = WizardKeys.GetBackground(key, chart, propAnnotationIndex);
-		}
-
-		/// <summary>The preview shows each change at once.</summary>
-		private void grid_PropertyValueChanged(object sender, PropertyValueChangedEventArgs e)
-		{
-			if (chart != null)
-				chart.RecalcLayout();
-		}
-	}
-
 	internal partial class WizardBorderStyle
 	{
 		private Chart gsChartWin;
