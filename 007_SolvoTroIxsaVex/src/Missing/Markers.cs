@@ -573,5 +573,25 @@ namespace SolvoTro.IxsaVex.Charting
 		{
 			return PeripheralPoint(CenterAngle);
 		}
+
+		/// <summary>The label where the series' pie label generator placed it, with its leader line.</summary>
+		public override void PaintLabels(PaintEventArgs e)
+		{
+			try
+			{
+				if (!seriesDrawing.IsDataPointVisible(DataPoint) || PieLabel.PieLabelPainter == null)
+					return;
+				PointF[] line = PieLabel.LinePoint;
+				for (int i = 1; line != null && i < line.Length; i++)
+					seriesDrawing.PieLabelLine.PaintLine(e, line[i - 1], line[i]);
+				TextPainter painter = PieLabel.PieLabelPainter;
+				painter.RotateAngle = PieLabel.RotateAngle;
+				painter.AutoSetAlignment(PieLabel.Position);
+				painter.DrawString(e, CheckLabelSize(GetMarkerLabel()), PieLabel.LabelPoint);
+			}
+			catch (Exception)
+			{
+			}
+		}
 	}
 }
