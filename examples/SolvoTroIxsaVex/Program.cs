@@ -1,7 +1,9 @@
 // Builds a chart of each kind from a few series and exports each to a PNG file:
 //   mono SolvoTroIxsaVex.Example.exe [output folder]
-// or serves web/Default.aspx, a page with a VBChartWeb (see WebHost.cs):
+// and a widget with each gauge device; or serves web/Default.aspx, a page with a VBChartWeb (see WebHost.cs):
 //   MONO_IOMAP=all mono SolvoTroIxsaVex.Example.exe --serve [port]
+// or opens the chart wizard on a chart (a display is needed; with seconds, it walks the pages and presses Finish):
+//   mono SolvoTroIxsaVex.Example.exe --wizard [seconds]
 using System;
 using System.Drawing;
 using System.IO;
@@ -57,8 +59,14 @@ namespace SolvoTroIxsaVex.Example
 			Console.WriteLine(file);
 		}
 
+		[STAThread]
 		private static void Main(string[] args)
 		{
+			if (args.Length > 0 && args[0] == "--wizard")
+			{
+				WizardDemo.Run(args.Length > 1 ? int.Parse(args[1]) : 0);
+				return;
+			}
 			if (args.Length > 0 && args[0] == "--serve")
 			{
 				WebHost.Serve(Path.Combine(Path.GetDirectoryName(typeof(Program).Assembly.Location), "../../../web"), args.Length > 1 ? int.Parse(args[1]) : 8080);
@@ -96,6 +104,8 @@ namespace SolvoTroIxsaVex.Example
 			Export(folder, "Range2D", ChartType.Range2D, range);
 			Series tasks = Add(Add(NewSeries("Tasks", SeriesComponent.High, 3, 6, 9, 12), SeriesComponent.Low, 0, 2, 5, 8), SeriesComponent.Close, 100, 60, 30, 0);
 			Export(folder, "Gantt2D", ChartType.Gantt2D, tasks);
+
+			Gauges.Export(folder);
 		}
 	}
 }

@@ -50,7 +50,6 @@ namespace SolvoTro.IxsaVex.Widgets
 			propDesigners = new WidgetDesigners(this);
 			propTemplate = new TemplateWidget(this);
 			propAnimatedGif = new AnimatedGif();
-			theCursor = Cursors.Default;
 			imageExporter = new ImageExporter(this);
 			reconcileRecalcEnabled = true;
 		}
