@@ -121,25 +121,6 @@ namespace SolvoTro.IxsaVex.Charting
 		About = 9
 	}
 
-	/// <summary>The quick layouts; the same numbers as WizardQuickLayoutType, plus the three the wizard adds.</summary>
-	public enum QuickLayoutType
-	{
-		None = 10,
-		LayoutGridLeftTitleTopLegendRight = 20,
-		LayoutGridRightTitleTopLegendLeft = 30,
-		LayoutGridLeftTitleBottomLegendRight = 40,
-		LayoutGridRightTitleBottomLegendLeft = 50,
-		LayoutGridMiddleTitleTopLegendBottom = 60,
-		LayoutGridMiddleTitleBottomLegendTop = 70,
-		LayoutGridBottomTitleTopLegendMiddle = 80,
-		LayoutGridBottomTitleMiddleLegendTop = 90,
-		LayoutGridTopTitleMiddleLegendBottom = 100,
-		LayoutGridTopTitleBottomLegendMiddle = 110,
-		LayoutNoLegend = 120,
-		LayoutGridTitleBottom_LegendRightTopAlign = 130,
-		LayoutGridTitleTop_LegendBottomCenterAlign = 140
-	}
-
 	public enum SymbolType
 	{
 		Shape = 0,

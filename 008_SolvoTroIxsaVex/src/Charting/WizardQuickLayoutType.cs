@@ -1,9 +1,9 @@
 namespace SolvoTro.IxsaVex.Charting {
 	/// <summary>
-	/// Values step by ten and None is 10, so default(WizardQuickLayoutType), which is 0, matches no
+	/// Values step by ten and None is 10, so default(QuickLayoutType), which is 0, matches no
 	/// named member.
 	/// </summary>
-	public enum WizardQuickLayoutType {
+	public enum QuickLayoutType {
 		None = 10,
     LayoutGridLeftTitleTopLegendRight = 20,
     LayoutGridRightTitleTopLegendLeft = 30,
@@ -15,6 +15,9 @@ namespace SolvoTro.IxsaVex.Charting {
     LayoutGridBottomTitleMiddleLegendTop = 90,
     LayoutGridTopTitleMiddleLegendBottom = 100,
     LayoutGridTopTitleBottomLegendMiddle = 110,
+    LayoutNoLegend = 120,
+    LayoutGridTitleBottom_LegendRightTopAlign = 130,
+    LayoutGridTitleTop_LegendBottomCenterAlign = 140,
 	}
   
 }
