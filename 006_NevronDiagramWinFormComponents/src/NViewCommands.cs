@@ -57,17 +57,19 @@ namespace Nevron.Diagram.WinForm.Components
 		}
 	}
 
-	public class NTogglePropertyBrowserCommand : NDiagramCheckButtonCommand
+	/// <summary>
+	/// Shows or hides one of the commander's controls, or the docking panel that holds it,
+	/// as NToggleLibraryBrowserCommand does for the library browser.
+	/// </summary>
+	public abstract class NToggleDockedControlCommand : NDiagramCheckButtonCommand
 	{
-		public NTogglePropertyBrowserCommand() : base((int)DiagramCommandRange.View, (int)DiagramCommand.TogglePropertyBrowser, "Property browser", "Property browser") { }
+		protected NToggleDockedControlCommand(int id, string text) : base((int)DiagramCommandRange.View, id, text, text) { }
+
+		protected abstract Control ToggledControl { get; }
+
 		public override bool Enabled
 		{
-			get
-			{
-				if (m_Commander == null || m_Commander.m_PropertyBrowser == null)
-					return false;
-				return true;
-			}
+			get { return m_Commander != null && ToggledControl != null; }
 		}
 		public override bool Checked
 		{
@@ -75,7 +77,7 @@ namespace Nevron.Diagram.WinForm.Components
 			{
 				if (m_Commander == null)
 					return false;
-				Control control = m_Commander.m_PropertyBrowser;
+				Control control = ToggledControl;
 				if (control == null)
 					return false;
 				NDockingPanel dockingPanel = NControlHelper.GetParentOfType(control, typeof(NDockingPanel)) as NDockingPanel;
@@ -89,7 +91,7 @@ namespace Nevron.Diagram.WinForm.Components
 		{
 			if (m_Commander == null)
 				return;
-			Control control = m_Commander.m_PropertyBrowser;
+			Control control = ToggledControl;
 			if (control == null)
 				return;
 			bool checkedState = Checked;
@@ -106,52 +108,23 @@ namespace Nevron.Diagram.WinForm.Components
 		}
 	}
 
-	public class NTogglePanAndZoomCommand : NDiagramCheckButtonCommand
+	public class NTogglePropertyBrowserCommand : NToggleDockedControlCommand
 	{
-		public NTogglePanAndZoomCommand() : base((int)DiagramCommandRange.View, (int)DiagramCommand.TogglePanAndZoom, "Pan and zoom", "Pan and zoom") { }
-		public override bool Enabled
+		public NTogglePropertyBrowserCommand() : base((int)DiagramCommand.TogglePropertyBrowser, "Property browser") { }
+
+		protected override Control ToggledControl
 		{
-			get
-			{
-				if (m_Commander == null || m_Commander.m_PanAndZoomControl == null)
-					return false;
-				return true;
-			}
+			get { return m_Commander == null ? null : m_Commander.m_PropertyBrowser; }
 		}
-		public override bool Checked
+	}
+
+	public class NTogglePanAndZoomCommand : NToggleDockedControlCommand
+	{
+		public NTogglePanAndZoomCommand() : base((int)DiagramCommand.TogglePanAndZoom, "Pan and zoom") { }
+
+		protected override Control ToggledControl
 		{
-			get
-			{
-				if (m_Commander == null)
-					return false;
-				Control control = m_Commander.m_PanAndZoomControl;
-				if (control == null)
-					return false;
-				NDockingPanel dockingPanel = NControlHelper.GetParentOfType(control, typeof(NDockingPanel)) as NDockingPanel;
-				if (dockingPanel == null)
-					return control.Visible;
-				else
-					return dockingPanel.DockState != DockState.Unknown;
-			}
-		}
-		public override void Execute()
-		{
-			if (m_Commander == null)
-				return;
-			Control control = m_Commander.m_PanAndZoomControl;
-			if (control == null)
-				return;
-			bool checkedState = Checked;
-			NDockingPanel dockingPanel = NControlHelper.GetParentOfType(control, typeof(NDockingPanel)) as NDockingPanel;
-			if (dockingPanel != null)
-			{
-				if (checkedState)
-					dockingPanel.Close();
-				else
-					dockingPanel.Display();
-			}
-			else
-				control.Visible = !checkedState;
+			get { return m_Commander == null ? null : m_Commander.m_PanAndZoomControl; }
 		}
 	}
 
