@@ -1,5 +1,5 @@
 // A diagram program's part for the 005 layouts and the 006 components: a drawing view of a few shapes and
-// connectors, the commander with its status bar and property browser, and a menu filled from the
+// connectors, the commander with its status bar, property and library browsers, and a menu filled from the
 // commander's commands. With "--demo file.png" it selects two shapes, chooses Layout > Align lefts from the
 // menu, saves a picture of the window and exits.
 using System;
@@ -19,6 +19,7 @@ namespace NevronDiagramExample
 		private readonly NDrawingView m_View = new NDrawingView();
 		private readonly NDiagramStatusBar m_StatusBar = new NDiagramStatusBar();
 		private readonly NPropertyBrowser m_PropertyBrowser = new NPropertyBrowser();
+		private readonly NLibraryBrowser m_LibraryBrowser = new NLibraryBrowser();
 		private readonly NDiagramCommander m_Commander = new NDiagramCommander();
 		private readonly MenuStrip m_Menu = new MenuStrip();
 		private readonly Hashtable m_Items = new Hashtable();
@@ -26,7 +27,7 @@ namespace NevronDiagramExample
 		public MainForm()
 		{
 			Text = "Diagram example";
-			ClientSize = new Size(900, 600);
+			ClientSize = new Size(1100, 600);
 
 			NDrawingDocument document = new NDrawingDocument();
 			string[] names = { "Start", "Parse", "Check", "Store", "Report", "End" };
@@ -45,16 +46,19 @@ namespace NevronDiagramExample
 			m_View.Dock = DockStyle.Fill;
 			m_PropertyBrowser.Dock = DockStyle.Right;
 			m_PropertyBrowser.Width = 260;
+			m_LibraryBrowser.Dock = DockStyle.Left;
 			m_StatusBar.Dock = DockStyle.Bottom;
 			m_StatusBar.View = m_View;
 			m_PropertyBrowser.View = m_View;
 			m_Commander.View = m_View;
 			m_Commander.StatusBar = m_StatusBar;
 			m_Commander.PropertyBrowser = m_PropertyBrowser;
+			m_Commander.LibraryBrowser = m_LibraryBrowser;
 			m_Commander.DelegateExit = Close;
 
 			BuildMenu();
 			Controls.Add(m_View);
+			Controls.Add(m_LibraryBrowser);
 			Controls.Add(m_PropertyBrowser);
 			Controls.Add(m_StatusBar);
 			Controls.Add(m_Menu);
