@@ -11,6 +11,8 @@ using System.Web.UI;
 using System.Windows.Forms;
 using SolvoTro.IxsaVex.Charting;
 using SolvoTro.IxsaVex.SeriesData;
+using SolvoTro.IxsaVex.Widgets;
+using UserControl = System.Windows.Forms.UserControl;
 using Xunit;
 
 namespace SolvoTroIxsaVex.Tests
@@ -162,16 +164,23 @@ namespace SolvoTroIxsaVex.Tests
 			typeof(VBChartWin).GetMethod(handler, Any).Invoke(win, new object[] { win, e });
 		}
 
+		/// <summary>A WinForms control past its licence check: its designer code run, its model given and the
+		/// context menu its constructor sets.</summary>
+		private static T WinBehind<T>(string field, object model) where T : UserControl
+		{
+			T control = (T)FormatterServices.GetUninitializedObject(typeof(T));
+			typeof(UserControl).GetConstructor(Type.EmptyTypes).Invoke(control, null);
+			typeof(T).GetMethod("InitializeComponent", Any).Invoke(control, null);
+			typeof(T).GetField(field, Any).SetValue(control, model);
+			control.ContextMenu = new ContextMenu();
+			return control;
+		}
+
 		[Fact]
 		public void WinChartPaintsPrintsShowsItsButtonsAndDragsObjects()
 		{
 			Chart chart = BarChart(DrawingTests.Blue);
-			VBChartWin win = (VBChartWin)FormatterServices.GetUninitializedObject(typeof(VBChartWin));
-			typeof(System.Windows.Forms.UserControl).GetConstructor(Type.EmptyTypes).Invoke(win, null);
-			typeof(VBChartWin).GetMethod("InitializeComponent", Any).Invoke(win, null);
-			typeof(VBChartWin).GetField("theChart", Any).SetValue(win, chart);
-			// what the constructor sets past the check
-			win.ContextMenu = new ContextMenu();
+			VBChartWin win = WinBehind<VBChartWin>("theChart", chart);
 			win.EnableSaveButton = win.EnableCopyButton = win.EnablePrintButton = true;
 			using (Form form = new Form())
 			{
@@ -205,6 +214,29 @@ namespace SolvoTroIxsaVex.Tests
 				Call(win, "IxsaVexWinChart_MouseUp", new MouseEventArgs(MouseButtons.Left, 1, from.X - 30, from.Y + 20, 0));
 				Assert.Equal(new Point(before.X - 30, before.Y + 20), chart.Legend.Location);
 			}
+		}
+
+		[Fact]
+		public void PopupButtonsOfTheChartAndGaugeControlsPaintTheirImagesOnMouseOver()
+		{
+			VBChartWin chart = WinBehind<VBChartWin>("theChart", BarChart(DrawingTests.Blue));
+			chart.EnableSaveButton = chart.EnableCopyButton = chart.EnablePrintButton = true;
+			VBWidgetWin gauge = WinBehind<VBWidgetWin>("propWidget", new Widget());
+			gauge.EnableSaveButton = gauge.EnableCopyButton = gauge.EnablePrintButton = true;
+			foreach (UserControl control in new UserControl[] { chart, gauge })
+				using (Form form = new Form())
+				{
+					form.Controls.Add(control);
+					form.Show();
+					control.GetType().GetMethod(control == chart ? "IxsaVexWinChart_MouseEnter" : "IxsaVexWinWidget_MouseEnter", Any).Invoke(control, new object[] { control, EventArgs.Empty });
+					((System.Timers.Timer)control.GetType().GetField("timerPopups", Any).GetValue(control)).Stop();
+					foreach (Button button in control.Controls)
+						using (Bitmap shown = new Bitmap(button.Width, button.Height))
+						{
+							Assert.True(button.Visible);
+							button.DrawToBitmap(shown, new Rectangle(Point.Empty, button.Size));
+						}
+				}
 		}
 	}
 }
