@@ -223,9 +223,19 @@ namespace SolvoTroIxsaVex.Tests
 				Assert.Equal(Red.ToArgb(), At(image, chart, y.TransformPoint(8), x.TransformPoint(1) + 4).ToArgb());
 			}
 
-			chart = NewChart(ChartType.Bubble2D, Values(Values(SeriesComponent.Y, 3, 4, 8), SeriesComponent.Radius, 1, 1, 1));
+			// each bubble at its value, sized by its radius: smallest for 1, largest for 10 (the column just left of
+			// each centre, as the grid clips the last bubble at its right edge)
+			double[] ys = { 3, 4, 8, 5 };
+			chart = NewChart(ChartType.Bubble2D, Values(Values(SeriesComponent.Y, ys), SeriesComponent.Radius, 1, 10, 3, 6));
 			using (Bitmap image = Render(chart))
-				Assert.Equal(Red.ToArgb(), At(image, chart, chart.Grid.AxisX.TransformPoint(1), chart.Grid.AxisY.TransformPoint(4)).ToArgb());
+			{
+				int[] heights = new int[ys.Length];
+				for (int i = 0; i < ys.Length; i++)
+					for (int dy = -50; dy <= 50; dy++)
+						if (At(image, chart, chart.Grid.AxisX.TransformPoint(i) - 1, chart.Grid.AxisY.TransformPoint(ys[i]) + dy).ToArgb() == Red.ToArgb())
+							heights[i]++;
+				Assert.True(heights[0] < heights[2] && heights[2] < heights[3] && heights[3] < heights[1], string.Join(",", heights));
+			}
 		}
 
 		[Fact]

@@ -430,7 +430,7 @@ namespace SolvoTro.IxsaVex.Charting
 					case MarkerType.Range: marker = new SeriesMarker2DRange(grid, sd, axisMap); break;
 					case MarkerType.HighLow: marker = new SeriesMarker2DHighLow(grid, sd, axisMap); break;
 					case MarkerType.CandleStick: marker = new SeriesMarker2DCandleStick(grid, sd, axisMap); break;
-					case MarkerType.Bubble: marker = new SeriesMarker2DBubble(grid, sd, axisMap); break;
+					case MarkerType.Bubble: marker = CreateBubbleMarker(grid, sd, axisMap); break;
 					case MarkerType.Pie: marker = chartType == ChartType.Pie3D ? new SeriesMarker3DPie(grid, sd, axisMap) : new SeriesMarker2DPie(grid, sd, axisMap); break;
 					case MarkerType.Funnel: marker = new SeriesMarkerFunnel(grid, sd, axisMap); break;
 					case MarkerType.Polar: marker = new SeriesMarker2DPolar(grid, sd, axisMap); break;
@@ -445,6 +445,23 @@ namespace SolvoTro.IxsaVex.Charting
 					break;
 			}
 			GenerateDependentGeometry(seriesMarkers, startDataPoint, endDataPoint);
+		}
+
+		/// <summary>The bubble marker, given the range of its series' radius values to scale its bubbles by.</summary>
+		private static SeriesMarkerBase CreateBubbleMarker(Grid grid, SeriesDrawing sd, Hashtable axisMap)
+		{
+			SeriesMarker2DBubble marker = new SeriesMarker2DBubble(grid, sd, axisMap);
+			Series series = sd.GetSeries();
+			int count = series.DataPointCount(SeriesComponent.Radius);
+			double min = double.MaxValue, max = double.MinValue;
+			for (int i = 0; i < count; i++)
+			{
+				min = Math.Min(min, series.GetValue(SeriesComponent.Radius, i));
+				max = Math.Max(max, series.GetValue(SeriesComponent.Radius, i));
+			}
+			if (count > 0)
+				marker.SetRadiusRange(min, max);
+			return marker;
 		}
 
 		private SeriesMarkerBase CreateBarMarker(Grid grid, SeriesDrawing sd, Hashtable axisMap, int n, int total)
