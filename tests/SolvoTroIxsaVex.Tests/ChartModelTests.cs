@@ -202,5 +202,19 @@ namespace SolvoTroIxsaVex.Tests
 			Assert.Same(second, chart.Grid.AxisYList.GetAxis(0));
 			Assert.Null(chart.Grid.AxisYList.GetAxis("Temperature"));
 		}
+
+		[Fact]
+		public void WhatTheChartTypeNeedsStandsOverTheSeriesDefaults()
+		{
+			// a scatter chart's symbols, also when its type is set before the series is added
+			Chart scatter = DrawingTests.NewChart(ChartType.Scatter2D, DrawingTests.Values(SeriesComponent.Y, 1, 5, 3));
+			Assert.True(scatter.GetSeriesDrawing(0).SymbolsOn);
+			// a stick series keeps its sticks, and a line its line, when the defaults are applied again
+			Chart line = DrawingTests.NewChart(ChartType.Line2D, DrawingTests.Values(SeriesComponent.Y, 1, 5, 3), DrawingTests.Values(SeriesComponent.Y, 2, 4, 6));
+			line.GetSeriesDrawing(1).MarkerType = MarkerType.Stick;
+			line.ApplySeriesDefaultsToAllSeries();
+			Assert.True(line.GetSeriesDrawing(0).LinesOn);
+			Assert.True(line.GetSeriesDrawing(1).SticksOn);
+		}
 	}
 }

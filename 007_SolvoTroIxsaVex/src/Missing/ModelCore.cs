@@ -306,6 +306,9 @@ namespace SolvoTro.IxsaVex.Charting
 			if (item == null || item == "MarkerLabelsOn") sd.MarkerLabelsOn = propMarkerLabelsOn;
 			if (item == null || item == "LinesOn") sd.LinesOn = propLinesOn;
 			if (item == null || item == "SticksOn") sd.SticksOn = propSticksOn;
+			// what the chart type needs (a scatter's symbols, a stick chart's sticks) stands over the defaults
+			if (sd.IsReconciled && sd.chartTypeHelper != null)
+				sd.chartTypeHelper.ReconcileSeriesDrawingProperties(sd);
 		}
 
 		protected override void WriteToXmlNode(XmlDocument doc, TemplateFlags flags, XmlElement element)
