@@ -204,6 +204,20 @@ namespace SolvoTroIxsaVex.Tests
 		}
 
 		[Fact]
+		public void PaletteTypeGivesTheSeriesItsColours()
+		{
+			Chart chart = DrawingTests.NewChart(ChartType.Bar2D, DrawingTests.Values(SeriesComponent.Y, 1), DrawingTests.Values(SeriesComponent.Y, 2), DrawingTests.Values(SeriesComponent.Y, 3));
+			chart.SeriesDefaults.PaletteType = PaletteType.Autumn;
+			Color[] autumn = { Color.Gold, Color.DarkOrange, Color.OrangeRed };
+			for (int i = 0; i < autumn.Length; i++)
+				Assert.Equal(autumn[i].ToArgb(), chart.GetSeriesDrawing(i).MarkerFill.Color.ToArgb());
+			Assert.Equal("Gold", ((Color)chart.SeriesDefaults.MarkerColorList[0]).Name);
+			// a palette whose colours nothing lists keeps the current ones
+			chart.SeriesDefaults.PaletteType = PaletteType.Hills;
+			Assert.Equal(Color.Gold.ToArgb(), chart.GetSeriesDrawing(0).MarkerFill.Color.ToArgb());
+		}
+
+		[Fact]
 		public void WhatTheChartTypeNeedsStandsOverTheSeriesDefaults()
 		{
 			// a scatter chart's symbols, also when its type is set before the series is added

@@ -76,6 +76,25 @@ namespace SolvoTroIxsaVex.Tests
 		}
 
 		[Fact]
+		public void ColourPageShowsThePalettesColoursAndTakesNoPaletteForCustom()
+		{
+			VBChartWizard wizard = Open(NewChart());
+			Get<ComboBox>(wizard, "cboColors").SelectedItem = PaletteType.Pastels;
+			DataTable grid = Get<DataTable>(wizard, "markerColorNamesDataTable");
+			Assert.Equal(16, grid.Rows.Count);
+			Assert.Equal("205,152,255", grid.Rows[0]["Color"]);
+			// each palette the wizard lists colours for gives the chart exactly those colours
+			SeriesDefaults defaults = Get<VBChartWin>(wizard, "gsWizardChart").Chart.SeriesDefaults;
+			foreach (MethodInfo method in typeof(VBChartWizard).GetMethods(Flags))
+				if (method.Name.StartsWith("Set") && method.Name.EndsWith("Colors"))
+				{
+					defaults.PaletteType = (PaletteType)Enum.Parse(typeof(PaletteType), method.Name.Substring(3, method.Name.Length - 9));
+					Assert.False((bool)typeof(VBChartWizard).GetMethod("CheckIsColorListDirty", Flags).Invoke(wizard, null), method.Name);
+				}
+			wizard.Dispose();
+		}
+
+		[Fact]
 		public void AxisPageTurnsXGridLinesOn()
 		{
 			Chart chart = NewChart();

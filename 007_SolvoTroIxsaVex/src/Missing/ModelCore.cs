@@ -178,6 +178,74 @@ namespace SolvoTro.IxsaVex.Charting
 
 		public event SeriesDefaultChangedHandler SeriesDefaultChangedEvent;
 
+		/// <summary>The colours of each palette, in the order the wizard lists them (Default: the first twenty
+		/// default colours); a palette not here keeps the current colours.</summary>
+		private static readonly Hashtable paletteColors = new Hashtable();
+
+		static SeriesDefaults()
+		{
+			string[] table =
+			{
+				"Autumn", "Gold DarkOrange OrangeRed Chocolate #FFF702 Red DarkRed Goldenrod Khaki SaddleBrown BurlyWood "
+					+ "LightYellow",
+				"Pastel", "#CD98FF #FF98CA #FF98A8 #FFAB98 #FFCD98 #FFF098 #ECFF98 #CAFF98 #A8FF98 #98FFAB #98FFCD #98FFF0 "
+					+ "#98CAFF #98A8FF #AB98FF #98ECFF",
+				"Grayscale1", "#000000 #1E1E1E #3C3C3C #5A5A5A #787878 #969696 #B4B4B4 #D2D2D2 #F0F0F0",
+				"Grayscale2", "#000000 #141414 #282828 #3C3C3C #505050 #646464 #787878 #8C8C8C #A0A0A0 #B4B4B4 #C8C8C8 "
+					+ "#DCDCDC #F0F0F0",
+				"Grayscale3", "#000000 #0F0F0F #1E1E1E #2D2D2D #3C3C3C #4B4B4B #5A5A5A #696969 #787878 #878787 #969696 "
+					+ "#A5A5A5 #B4B4B4 #C3C3C3 #D2D2D2 #E1E1E1 #F0F0F0",
+				"Ocean", "Aquamarine MediumAquamarine Turquoise LightGreen Aqua MediumSpringGreen DeepSkyBlue PaleGreen "
+					+ "LightBlue DodgerBlue Blue Navy",
+				"BlueSkys", "RoyalBlue DeepSkyBlue Blue Aqua LightSkyBlue Navy PowderBlue DodgerBlue Lavender SlateBlue "
+					+ "MediumBlue LightSteelBlue",
+				"Spicey", "Red #FF5A00 Yellow Firebrick #FA7D23 Crimson #FAB027 #CE2F2B Gold #FF294D #F2E70B #FF9F95",
+				"Rainbow", "#FF0000 #FF6200 #FF9000 #FFC800 #FFFF00 #8CC800 #0EAC00 #00A0C4 #005FB2 #0011A8 #6100A1 #C6007D",
+				"SequentialYellowGreen", "#FFFFE5 #F7FCB9 #D9F0A3 #ADDD8E #78C679 #41AB5D #238443 #006837 #004529",
+				"SequentialBlue", "#F7FBFF #DEEBF7 #C6DBEF #9ECAE1 #6BAED6 #4292C6 #2171B5 #08519C #08306B",
+				"SequentialBlueViolet", "#F7FCFD #E0ECF4 #BFD3E6 #9EBCDA #8C96C6 #8C6BB1 #88419D #810F7C #4D004B",
+				"SequentialGreen", "#F7FCF5 #E5F5E0 #C7E9C0 #A1D99B #74C476 #41AB5D #238B45 #006D2C #00441B",
+				"SequentialPinkViolet", "#FFF7F3 #FDE0DD #FCC5C0 #FA9FB5 #F768A1 #DD3497 #AE017E #7A0177 #49006A",
+				"SequentialRed", "#FFF5F0 #FEE0D2 #FCBBA1 #FC9272 #FB6A4A #EF3B2C #CB181D #A50F15 #67000D",
+				"SequentialYellowRed", "#FFFFCC #FFEDA0 #FED976 #FEB24C #FD8D3C #FC4E2A #E31A1C #BD0026 #800026",
+				"DivergeVioletGreen", "#40004B #762A83 #9970AB #C2A5CF #E7D4E8 #F7F7F7 #D9F0D3 #A8D8B7 #5AAE61 #1B7837 "
+					+ "#004E1B #002C00",
+				"DivergeBrownBlue", "#543005 #8C510A #BF812D #DFC27D #F6E8C3 #F5F5F5 #C7EAE5 #80CDC1 #35978F #01665E #003C30 "
+					+ "#002814",
+				"DivergePinkGreen", "#8E0152 #C51B7D #DE77AE #F1B6DA #FDE0EF #F7F7F7 #E6F5D0 #B8FF86 #7FBC41 #4A9221 #276419 "
+					+ "#004416",
+				"DivergeRustBlue", "#A50026 #D73027 #F46D43 #FDAE61 #FEE090 #FFFFBF #E0F3F8 #ABD9E9 #74ADD1 #4575B4 #313695 "
+					+ "#271881",
+				"DivergeRedViolet", "#9E0142 #D53E4F #F46D43 #FDAE61 #FEE08B #FFFFBF #E6F598 #ABDDA4 #66C2A5 #3288BD #5E4FA2 "
+					+ "#542788",
+				"StoneWashed", "#8DD3C7 #FFFFB3 #BEBADA #FB8072 #80B1D3 #FDB462 #B3DE69 #FCCDE5 #D9D9D9 #BC80BD #CCEBC5 "
+					+ "SteelBlue",
+				"WebSafe", "#FF0033 #CC3399 #FF99FF #FF6699 #FF33FF #CC33FF #CC99CC #6633FF #0000FF #0066CC #99CCFF #0099CC "
+					+ "#3399FF #33FFFF #00FFCC #00FF99 #339933 #66CC99 #CCFF99 #33FF33 #99CC66 #99CC00 #CCFF66 #CCCC00 "
+					+ "#666600 #CCCC99 #FFFFCC #FFFF99 #FFFF33 #FFCC00 #CC9933 #FF9900 #993300 #FF9966 #FF6633 #FF9933 "
+					+ "#663333 #996666 #993333 #CC6666 #FFCCCC #FF6666 #FF0000 #CC9966 #FFCC99",
+				"Primary", "#FF0000 #FF7D00 #FFFF00 #00C800 #0000C8 #640096 #FF0064 #FFBE64 #B4E600 #006496 #6400FF #C800C8",
+				"Garden", "#950024 #F03060 #F7E040 #94CE23 #554BA0 #811788 #F5869D #F7B51E #9DBB95 #437541 #868BC1 #4C004A",
+				"Warm", "#960000 #FA0000 #FA6E00 #7D7D00 #AFE600 #DCF028 #C84600 #FFBE00 #FFFF00 #FFC864 #D21919 #96AF00",
+				"Rich", "#CF3300 #940000 #05325F #00003C #5A005A #00230F #FF6400 #009494 #009CCF #3C003C #5F320A #285A00",
+				"Neon", "#FF0000 #FF9900 #FFFF00 #00FF00 #0000FF #9900FF #FF00FF #FF0099 #99FF99 #99FF00 #0099FF #9999FF",
+				"SolvoTro", "#FF6600 #669D26 #FFCC00 #999999 #002647 #669999 #472100 #006666 #5D269D #0099FF #0032E6 #666666",
+				"Metals", "#DC9D00 #252525 #42494B #9CA7BE #357563 #99330B #E7BE61 #95A29C #D2D4CD #9CA7E8 #81A99E #6F3F1A",
+				"Cool", "#092E71 #708BC0 #007599 #8BD3E5 #442285 #999999 #26429B #DFE2EF #189BC5 #DEF3F8 #5C469D #D5CEE5",
+				"Beach", "#F20000 #FF7F00 #009193 #41B5BB #6C8C9B #A3C159 #FEC42D #99D8D8 #D4EFEE #D4E1AF #E2D1B3 #A58D73",
+				"Earthtones", "#670000 #B0381E #311905 #704D18 #2B3437 #43595E #9E6434 #512635 #CD9F3D #615A26 #A89959 "
+					+ "#6E8489",
+				"Produce", "#D40E21 #52165C #FAFD3E #3C8620 #27673B #FD712B #910033 #420030 #FA8D92 #CFECB3 #F9E233 #DBD5BD",
+				"Vibrant", "#4DA7CA #F16111 #431F72 #66A165 #BED52A #F19E1F #E61C7E #3B499F #E5180D #F5DD24 #AE027E #009193",
+			};
+			for (int i = 0; i < table.Length; i += 2)
+				paletteColors[Enum.Parse(typeof(PaletteType), table[i])] = Array.ConvertAll(table[i + 1].Split(' '), ColorTranslator.FromHtml);
+			Color[] defaults = new Color[20];
+			for (int i = 0; i < defaults.Length; i++)
+				defaults[i] = DefaultColors.GetColor(i);
+			paletteColors[PaletteType.Default] = defaults;
+		}
+
 		/// <summary>Defaults whose colour list holds the default colours.</summary>
 		public SeriesDefaults()
 		{
@@ -198,7 +266,21 @@ namespace SolvoTro.IxsaVex.Charting
 		public ColorList MarkerColorList { get { return propMarkerColorList; } }
 
 		[DefaultValue(PaletteType.Default)]
-		public PaletteType PaletteType { get { return propPaletteType; } set { propPaletteType = value; Changed("PaletteType"); } }
+		public PaletteType PaletteType
+		{
+			get { return propPaletteType; }
+			set
+			{
+				propPaletteType = value;
+				// the palette's colours, unless palette changes are held (BeginInit, reading a template)
+				if (paletteChangeEnabled && paletteColors.ContainsKey(value))
+				{
+					propMarkerColorList.Clear();
+					propMarkerColorList.AddRange((Color[])paletteColors[value]);
+				}
+				Changed("PaletteType");
+			}
+		}
 
 		[DefaultValue(true)]
 		public bool SeriesDefaultsEnabled { get { return propSeriesDefaultsEnabled; } set { propSeriesDefaultsEnabled = value; Changed("SeriesDefaultsEnabled"); } }
