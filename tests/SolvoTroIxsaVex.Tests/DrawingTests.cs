@@ -260,6 +260,20 @@ namespace SolvoTroIxsaVex.Tests
 			}
 		}
 
+		[Fact]
+		public void AutoSizedTitleIsDrawnWholeInsideItsBox()
+		{
+			Chart chart = NewChart(ChartType.Bar2D, Values(SeriesComponent.Y, 3, 5));
+			chart.ChartTitle.Text = "My bars";
+			using (Bitmap image = Render(chart))
+			using (Graphics g = Graphics.FromImage(image))
+			{
+				SizeF text = g.MeasureString(chart.ChartTitle.Text, chart.ChartTitle.TextFormat.Font);
+				Rectangle box = chart.ChartTitle.Rectangle;
+				Assert.True(text.Width <= box.Width && text.Height <= box.Height, text + " in " + box);
+			}
+		}
+
 		private static byte[] Head(byte[] bytes)
 		{
 			return new byte[] { bytes[0], bytes[1], bytes[2] };

@@ -501,7 +501,7 @@ namespace SolvoTro.IxsaVex.Charting
 				// The new Font is built from properties of the disposed one; the order of these
 				// two lines reads FontFamily, Style and charset after Dispose.
 				this.TextFormat.Font.Dispose();
-				this.TextFormat.Font = new Font(this.TextFormat.Font.FontFamily, size, this.TextFormat.Font.Style, GraphicsUnit.Point, this.TextFormat.Font.GdiCharSet, this.TextFormat.Font.GdiVerticalFont);
+				this.TextFormat.Font = new Font(this.TextFormat.Font.FontFamily, size, this.TextFormat.Font.Style, GraphicsUnit.Pixel, this.TextFormat.Font.GdiCharSet, this.TextFormat.Font.GdiVerticalFont);
 				generateNewFontSize = false;
 			}
 		}
