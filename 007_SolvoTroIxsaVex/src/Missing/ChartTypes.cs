@@ -456,8 +456,9 @@ namespace SolvoTro.IxsaVex.Charting
 			double min = double.MaxValue, max = double.MinValue;
 			for (int i = 0; i < count; i++)
 			{
-				min = Math.Min(min, series.GetValue(SeriesComponent.Radius, i));
-				max = Math.Max(max, series.GetValue(SeriesComponent.Radius, i));
+				double radius = series.GetValue(SeriesComponent.Radius, i);
+				min = Math.Min(min, radius);
+				max = Math.Max(max, radius);
 			}
 			if (count > 0)
 				marker.SetRadiusRange(min, max);
