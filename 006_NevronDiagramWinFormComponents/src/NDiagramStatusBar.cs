@@ -290,6 +290,19 @@ namespace Nevron.Diagram.WinForm.Components
 		{
 			UpdateStatusBar();
 		}
+
+		/// <summary>
+		/// Stops and releases the refresh timer together with the control.
+		/// </summary>
+		protected override void Dispose(bool disposing)
+		{
+			if (disposing && m_Timer != null)
+			{
+				m_Timer.Stop();
+				m_Timer.Dispose();
+			}
+			base.Dispose(disposing);
+		}
 		#endregion
 
 		#region Fields
