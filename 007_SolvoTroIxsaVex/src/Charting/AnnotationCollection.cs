@@ -152,11 +152,16 @@ namespace SolvoTro.IxsaVex.Charting
 			Annotation oldAnnotation = GetAnnotation(index);
 			if (oldAnnotation != null)
 			{
-				// This path dereferences consumer without a check, so a consumer must be set
-				// before replacing an existing item.
-				oldAnnotation.PropertyChangedEvent -= new PropertyObject.PropertyChangedEventHandler(consumer.PropertyChangedHandler);
+				// Handlers are moved only when a consumer is set, matching Add and Remove.
+				if (this.consumer != null)
+				{
+					oldAnnotation.PropertyChangedEvent -= new PropertyObject.PropertyChangedEventHandler(consumer.PropertyChangedHandler);
+				}
 				this[index] = annotation;
-				annotation.PropertyChangedEvent += new PropertyObject.PropertyChangedEventHandler(consumer.PropertyChangedHandler);
+				if (this.consumer != null)
+				{
+					annotation.PropertyChangedEvent += new PropertyObject.PropertyChangedEventHandler(consumer.PropertyChangedHandler);
+				}
 				this.FireAnnotationAddEvent((Annotation)annotation);
 			}
 			else
@@ -220,8 +225,11 @@ namespace SolvoTro.IxsaVex.Charting
 			Annotation annotation = this.GetAnnotation(index);
 			if (annotation != null)
 			{
-				// As in SetAnnotationAt, consumer is used unchecked here.
-				annotation.PropertyChangedEvent -= new PropertyObject.PropertyChangedEventHandler(consumer.PropertyChangedHandler);
+				// As in SetAnnotationAt, handlers are unwired only when a consumer is set.
+				if (this.consumer != null)
+				{
+					annotation.PropertyChangedEvent -= new PropertyObject.PropertyChangedEventHandler(consumer.PropertyChangedHandler);
+				}
 				this.RemoveAt (index);
 			}
 		}
@@ -296,7 +304,7 @@ namespace SolvoTro.IxsaVex.Charting
 				{
 					name = "annotation" + x.ToString();
 
-					Annotation annotation = new Annotation();
+					Annotation annotation = CreateNewAnnotation();
 					annotation.SerializeFromTemplate(reader, flags, name);
 					// Annotations are appended to what is already in the collection; the
 					// collection is not cleared first.
