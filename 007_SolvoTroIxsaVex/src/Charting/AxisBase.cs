@@ -633,7 +633,7 @@ namespace SolvoTro.IxsaVex.Charting
 				// The XmlTextReader in SerializeFromElement reads these elements strictly in
 				// sequence, so the write order here must stay the same as the read order there.
 				// Any element added here has to be read at the matching position.
-				writer.WriteElementString( "labelFormatMask", LabelFormatMask.ToString() );
+				writer.WriteElementString( "labelFormatMask", LabelFormatMask );
 				writer.WriteElementString( "color", Color.ToArgb().ToString() );
 				writer.WriteElementString( "lineWidth", LineWidth.ToString() );
 
@@ -703,7 +703,7 @@ namespace SolvoTro.IxsaVex.Charting
 				// check to make sure we are not overwriting an explicitly set value w/ default
 				if ( !XmlHelper.IgnoreDefaultValue( flags, this, "LabelFormatMask" ) )
 				{
-					XmlHelper.WriteElementString( doc, element, "labelFormatMask", LabelFormatMask.ToString() );
+					XmlHelper.WriteElementString( doc, element, "labelFormatMask", LabelFormatMask );
 				}
 
 				// check to make sure we are not overwriting an explicitly set value w/ default

@@ -282,7 +282,7 @@ namespace SolvoTro.IxsaVex.Charting
 					XmlHelper.WriteElementString(doc, element, "labelOffset", LabelOffset.ToString());
 				// label format mask - ignore if default
 				if (!XmlHelper.IgnoreDefaultValue(flags, this, "LabelFormatMask"))
-					XmlHelper.WriteElementString(doc, element, "labelFormatMask", LabelFormatMask.ToString());
+					XmlHelper.WriteElementString(doc, element, "labelFormatMask", LabelFormatMask);
 
 				// color - ignore if default
 				if (!XmlHelper.IgnoreDefaultValue(flags, this, "Color"))

@@ -212,7 +212,7 @@ namespace SolvoTro.IxsaVex.Charting
 				// Always writes all three elements, unlike WriteToXmlNode, which skips defaults.
 				writer.WriteElementString("startPosition", StartPosition.ToString() );
 				writer.WriteElementString("direction", Direction.ToString() );
-				writer.WriteElementString("labelFormatMask", LabelFormatMask.ToString());
+				writer.WriteElementString("labelFormatMask", LabelFormatMask);
 			}
 			catch (Exception exc)
 			{
@@ -263,7 +263,7 @@ namespace SolvoTro.IxsaVex.Charting
 					XmlHelper.WriteElementString(doc, element, "direction", Direction.ToString());
 				// label format mask - ignore if default
 				if (!XmlHelper.IgnoreDefaultValue(flags, this, "LabelFormatMask"))
-					XmlHelper.WriteElementString(doc, element, "labelFormatMask", LabelFormatMask.ToString());
+					XmlHelper.WriteElementString(doc, element, "labelFormatMask", LabelFormatMask);
 			}
 			catch (Exception exc)
 			{
