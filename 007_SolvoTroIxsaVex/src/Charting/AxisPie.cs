@@ -194,8 +194,8 @@ namespace SolvoTro.IxsaVex.Charting
 			maxPieRadius = largestDimension / 2;
 
 			// Extents are set relative to the width and height, so we set the largest dimension = the smallest values of the width and height
-			worldExtent.X = originWorldPoint.X - largestDimension;
-			worldExtent.Y = originWorldPoint.Y - largestDimension;
+			worldExtent.X = originWorldPoint.X - maxPieRadius;
+			worldExtent.Y = originWorldPoint.Y - maxPieRadius;
 			worldExtent.Width = largestDimension;
 			worldExtent.Height = largestDimension;
 		}
