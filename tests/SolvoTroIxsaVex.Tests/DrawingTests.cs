@@ -161,6 +161,12 @@ namespace SolvoTroIxsaVex.Tests
 					Assert.True(Near(image, chart, chart.Grid.AxisRadar.TransformRadialPoint(i, values[i]), Red), "radar point " + i);
 			}
 
+			// a constant series on a best-fit scale still maps to finite points
+			chart = NewChart(ChartType.Radar2D, Values(SeriesComponent.Y, 3, 3, 3));
+			chart.Grid.AxisRadar.AxisScale = AxisScaleType.BestFit;
+			Render(chart).Dispose();
+			Assert.False(float.IsNaN(chart.Grid.AxisRadar.TransformRadialPoint(0, 3).X));
+
 			chart = NewChart(ChartType.Polar2D, Values(Values(SeriesComponent.Angle, 0, 90, 200), SeriesComponent.Radius, 4, 8, 6));
 			chart.GetSeriesDrawing(0).MarkerLine.Thickness = 3;
 			using (Bitmap image = Render(chart))

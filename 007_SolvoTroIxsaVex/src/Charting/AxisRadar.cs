@@ -494,8 +494,12 @@ namespace SolvoTro.IxsaVex.Charting
 				// The value-to-radius scale: world extent divided by value range. Example: radius
 				// 100 and range 0..50 give a ratio of 2, so 25 maps 50 pixels out. The world
 				// extents run from the origin X to origin X plus radius, so their difference is
-				// the radius. If the active range is zero (equal min and max), the ratio becomes
-				// infinite.
+				// the radius. If the active range is zero (equal min and max), the maximum is
+				// raised by one so the ratio stays finite.
+				if(activeMaxValue == activeMinValue)
+				{
+					activeMaxValue = activeMinValue + 1.0;
+				}
 				transformRatio = (maxWorldExtent-minWorldExtent)/(float)(activeMaxValue-activeMinValue);
 				CalculateIntervalSpan();
 

@@ -571,7 +571,11 @@ namespace SolvoTro.IxsaVex.Charting
 			
 				// Maps the active value range onto the pixel radius. Example: extents 100 to 300
 				// and values 0 to 50 give a ratio of 4 pixels per unit. If the active max equals
-				// the active min, the float division gives infinity or NaN rather than throwing.
+				// the active min, the maximum is raised by one so the ratio stays finite.
+				if (activeMaxValue == activeMinValue)
+				{
+					activeMaxValue = activeMinValue + 1.0;
+				}
 				transformRatio = (maxWorldExtent - minWorldExtent)/(float)(activeMaxValue - activeMinValue);
 	
 				// This runs after transformRatio is set, because it transforms values through the
