@@ -183,6 +183,7 @@ namespace SolvoTro.IxsaVex.Charting
 						}
 						else
 						{
+							image = null;
 							LoadEmbeddedImage();
 						}
 						
