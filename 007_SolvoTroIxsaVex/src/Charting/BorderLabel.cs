@@ -417,7 +417,7 @@ namespace SolvoTro.IxsaVex.Charting
 				}
 				if (XmlHelper.IgnoreDefaultValue(flags, this, "Text") == false)
 				{
-					XmlHelper.WriteElementString(doc, element, "text", this.Text.ToString());
+					XmlHelper.WriteElementString(doc, element, "text", this.Text);
 				}
 				if (XmlHelper.IgnoreDefaultValue(flags, this, "RelativeLocation") == false)
 				{

@@ -321,7 +321,7 @@ namespace SolvoTro.IxsaVex.Charting
 				// Elements are written in a fixed order, text, vertical, textFormat, which
 				// SerializeFromElement reads back in the same order.
 				base.SerializeToElement(writer, flags);
-				writer.WriteElementString("text",this.Text.ToString());
+				writer.WriteElementString("text",this.Text);
 				writer.WriteElementString("vertical", this.Vertical.ToString());
 				this.TextFormat.SerializeToTemplate(writer,flags,"textFormat");
 			}
