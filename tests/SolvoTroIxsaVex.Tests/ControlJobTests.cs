@@ -206,7 +206,8 @@ namespace SolvoTroIxsaVex.Tests
 				Assert.Equal(new[] { 366, 340, 314 }, Array.ConvertAll(buttons, b => b.Left));
 				((System.Timers.Timer)typeof(VBChartWin).GetField("timerPopups", Any).GetValue(win)).Stop();
 
-				// drag: the legend follows the mouse
+				// drag: the legend follows the mouse, also with click events on and no handler subscribed
+				chart.ChartEventsToEnable.EnableChartMouseClickEvent = true;
 				Point from = new Point(chart.Legend.Location.X + chart.Legend.Size.Width / 2, chart.Legend.Location.Y + chart.Legend.Size.Height / 2);
 				Point before = chart.Legend.Location;
 				Call(win, "IxsaVexWinChart_MouseDown", new MouseEventArgs(MouseButtons.Left, 1, from.X, from.Y, 0));

@@ -6319,28 +6319,40 @@ namespace SolvoTro.IxsaVex.Charting
 
 				case (EventType.MouseClick):
 
-					MouseClickChartEvent.Invoke(this, eventArgs);
+					if (MouseClickChartEvent != null)
+					{
+						MouseClickChartEvent.Invoke(this, eventArgs);
+					}
 
 					break;
 
 
 				case (EventType.MouseHover):
 
-					MouseHoverChartEvent.Invoke(this, eventArgs);
+					if (MouseHoverChartEvent != null)
+					{
+						MouseHoverChartEvent.Invoke(this, eventArgs);
+					}
 
 					break;
 
 
 				case (EventType.MouseMove):
 
-					MouseMoveChartEvent.Invoke(this, eventArgs);
+					if (MouseMoveChartEvent != null)
+					{
+						MouseMoveChartEvent.Invoke(this, eventArgs);
+					}
 
 					break;
 
 
 				case (EventType.MouseWheel):
 
-					MouseWheelChartEvent.Invoke(this, eventArgs);
+					if (MouseWheelChartEvent != null)
+					{
+						MouseWheelChartEvent.Invoke(this, eventArgs);
+					}
 
 					break;
 
@@ -6363,28 +6375,40 @@ namespace SolvoTro.IxsaVex.Charting
 
 				case (EventType.MouseClick):
 
-					MouseClickMarkerEvent.Invoke(this, eventArgs);
+					if (MouseClickMarkerEvent != null)
+					{
+						MouseClickMarkerEvent.Invoke(this, eventArgs);
+					}
 
 					break;
 
 
 				case (EventType.MouseHover):
 
-					MouseHoverMarkerEvent.Invoke(this, eventArgs);
+					if (MouseHoverMarkerEvent != null)
+					{
+						MouseHoverMarkerEvent.Invoke(this, eventArgs);
+					}
 
 					break;
 
 
 				case (EventType.MouseMove):
 
-					MouseMoveMarkerEvent.Invoke(this, eventArgs);
+					if (MouseMoveMarkerEvent != null)
+					{
+						MouseMoveMarkerEvent.Invoke(this, eventArgs);
+					}
 
 					break;
 
 
 				case (EventType.MouseWheel):
 
-					MouseWheelMarkerEvent.Invoke(this, eventArgs);
+					if (MouseWheelMarkerEvent != null)
+					{
+						MouseWheelMarkerEvent.Invoke(this, eventArgs);
+					}
 
 					break;
 
