@@ -414,6 +414,10 @@ namespace SolvoTro.IxsaVex.Charting
 
 					// restore graphics state
 					gfx.Transform = savedMatrix;
+					savedMatrix.Dispose();
+					brush.Dispose();
+					foreach (GraphicsPath beamPath in beamPaths)
+						beamPath.Dispose();
 				}
 			}
 			catch (Exception)
