@@ -1443,13 +1443,13 @@ namespace SolvoTro.IxsaVex.Charting
 				// get the axis value
 				ChartMouseEventArgs axisArgs = new ChartMouseEventArgs();
 				Point axisPt = new Point(1,1);
-				// Axis objects are tested with the chart point p, not gridPt, because they are
-				// tested in chart coordinates. Every axis object is tested and none breaks the
+				// Axis objects are tested with gridPt, because they are drawn in grid
+				// coordinates. Every axis object is tested and none breaks the
 				// loop, so the last axis hit decides the values.
 				foreach(VisualGridObject gridObj in visualAxisList)
 				{
 					// set MouseRectangle with initial value
-					if(gridObj.IsPointInObject(p, chartArgs)) { found = true; axisArgs = chartArgs; axisPt = p; }
+					if(gridObj.IsPointInObject(gridPt, chartArgs)) { found = true; axisArgs = chartArgs; axisPt = gridPt; }
 				}
 				// replace args with axis specific values
 				if(found)
@@ -1465,15 +1465,14 @@ namespace SolvoTro.IxsaVex.Charting
 				//
 				if(!found)
 				{
-					// Only the first 3D object in the list is ever tested. Whether or not it is
-					// hit, the loop stops there, so later 3D objects and all 2D objects are never
-					// checked here.
+					// Each 3D object in the list is tested in turn. The loop stops at the first
+					// one hit, and 2D objects are never checked here.
 					foreach(VisualGridObject gridObj in visualGridObjListClip)
 					{
 						if(gridObj is VisualGridObject3D)
 						{
 							// set MouseRectangle with initial value
-							if(!gridObj.IsPointInObject(gridPt, chartArgs)) { break; }
+							if(!gridObj.IsPointInObject(gridPt, chartArgs)) { continue; }
 							found = true;
 							break;
 						}
