@@ -223,9 +223,9 @@ namespace SolvoTro.IxsaVex.Charting
 			for (int i = 0; i < m_markerList.Count; i++)
 			{
 				MarkerPieBase pieMarker = m_markerList[i] as MarkerPieBase;
-				// The angle is taken modulo 360. A negative CenterAngle keeps its sign, fails
-				// every earlier test and falls into the right-top list.
+				// The angle is taken modulo 360. A negative result is moved into the 0 to 360 range.
 				float angle = pieMarker.CenterAngle % 360.0f;
+				if (angle < 0.0f) angle += 360.0f;
 
 				if ((angle < 90.0f) && (angle >= 0.0f))
 				{
@@ -278,8 +278,8 @@ namespace SolvoTro.IxsaVex.Charting
 			MarkerPieBase markerX = m_markerList[(int)x] as MarkerPieBase;
 			MarkerPieBase markerY = m_markerList[(int)y] as MarkerPieBase;
 
-			float valueX = markerX.CenterAngle % 360.0f;
-			float valueY = markerY.CenterAngle % 360.0f;
+			float valueX = (markerX.CenterAngle % 360.0f + 360.0f) % 360.0f;
+			float valueY = (markerY.CenterAngle % 360.0f + 360.0f) % 360.0f;
 			
 			if (valueX < valueY)	retVal = -1;
 			else if (valueX > valueY) retVal = 1;
