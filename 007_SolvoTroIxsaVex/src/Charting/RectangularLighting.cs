@@ -188,11 +188,11 @@ namespace SolvoTro.IxsaVex.Charting
 
 				if (this.EdgeColorEnabled == true)
 				{
-					// The gradient path begins at the local origin and ignores X and Y, so with
-					// edge colour on, the fill is not offset the way FillRectangle is.
+					// The gradient path begins at the rectangle's X and Y, so with edge colour on,
+					// the fill is offset the same way FillRectangle is.
 					GraphicsPath path = new GraphicsPath();
-					path.AddLine(0, 0, useRect.Width, 0);
-					path.AddLine(useRect.Width, useRect.Height, 0, useRect.Height);
+					path.AddLine(useRect.X, useRect.Y, useRect.Right, useRect.Y);
+					path.AddLine(useRect.Right, useRect.Bottom, useRect.X, useRect.Bottom);
 					path.CloseFigure();
 
 					// The gradient brush is disposed by the using block.
