@@ -108,10 +108,10 @@ namespace SolvoTro.IxsaVex.Charting {
 				  	&& (!float.IsInfinity (pos.Y)) && (!float.IsNaN (pos.Y))
 				  	&& (!float.IsInfinity (pos.X)) && (!float.IsNaN (pos.X))) 
 				  {
-					// The label is made from the scaled radius, not from the raw radius value in
-					// the data.
+					// The label is made from the raw radius value in the data, not from the
+					// scaled radius.
 					ArrayList labelsList = new ArrayList ();
-					CreateMarkerLabel (radius, seriesDrawing, axisY, labelsList);
+					CreateMarkerLabel (seriesDrawing.GetSeries ().GetValue (SeriesData.SeriesComponent.Radius, i + startValue), seriesDrawing, axisY, labelsList);
 								  
 					// create new marker and add to list of markers to display
 					Marker2DBubble m = new Marker2DBubble (grid, seriesDrawing, i + startValue, pos, radius, TextPainter.LabelPosition.Center, labelsList);
