@@ -326,14 +326,14 @@ namespace SolvoTro.IxsaVex.Charting
             {
                 if (i < up_bars)
                 {
-                    // The X positions use i * x_step without adding left, so the bars are placed
-                    // from x = 0 and not from the legend box.
-                    markerLine.PaintLine(e, new PointF(i * x_step, bottom), new PointF(i * x_step, y_val + i * y_step));
+                    // The X positions are offset by left, so the bars are placed inside the
+                    // legend box.
+                    markerLine.PaintLine(e, new PointF(left + i * x_step, bottom), new PointF(left + i * x_step, y_val + i * y_step));
 
                 }
                 else
                 {
-                    markerLine.PaintLine(e, new PointF(i * x_step, bottom), new PointF(i * x_step, y_val + i * y_step - 2 * (i - up_bars) * y_step));
+                    markerLine.PaintLine(e, new PointF(left + i * x_step, bottom), new PointF(left + i * x_step, y_val + i * y_step - 2 * (i - up_bars) * y_step));
                 }
             }
         }
@@ -502,6 +502,7 @@ namespace SolvoTro.IxsaVex.Charting
             propColor = c;
             propThickness = thickness;
             propTransparency = transparency;
+            SetAlphaColor();
             propDashStyle = ds;
         }
 
