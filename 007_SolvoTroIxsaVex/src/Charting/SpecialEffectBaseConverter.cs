@@ -44,9 +44,9 @@ namespace SolvoTro.IxsaVex.Charting
 				if (value is SpecialEffectBase)
 				{
 					ConstructorInfo constructInfo = null;
-					// The descriptor is built from SpecialEffectBase's parameterless constructor
-					// and not from the runtime type of the value.
-					constructInfo = typeof(SpecialEffectBase).GetConstructor(System.Type.EmptyTypes);
+					// The descriptor is built from the parameterless constructor
+					// of the runtime type of the value.
+					constructInfo = value.GetType().GetConstructor(System.Type.EmptyTypes);
 
 					return new System.ComponentModel.Design.Serialization.InstanceDescriptor(constructInfo, new object[]{}, false);
 				}
