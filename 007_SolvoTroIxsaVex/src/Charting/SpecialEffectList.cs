@@ -96,21 +96,23 @@ namespace SolvoTro.IxsaVex.Charting
         {
             XmlElement collectionElement = doc.CreateElement(nodeName);
 
-            try                
+            for (int i = 0; i < this.Count; ++i)
             {
-                for (int i = 0; i < this.Count; ++i)
+                try                
                 {
                     SpecialEffectBase specialEffect = (SpecialEffectBase)this[i];
                     XmlNode specialEffectNode = specialEffect.WriteProperties(doc, flags, "specialEffect");
-                    // This runs before the null check, so a null node from the effect leads to the
-                    // exception path rather than being skipped.
-                    XmlHelper.WriteElementString(doc, specialEffectNode, "effectType", specialEffect.GetType().ToString());
+                    // A null node from the effect is skipped, and a failing effect does not
+                    // stop the ones after it from being written.
                     if (null != specialEffectNode)
+                    {
+                        XmlHelper.WriteElementString(doc, specialEffectNode, "effectType", specialEffect.GetType().ToString());
                         collectionElement.AppendChild(specialEffectNode);
+                    }
                 }
-            }
-            catch (Exception)
-            {
+                catch (Exception)
+                {
+                }
             }
 
             // An empty list returns null rather than an empty element, so callers must null-check
