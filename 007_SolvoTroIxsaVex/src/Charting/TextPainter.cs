@@ -23,6 +23,7 @@ namespace SolvoTro.IxsaVex.Charting
         private TextRenderingHint textRenderingMode = TextRenderingHint.AntiAlias;
         private Color textColor = Color.Black;
         private Font font = new Font("Arial", 10);
+        private readonly Font ownFont;
         internal StringFormat format = new StringFormat();
 
         private float rotateAngle = 0;
@@ -232,15 +233,18 @@ namespace SolvoTro.IxsaVex.Charting
             }
         }
 
-        public TextPainter() { }
+        public TextPainter() { ownFont = font; }
 
         /// <summary>
-        /// The finalizer disposes whatever Font the property holds at that time. That includes a
-        /// Font assigned from outside or read from a template.
+        /// The finalizer disposes the Font only while it is still the one this painter created.
+        /// A Font assigned from outside or read from a template is left to its owner.
         /// </summary>
         ~TextPainter()
         {
-            this.Font.Dispose();
+            if (ownFont != null && this.font == ownFont)
+            {
+                this.Font.Dispose();
+            }
         }
 
         /// <summary>
@@ -419,10 +423,15 @@ namespace SolvoTro.IxsaVex.Charting
         /// <summary>
         /// Chooses alignment from where the label sits relative to its anchor and from RotateAngle.
         /// The exact angles 0, 90, 180 and 270 are tested first, then the open quadrants between
-        /// them. A negative angle matches no branch, so the current alignment is left unchanged.
+        /// them. A negative angle is first turned into the equivalent positive turn.
         /// </summary>
         public void AutoSetAlignment(LabelPosition pos)
         {
+            float RotateAngle = this.RotateAngle % 360F;
+            if (0F > RotateAngle)
+            {
+                RotateAngle = 360F + RotateAngle;
+            }
             switch (pos)
             {
                 // For a label below its anchor at angle 0, the text is centred horizontally and
