@@ -696,6 +696,8 @@ public string ImageVirtualDirectory
 
 		private void ExportChart(Int32 iWidth, Int32 iHeight)
 		{
+			Bitmap bFile = null;
+			Graphics myGraphics = null;
 			try
 			{
 				// A Bitmap cannot be created with a zero or negative size, so an unsized control
@@ -703,8 +705,8 @@ public string ImageVirtualDirectory
 				if ((iWidth <= 0) || (iHeight <= 0))
 					return;
 
-				Bitmap bFile = new Bitmap(iWidth, iHeight); 
-				Graphics myGraphics = Graphics.FromImage(bFile);
+				bFile = new Bitmap(iWidth, iHeight); 
+				myGraphics = Graphics.FromImage(bFile);
 
 				if (theChart != null)
 				{
@@ -746,12 +748,17 @@ public string ImageVirtualDirectory
 						break;				
 				}		
 		
-				bFile.Dispose();
-				myGraphics.Dispose();
 			}
 			catch(System.Exception)
 			{
 				// errors, including the thread abort raised by Response.End, are ignored
+			}
+			finally
+			{
+				if (myGraphics != null)
+					myGraphics.Dispose();
+				if (bFile != null)
+					bFile.Dispose();
 			}
 		}
 
@@ -1167,12 +1174,11 @@ public void SaveToViewState(String name, TemplateFlags flags)
         MemoryStream ms = new MemoryStream();
         theChart.WriteChartProperties(ms, flags);
 
-        // The chart properties are stored in view state as a UTF-16 string, and LoadFromViewState
-        // reverses this with the same encoding.
-        UnicodeEncoding uEncoding = new UnicodeEncoding();
+        // The chart properties are stored in view state as Base64 text, which keeps every byte
+        // written and no more, and LoadFromViewState reverses this.
         byte[] buffer;
-        buffer = ms.GetBuffer();
-        String output = uEncoding.GetString(buffer);
+        buffer = ms.ToArray();
+        String output = Convert.ToBase64String(buffer);
         ViewState[name] = output; 
     }
 }
@@ -1203,9 +1209,8 @@ public void LoadFromViewState(String name, TemplateFlags flags)
         String str = (String)ViewState[name];
         if ((str != null) && (str.Length > 0))
         {
-            UnicodeEncoding uEncoding = new UnicodeEncoding();
             byte[] buffer;
-            buffer = uEncoding.GetBytes(str);
+            buffer = Convert.FromBase64String(str);
             
             MemoryStream ms = new MemoryStream();
             ms.Write(buffer, 0, buffer.Length);
