@@ -278,6 +278,10 @@ namespace SolvoTroIxsaVex.Tests
 				Rectangle box = chart.ChartTitle.Rectangle;
 				Assert.True(text.Width <= box.Width && text.Height <= box.Height, text + " in " + box);
 			}
+
+			// a title that begins with a line break is fitted and drawn too
+			chart.ChartTitle.Text = Environment.NewLine + "My bars";
+			Assert.True(System.Threading.Tasks.Task.Run(() => Render(chart).Dispose()).Wait(10000));
 		}
 
 		private static byte[] Head(byte[] bytes)

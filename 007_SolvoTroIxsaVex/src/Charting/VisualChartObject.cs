@@ -589,6 +589,10 @@ namespace SolvoTro.IxsaVex.Charting
                     if (nLastPosition == 0)
                     {
                         nLastPosition = text.IndexOf(System.Environment.NewLine, 0);
+                        if (nLastPosition == 0)
+                        {
+                            nLastPosition = text.IndexOf(System.Environment.NewLine, System.Environment.NewLine.Length);
+                        }
                         if (nLastPosition > 0)
                         {
                             lineCount++;
