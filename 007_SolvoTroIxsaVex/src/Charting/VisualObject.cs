@@ -568,9 +568,9 @@ namespace SolvoTro.IxsaVex.Charting
 
 			StringBuilder myBuilder = new StringBuilder();
 
-			// The two corners of the bounding box are written, not a centre and radius, even
-			// though the shape is CIRCLE.
-			string coords = myBuilder.AppendFormat("{0},{1} {2},{3}", pt1.X, pt1.Y, pt2.X, pt2.Y).ToString();
+			// The centre of the bounding box and half its smaller side are written as the
+			// circle's centre and radius.
+			string coords = myBuilder.AppendFormat("{0},{1},{2}", (pt1.X + pt2.X) / 2, (pt1.Y + pt2.Y) / 2, Math.Min(rect.Size.Width, rect.Size.Height) / 2).ToString();
 			
 			myBuilder.Length = 0;
 
