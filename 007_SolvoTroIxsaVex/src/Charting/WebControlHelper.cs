@@ -17,6 +17,7 @@ namespace SolvoTro.IxsaVex.Charting
 	internal class WebControlHelper
 	{
 		static internal string ASPNetTempLog = "IxsaVexWebChartNames.log";
+		private static readonly object ASPNetTempLogLock = new object();
 
 		//#### Start of Load/Unload ##################################################
 
@@ -53,11 +54,14 @@ namespace SolvoTro.IxsaVex.Charting
 					// Append mode creates the log when it is missing and otherwise adds one line
 					// per generated name, so the log keeps growing until DeleteASPNetTemp rewrites
 					// it.
-					System.IO.FileStream TempFileFileStream = new System.IO.FileStream(TempFilePathName, System.IO.FileMode.Append);
-					System.IO.StreamWriter TempFileStreamWriter = new System.IO.StreamWriter(TempFileFileStream);
-					TempFileStreamWriter.WriteLine(TempFileName);
-					TempFileStreamWriter.Close();
-					TempFileFileStream.Close();
+					lock (ASPNetTempLogLock)
+					{
+						System.IO.FileStream TempFileFileStream = new System.IO.FileStream(TempFilePathName, System.IO.FileMode.Append, System.IO.FileAccess.Write, System.IO.FileShare.Read);
+						System.IO.StreamWriter TempFileStreamWriter = new System.IO.StreamWriter(TempFileFileStream);
+						TempFileStreamWriter.WriteLine(TempFileName);
+						TempFileStreamWriter.Close();
+						TempFileFileStream.Close();
+					}
 					ps.Deny();
 
 					switch (runTimeImagesFolderLocation)
@@ -643,7 +647,7 @@ namespace SolvoTro.IxsaVex.Charting
 		{
 			// delete ASP.NET temporary files that are more than a user-defined or default number of minutes old
 			// ASP.NET does not unload files even when page which uses them gets unloaded!
-			Path.GetTempFileName();
+			File.Delete(Path.GetTempFileName());
 			string sTempFolder = Path.GetTempPath();
 			if (new DirectoryInfo(sTempFolder).Exists) 
 			{
