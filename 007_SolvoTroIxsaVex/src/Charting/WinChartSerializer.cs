@@ -12,7 +12,7 @@ namespace SolvoTro.IxsaVex.Charting
 	{
 		/// <summary>
 		/// Deserializing is handed to the serializer of the control's base type. Any failure is
-		/// swallowed and null is returned.
+		/// reported to the manager and null is returned.
 		/// </summary>
 		public override object Deserialize(IDesignerSerializationManager manager, object codeDomObject) 
 		{
@@ -25,8 +25,9 @@ namespace SolvoTro.IxsaVex.Charting
 				CodeDomSerializer serializer = (CodeDomSerializer)manager.GetSerializer(typeof(VBChartWin).BaseType, typeof(CodeDomSerializer));
 				retObject = serializer.Deserialize(manager, codeDomObject);
 			}
-			catch (Exception)
+			catch (Exception e)
 			{
+				manager.ReportError(e);
 			}
 
 			return retObject;
@@ -63,6 +64,7 @@ namespace SolvoTro.IxsaVex.Charting
 			}
 			catch (Exception e)
 			{
+				manager.ReportError(e);
 			}
 
 
@@ -259,6 +261,7 @@ namespace SolvoTro.IxsaVex.Charting
 			}
 			catch (Exception e)
 			{
+				manager.ReportError(e);
 			}
 		
 			return retObject;
