@@ -292,18 +292,20 @@ namespace SolvoTro.IxsaVex.Widgets
             try
             {
                 // The 10x10 bitmap only supplies a Graphics object for the arc-path helper to use.
-                Graphics g = Graphics.FromImage(new Bitmap(10, 10));
+                using (Bitmap bmp = new Bitmap(10, 10))
+                using (Graphics g = Graphics.FromImage(bmp))
+                {
+                    float sweepRads = (float)this.propSweepAngle * 0.0174532925f;
+                    // With fewer than two major ticks this divides by zero; the catch then returns an
+                    // empty path.
+                    float radianInterval = sweepRads / (float)(propMajorTicks - 1);
+                    double scaleInterval = (double)(propScaleValueMax - propScaleValueMin) / (double)(propMajorTicks - 1);
 
-                float sweepRads = (float)this.propSweepAngle * 0.0174532925f;
-                // With fewer than two major ticks this divides by zero; the catch then returns an
-                // empty path.
-                float radianInterval = sweepRads / (float)(propMajorTicks - 1);
-                double scaleInterval = (double)(propScaleValueMax - propScaleValueMin) / (double)(propMajorTicks - 1);
+                    float startRadians = (float)this.propStartAngle * 0.0174532925f;
 
-                float startRadians = (float)this.propStartAngle * 0.0174532925f;
-
-                CreatArcPath(outlinePath, padding, g, radianInterval, scaleInterval, ref startRadians);
-                CreateNeedleArcPath(outlinePath, padding);
+                    CreatArcPath(outlinePath, padding, g, radianInterval, scaleInterval, ref startRadians);
+                    CreateNeedleArcPath(outlinePath, padding);
+                }
             }
             catch (Exception) { }
 
