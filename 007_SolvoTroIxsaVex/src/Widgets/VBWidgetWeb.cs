@@ -853,7 +853,7 @@ using SolvoTro.IxsaVex.Designer;
         
         /// <summary>
         /// Serializes the widget's properties into view state under the given key. The bytes are
-        /// read as UTF-16 text to make a string.
+        /// encoded as Base64 text to make a string.
         /// </summary>
         public void SaveToViewState(string name, TemplateWidgetFlags flags)
         {
@@ -861,11 +861,9 @@ using SolvoTro.IxsaVex.Designer;
             {
                 MemoryStream stream = new MemoryStream();
 		        this.theWidget.WriteWidgetProperties(stream,flags);
-		        UnicodeEncoding converter = new UnicodeEncoding();
-                // GetBuffer returns the whole internal buffer, which can be longer than the data
-                // written. The stored string may therefore carry trailing zero characters.
-                byte[] byteArray = stream.GetBuffer();
-                string sSubState = converter.GetString(byteArray);
+                // ToArray returns only the bytes written, and Base64 keeps any byte value intact.
+                byte[] byteArray = stream.ToArray();
+                string sSubState = Convert.ToBase64String(byteArray);
 
                 this.ViewState[name] = sSubState;
             }
@@ -893,8 +891,7 @@ using SolvoTro.IxsaVex.Designer;
                 sSubState = (string)this.ViewState[name];
                 if (sSubState != null && sSubState.Length > 0)
                 {
-                    UnicodeEncoding converter = new UnicodeEncoding();
-                    byte[] byteArray = converter.GetBytes(sSubState);
+                    byte[] byteArray = Convert.FromBase64String(sSubState);
                     MemoryStream stream = new MemoryStream();
                     // The stream position is left at the end after Write. What
                     // ReadWidgetProperties does with that position is not visible here.
