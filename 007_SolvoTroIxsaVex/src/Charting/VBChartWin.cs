@@ -1516,7 +1516,8 @@ namespace SolvoTro.IxsaVex.Charting
 			}
 			catch (Exception exc)
 			{
-				exc.ToString();
+				Cursor.Current = currentCursor;
+				MessageBox.Show("Error saving chart to file, Message: " + exc.Message);
 			}
 			g.Dispose();
 			Cursor.Current = currentCursor;

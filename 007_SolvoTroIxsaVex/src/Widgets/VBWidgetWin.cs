@@ -973,8 +973,10 @@ namespace SolvoTro.IxsaVex.Widgets
             Widget.Export(screenGraphics, saveFileDialog1.FileName, imageFmt);
         }
       }
-      catch (System.Exception)
+      catch (System.Exception err)
       {
+        Cursor.Current = previousCursor;
+        System.Windows.Forms.MessageBox.Show("Error saving widget to file, Message: " + err.Message);
       }
       screenGraphics.Dispose();
       Cursor.Current = previousCursor;
