@@ -12,7 +12,7 @@ namespace SolvoTro.IxsaVex.Charting.Designer
 	[CLSCompliant(false)] 
 	internal class UxThemeStyle
 	{
-		[DllImport("UxTheme", CallingConvention=CallingConvention.Cdecl)]
+		[DllImport("UxTheme", CharSet=CharSet.Unicode)]
 		private static extern int SetWindowTheme(IntPtr hwnd, string pszSubAppName,  string pszSubIdList);
 		// Disables UX theme handling for a specific window
 		public void DisableVisualStyles(Control window)
