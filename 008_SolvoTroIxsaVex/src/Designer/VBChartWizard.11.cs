@@ -309,6 +309,7 @@ namespace SolvoTro.IxsaVex.Designer
 
 						panelYAxis.Visible = false;
 						panelZAxis.Visible = false;
+						panelZAxisTextFormat.Visible = false;
 						panelXAxisTextFormat.Visible = false;
 						panelYAxisTextFormat.Visible = false;
 
