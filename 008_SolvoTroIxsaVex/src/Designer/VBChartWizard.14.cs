@@ -77,10 +77,10 @@ namespace SolvoTro.IxsaVex.Designer
 				}				
 				else
 				{
-					// An empty box is rewritten as "0", and this rewrite raises TextChanged again
-					// with "0".
-					txtMarkerOutlineThickness.Text = "0";
-					makeroutlinethickness = 0;
+					// An empty box is rewritten as "1", and this rewrite raises TextChanged again
+					// with "1".
+					txtMarkerOutlineThickness.Text = "1";
+					makeroutlinethickness = 1;
 				}
 			}
 			catch
