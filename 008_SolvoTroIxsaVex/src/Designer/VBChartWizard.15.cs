@@ -761,8 +761,10 @@ namespace SolvoTro.IxsaVex.Designer
 				}
 			}
 
-			// Unlike the other handlers, this one does not call SetIsDirty.
+			// Like the other handlers, this one calls SetIsDirty.
 			gsWizardChart.Chart.RecalcLayout();
+
+			SetIsDirty(true);
 		}
 
 		private void colorPickerCageOutlineColor_ColorChanged(object sender, System.EventArgs e)
