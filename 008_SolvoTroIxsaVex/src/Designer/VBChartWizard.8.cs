@@ -455,8 +455,10 @@ namespace SolvoTro.IxsaVex.Designer
 		/// </summary>
 		protected virtual void SaveSettings()
 		{
+			MemoryStream backup = new MemoryStream();
 			try
 			{
+				Chart.WriteAllChartProperties(backup);
 				ClearTrendLinesBeforeSaving();
 				Chart.AnnotationList.Clear();
 				Chart.Grid.BorderLabelList.Clear();
@@ -473,8 +475,23 @@ namespace SolvoTro.IxsaVex.Designer
 				SaveDataConnectionAndSeriesSettings();
 				Chart.RecalcLayout();
 			}
-			catch
+			catch(Exception ex)
 			{
+				if(backup.Length > 0)
+				{
+					try
+					{
+						ClearTrendLinesBeforeSaving();
+						Chart.AnnotationList.Clear();
+						Chart.Grid.BorderLabelList.Clear();
+						Chart.ReadAllChartProperties(new MemoryStream(backup.GetBuffer()));
+						Chart.RecalcLayout();
+					}
+					catch
+					{
+					}
+				}
+				MessageBox.Show(ex.Message);
 			}
 		}
 	}
