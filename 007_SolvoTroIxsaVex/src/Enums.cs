@@ -1,4 +1,4 @@
-// Enums the callers use that the first commit does not hold (members as the callers name them).
+// Enums the callers use, with the members as the callers name them.
 using System;
 
 namespace SolvoTro.IxsaVex.SeriesData

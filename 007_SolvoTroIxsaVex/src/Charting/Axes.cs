@@ -1,5 +1,5 @@
 // The horizontal axes (AxisX, AxisXPrime) and their extra-axis list, the chart title, the text painters of
-// labels, and the border label list: the classes the grid builds and the first commit does not hold.
+// labels, and the border label list: the classes the grid builds.
 using System;
 using System.Collections;
 using System.ComponentModel;

@@ -1,4 +1,4 @@
-// The constructor of Chart, which the first commit lacks (its ChartConstruction is never called): it
+// The constructor of Chart (nothing else calls its ChartConstruction): it
 // creates the objects the fields hold and then builds the grid, legend, title, background, border,
 // annotation and series lists through ChartConstruction.
 using System;

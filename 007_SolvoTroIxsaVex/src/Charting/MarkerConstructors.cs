@@ -1,4 +1,4 @@
-// Constructors of the pie slices and the funnel section, whose classes the first commit holds without them.
+// Constructors of the pie slices and the funnel section.
 using System;
 using System.Collections;
 using System.Drawing;

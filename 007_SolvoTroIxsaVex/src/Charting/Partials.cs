@@ -1,4 +1,4 @@
-// The halves that classes of the first commit lack: constructors and members their callers use.
+// Constructors and members of chart classes that their callers use, as partial halves of those classes.
 using System;
 using System.Collections;
 using System.Drawing;

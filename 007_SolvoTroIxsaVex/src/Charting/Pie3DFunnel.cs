@@ -1,4 +1,4 @@
-// The series markers that the first commit holds only the per-point pieces of: the 3D pie (its slices
+// The series markers of the 3D pie (its slices
 // are Marker3DPie) and the funnel (its sections are MarkerFunnel). There is no 3D engine: the 3D pie is
 // an ellipse with a side of the series' thickness, drawn back to front.
 using System;

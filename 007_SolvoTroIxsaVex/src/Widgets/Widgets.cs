@@ -1,4 +1,4 @@
-// The widget (gauge) classes and halves the first commit lacks: the Widget constructor, the device,
+// The widget (gauge) classes and partial halves: the Widget constructor, the device,
 // needle, border-label and meter-needle lists, the border outline, the scale layout of linear and
 // angular devices (with their best fit when AutoSize is on), the thermometer and slider lanes, the needle
 // shapes, the meter zones and outline, the stop light, a fill condition, the event args and event switches,
