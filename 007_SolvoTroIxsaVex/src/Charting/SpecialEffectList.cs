@@ -142,8 +142,8 @@ namespace SolvoTro.IxsaVex.Charting
                     Assembly assembly = Assembly.GetExecutingAssembly();
                     // The type is looked up only in the executing assembly, and throwOnError true
                     // makes an unknown name throw, which ends the whole load at that item.
-                    Type tredoType = assembly.GetType(effectType, true);
-                    specialEffect = (SpecialEffectBase)Activator.CreateInstance(tredoType);
+                    Type specialEffectType = assembly.GetType(effectType, true);
+                    specialEffect = (SpecialEffectBase)Activator.CreateInstance(specialEffectType);
                     if (null != specialEffect)
                     {
                         specialEffect.ReadProperties(childNodes[i], flags);
