@@ -223,9 +223,7 @@ namespace SolvoTro.IxsaVex.Charting
 			for (int i = 0; i < m_markerList.Count; i++)
 			{
 				MarkerPieBase pieMarker = m_markerList[i] as MarkerPieBase;
-				// The angle is taken modulo 360. A negative result is moved into the 0 to 360 range.
-				float angle = pieMarker.CenterAngle % 360.0f;
-				if (angle < 0.0f) angle += 360.0f;
+				float angle = AngleFrom0To360(pieMarker.CenterAngle);
 
 				if ((angle < 90.0f) && (angle >= 0.0f))
 				{
@@ -278,8 +276,8 @@ namespace SolvoTro.IxsaVex.Charting
 			MarkerPieBase markerX = m_markerList[(int)x] as MarkerPieBase;
 			MarkerPieBase markerY = m_markerList[(int)y] as MarkerPieBase;
 
-			float valueX = (markerX.CenterAngle % 360.0f + 360.0f) % 360.0f;
-			float valueY = (markerY.CenterAngle % 360.0f + 360.0f) % 360.0f;
+			float valueX = AngleFrom0To360(markerX.CenterAngle);
+			float valueY = AngleFrom0To360(markerY.CenterAngle);
 			
 			if (valueX < valueY)	retVal = -1;
 			else if (valueX > valueY) retVal = 1;
@@ -290,6 +288,16 @@ namespace SolvoTro.IxsaVex.Charting
 			if (reverseCompareOrder)
 				retVal *= -1;
 			return retVal;
+		}
+
+		/// <summary>
+		/// The angle taken modulo 360 and moved into the 0 to 360 range: -100 gives 260.
+		/// </summary>
+		private static float AngleFrom0To360(float angle)
+		{
+			angle %= 360.0f;
+			if (angle < 0.0f) angle += 360.0f;
+			return angle;
 		}
 
 

@@ -241,7 +241,7 @@ namespace SolvoTro.IxsaVex.Charting
         /// </summary>
         ~TextPainter()
         {
-            if (ownFont != null && this.font == ownFont)
+            if (this.font == ownFont)
             {
                 this.Font.Dispose();
             }
@@ -253,21 +253,25 @@ namespace SolvoTro.IxsaVex.Charting
         /// </summary>
         private void PerformRotate(Graphics g)
         {
-            float ang;
             if (rotateAngle != 0)
             {
-                ang = rotateAngle;
-                // Turns negative angles into the equivalent positive turn. Example: -90 % 360
-                // stays -90, and 360 + -90 gives 270. Because the setter keeps the range at
-                // -359..359, the modulo is the only wrap ever needed.
-                ang %= 360F;
-                if (0F > ang)
-                {
-                    ang = 360F + ang;
-                }
-
-                g.RotateTransform(ang);
+                g.RotateTransform(GetPositiveRotateAngle());
             }
+        }
+
+        /// <summary>
+        /// Turns a negative angle into the equivalent positive turn. Example: -90 % 360 stays -90,
+        /// and 360 + -90 gives 270. Because the setter keeps the range at -359..359, the modulo is
+        /// the only wrap ever needed.
+        /// </summary>
+        private float GetPositiveRotateAngle()
+        {
+            float ang = rotateAngle % 360F;
+            if (0F > ang)
+            {
+                ang = 360F + ang;
+            }
+            return ang;
         }
 
         public void DrawString(PaintEventArgs e, string text, PointF point)
@@ -427,11 +431,7 @@ namespace SolvoTro.IxsaVex.Charting
         /// </summary>
         public void AutoSetAlignment(LabelPosition pos)
         {
-            float RotateAngle = this.RotateAngle % 360F;
-            if (0F > RotateAngle)
-            {
-                RotateAngle = 360F + RotateAngle;
-            }
+            float RotateAngle = GetPositiveRotateAngle();
             switch (pos)
             {
                 // For a label below its anchor at angle 0, the text is centred horizontally and
