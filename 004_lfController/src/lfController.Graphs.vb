@@ -165,6 +165,7 @@ Partial Public Class lfController
         With objLFRS
             .Open(strQuery, objLFADODB)
 
+            Try
             Do While Not .Bof And Not .eof
                 Dim strBaseDN As String = .Fields(0).Value
                 ' Fresh GUID names keep each run's images from overwriting earlier ones. The
@@ -176,11 +177,13 @@ Partial Public Class lfController
                 .MoveNext()
             Loop
 
-            .Close()
+            Finally
+                .Close()
+                objLFADODB.Close()
+            End Try
         End With
         objLFRS = Nothing
 
-        objLFADODB.Close()
         objLFADODB = Nothing
 
     End Function
