@@ -181,37 +181,43 @@ Partial Public Class lfController
                 End If
             End If
             ' The cursor advances before the handler runs, and each handler's exception is
-            ' swallowed, so one failing alert never stops the rest.
+            ' logged and not rethrown, so one failing alert never stops the rest.
             Rs3.MoveNext()
             If intNotifyType = 1 Then
                 Try
                     GenerateAlertType1(intAlertID, strAlertName, intLogFilter, strEmail, lngLastProcessed, intOwnerID, intSeverity, strAlertCategory, strAlertColor, intLogCount, strCommand)
                 Catch ex As Exception
+                    WriteAppLog("Alert " & strAlertName & " failed: " & ex.Message)
                 End Try
             ElseIf intNotifyType = 2 Then
                 Try
                     GenerateAlertType2(intAlertID, strAlertName, intLogFilter, strEmail, lngLastProcessed, intOwnerID, intSeverity, strAlertCategory, strAlertColor, intLogCount, strCommand)
                 Catch ex As Exception
+                    WriteAppLog("Alert " & strAlertName & " failed: " & ex.Message)
                 End Try
             ElseIf intNotifyType = 3 Then
                 Try
                     GenerateAlertType3(intAlertID, strAlertName, intLogFilter, strEmail, lngLastProcessed, intOwnerID, intSeverity, strAlertCategory, strAlertColor, intLogCount, strCommand)
                 Catch ex As Exception
+                    WriteAppLog("Alert " & strAlertName & " failed: " & ex.Message)
                 End Try
             ElseIf intNotifyType = 4 Then
                 Try
                     GenerateAlertType4(intAlertID, strAlertName, intLogFilter, strEmail, lngLastProcessed, intOwnerID, intSeverity, strAlertCategory, strAlertColor, intLogCount, strCommand)
                 Catch ex As Exception
+                    WriteAppLog("Alert " & strAlertName & " failed: " & ex.Message)
                 End Try
             ElseIf intNotifyType = 5 Then
                 Try
                     GenerateAlertType5(intAlertID, strAlertName, intLogFilter, strEmail, lngLastProcessed, intOwnerID, intSeverity, strAlertCategory, strAlertColor, intLogCount, strCommand)
                 Catch ex As Exception
+                    WriteAppLog("Alert " & strAlertName & " failed: " & ex.Message)
                 End Try
             ElseIf intNotifyType = 6 Then
                 Try
                     GenerateAlertType6(intAlertID, strAlertName, intLogFilter, strEmail, lngLastProcessed, intOwnerID, intSeverity, strAlertCategory, strAlertColor, intLogCount, strCommand)
                 Catch ex As Exception
+                    WriteAppLog("Alert " & strAlertName & " failed: " & ex.Message)
                 End Try
             End If
         Loop
