@@ -53,8 +53,9 @@ Partial Public Class lfController
             rsAlert.Open(sSQL, objDB)
             ' An empty result sets both EOF and BOF, so the loop body never runs.
             Do While Not rsAlert.EOF And Not rsAlert.BOF
-                ' A Null column cannot convert to these typed locals. The error is raised outside
-                ' the per-alert Try, so the outer Catch ends the whole pass.
+                ' A Null column cannot convert to these typed locals. Such a row is skipped and
+                ' the pass goes on with the next alert.
+                Try
                 lAlertID = rsAlert(0).Value
                 sComputerName = rsAlert(1).Value
                 iType = rsAlert(2).Value
@@ -67,6 +68,10 @@ Partial Public Class lfController
                 strKill = rsAlert(9).Value
                 lLogCount = rsAlert(10).Value
                 sCommand = rsAlert(11).Value & ""
+                Catch ex As Exception
+                    rsAlert.MoveNext()
+                    Continue Do
+                End Try
                 If sCommand <> "" Then
                     If UCase$(Left(sCommand, 13)) = "C:\LCSCRIPTS\" Then
                         sCommand = Replace(Replace(Replace(rsAlert(11).Value, "..", ""), "|", ""), "\\", "\")
@@ -82,21 +87,25 @@ Partial Public Class lfController
                     Try
                         GenerateDashboard(iType, lAlertID, sComputerName, lSuppressUntil, strFilter, lDateLastProcessed, lOwnerID, iSeverity, sAlertCategory, strKill, lLogCount, sCommand)
                     Catch ex As Exception
+                        WriteAppLog("Alert " & sComputerName & " failed: " & ex.Message)
                     End Try
                 ElseIf iType = 12 Then
                     Try
                         GeneratePrivUserStats12(lAlertID, sComputerName, lSuppressUntil, strFilter, lDateLastProcessed, lOwnerID, iSeverity, sAlertCategory, strKill, lLogCount, sCommand)
                     Catch ex As Exception
+                        WriteAppLog("Alert " & sComputerName & " failed: " & ex.Message)
                     End Try
                 ElseIf iType = 13 Then
                     Try
                         GeneratePrivUserStats13(lAlertID, sComputerName, lSuppressUntil, strFilter, lDateLastProcessed, lOwnerID, iSeverity, sAlertCategory, strKill, lLogCount, sCommand)
                     Catch ex As Exception
+                        WriteAppLog("Alert " & sComputerName & " failed: " & ex.Message)
                     End Try
                 ElseIf iType = 14 Then
                     Try
                         GeneratePrivUserStats14(lAlertID, sComputerName, lSuppressUntil, strFilter, lDateLastProcessed, lOwnerID, iSeverity, sAlertCategory, strKill, lLogCount, sCommand)
                     Catch ex As Exception
+                        WriteAppLog("Alert " & sComputerName & " failed: " & ex.Message)
                     End Try
                 End If
             Loop
@@ -105,6 +114,11 @@ Partial Public Class lfController
 
             objDB.Close()
         Catch ex As Exception
+            Try
+                If rsAlert IsNot Nothing AndAlso rsAlert.State <> 0 Then rsAlert.Close()
+                If objDB IsNot Nothing AndAlso objDB.State <> 0 Then objDB.Close()
+            Catch
+            End Try
         End Try
         rsAlert = Nothing
         objDB = Nothing

@@ -66,6 +66,13 @@ Public Class Connection
         Db = Nothing
     End Sub
 
+    ''' <summary>1 (adStateOpen) while the connection is open, else 0.</summary>
+    Public ReadOnly Property State As Integer
+        Get
+            Return If(Db IsNot Nothing AndAlso Db.State = System.Data.ConnectionState.Open, 1, 0)
+        End Get
+    End Property
+
     ''' <summary>Runs one statement, rewritten from T-SQL. Returns the rows, or Nothing when it gives none.</summary>
     Friend Function Run(ByVal sql As String, ByRef names() As String) As List(Of Object())
         If Db Is Nothing Then Throw New InvalidOperationException("Operation is not allowed when the object is closed.")
