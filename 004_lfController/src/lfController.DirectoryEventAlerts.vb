@@ -77,6 +77,7 @@ Partial Public Class lfController
 		'Open Connection
 		objDataAccessTemp = CreateObject("ADODB.Connection")
 		objDataAccessTemp.Open(DSN)
+		Try
 		'Create Recordset Object
 		objRecordsetTemp = CreateObject("ADODB.Recordset")
 		'Build Web Address
@@ -201,9 +202,11 @@ Partial Public Class lfController
 			objRecordsetTemp.Open("update lfAlerts set LastRun = GETDATE(),NextRun = '" & CStr(DateAdd("n", intSuppression, Now)) & "',LastProcessed = " & CStr(intLastID) & " where ID = " & CStr(intID), objDataAccessTemp)
 		End If
 		objRecordsetTemp = Nothing
+		Finally
 		'Housekeeping
 		objDataAccessTemp.Close()
 		objDataAccessTemp = Nothing
+		End Try
 	End Function
 	
 End Class
