@@ -86,6 +86,7 @@ Partial Public Class lfController
 		' The alert settings and the final update always use DSN. Only the event query may run on
 		' lfEventsSQL.
 		objDBConnect.Open(DSN)
+		Try
 		objRecordSet = CreateObject("ADODB.Recordset")
 
 		'Get Web Server Address
@@ -95,9 +96,8 @@ Partial Public Class lfController
 		End If
 
 		'Build Select Clause
-		strSQL = "select top 100 a.[IndexNumber], a.[SorF], a.[EventID], a.[TimeGenerated], b.[String], c.[String], d.[String], f.[String], g.[String], h.[String], j.[String], k.[String], m.[String], n.[String], o.[String], p.[String], a.[ID] from lfLogs a inner join lfLimited b on a.[Description] = b.[ID] inner join lfString c on a.[Client] = c.[ID] inner join lfLimited d on a.[ClientDomain] = d.[ID] inner join lfDN f on a.[ClientDN] = f.[ID] inner join lfString g on a.[Target] = g.[ID] inner join lfLimited h on a.[TargetDomain] = h.[ID] inner join lfDN j on a.[TargetDN] = j.[ID] inner join lfString k on a.[Param] = k.[ID] inner join lfDN m on a.[ParamDN] = m.[ID] inner join lfLimited n on a.[TargetObjectType] = n.[ID] inner join lfLimited o on a.[Attribute] = o.[ID] inner join lfDN p on a.[TargetODN] = p.[ID]"
-		' Oldest events are listed first. Only 100 rows are read, so intLogTotal never exceeds
-		' 100.
+		strSQL = "select a.[IndexNumber], a.[SorF], a.[EventID], a.[TimeGenerated], b.[String], c.[String], d.[String], f.[String], g.[String], h.[String], j.[String], k.[String], m.[String], n.[String], o.[String], p.[String], a.[ID] from lfLogs a inner join lfLimited b on a.[Description] = b.[ID] inner join lfString c on a.[Client] = c.[ID] inner join lfLimited d on a.[ClientDomain] = d.[ID] inner join lfDN f on a.[ClientDN] = f.[ID] inner join lfString g on a.[Target] = g.[ID] inner join lfLimited h on a.[TargetDomain] = h.[ID] inner join lfDN j on a.[TargetDN] = j.[ID] inner join lfString k on a.[Param] = k.[ID] inner join lfDN m on a.[ParamDN] = m.[ID] inner join lfLimited n on a.[TargetObjectType] = n.[ID] inner join lfLimited o on a.[Attribute] = o.[ID] inner join lfDN p on a.[TargetODN] = p.[ID]"
+		' Oldest events are listed first.
 		strSQLEnd = " order by a.[TimeGenerated] asc"
 
 		'Build Alert Settings Query
@@ -288,7 +288,9 @@ Partial Public Class lfController
 		End If
 		
 		objRecordSet = Nothing
-		objDBConnect.Close()
+		Finally
+		If (objDBConnect.State And 1) = 1 Then objDBConnect.Close()
+		End Try
 		
 		objDBConnect = Nothing
 	End Function
