@@ -30,6 +30,7 @@ Partial Public Class lfController
         Dim strFilters As String
         Dim strFiltersInclude As String
 
+        Try
         cnnEvents = CreateObject("ADODB.Connection")
         cnnEvents.Open(DSN)
         rstAlerts = CreateObject("ADODB.Recordset")
@@ -146,12 +147,16 @@ Partial Public Class lfController
             rstAlerts.Open("update lfAlerts set LastRun = GETDATE()," & "NextRun = '" & DateAdd("n", intSuppression, Now) & "'," & "LastProcessed = " & lngHighestProcessed & " where ID = " & intID, cnnEvents)
         End If
 
-        rstAlerts = Nothing
-        cnnEvents.Close()
-        cnnEvents = Nothing
-        rstLogs = Nothing
-        cnnSyslog.Close()
-        cnnSyslog = Nothing
+        Finally
+            If Not rstLogs Is Nothing AndAlso rstLogs.State <> 0 Then rstLogs.Close()
+            If Not rstAlerts Is Nothing AndAlso rstAlerts.State <> 0 Then rstAlerts.Close()
+            rstAlerts = Nothing
+            If Not cnnEvents Is Nothing AndAlso cnnEvents.State <> 0 Then cnnEvents.Close()
+            cnnEvents = Nothing
+            rstLogs = Nothing
+            If Not cnnSyslog Is Nothing AndAlso cnnSyslog.State <> 0 Then cnnSyslog.Close()
+            cnnSyslog = Nothing
+        End Try
     End Function
 #End Region
 
