@@ -177,6 +177,8 @@ Partial Public Class lfController
 		
 		rst.close()
 		objSettings.Close()
+		cnn10.Close()
+		cnn11.Close()
 		
 		rst = Nothing
 		rst1 = Nothing
