@@ -15,6 +15,7 @@ Partial Public Class lfController
 
         connM = CreateObject("ADODB.Connection")
         connM.Open(DSN)
+        Try
 
         Dim rs As Object
         rs = CreateObject("ADODB.Recordset")
@@ -56,11 +57,13 @@ Partial Public Class lfController
         rs.Open("update lfAlerts set AlertCategory = '" & intLogCount10 & "[LCBR]" & dtFourHours2 & "', LastRun = '" & intLogCount10Today & "[LCBR]" & dtTimestamp & "' where ID = " & intID, connM)
 
         rs = Nothing
+        rsGetUTC2 = Nothing
+        Finally
         connM.Close()
         connM = Nothing
-        rsGetUTC2 = Nothing
-        conn2.Close()
+        If conn2 IsNot Nothing AndAlso conn2.State <> 0 Then conn2.Close()
         conn2 = Nothing
+        End Try
     End Function
 
     Private Function ProcessReports()
@@ -81,6 +84,7 @@ Partial Public Class lfController
         ' NextRun is compared with server local time, not UTC.
         strSQL = "select ID,Name,Period,BaseDN,EMail,ActivityBy,ActivityTo,IndirectActivity,Logins,OwnerID,NextRun,LastRun from lfReports where Enabled = 1 and NextRun < GETDATE()"
 
+        Try
         rsReports.Open(strSQL, conn)
 
         ' An empty recordset has both EOF and BOF set, so the loop is skipped.
@@ -108,10 +112,12 @@ Partial Public Class lfController
             Catch ex As Exception
             End Try
         Loop
-        rsReports.Close()
+        Finally
+        If rsReports.State <> 0 Then rsReports.Close()
         rsReports = Nothing
         conn.Close()
         conn = Nothing
+        End Try
 
     End Function
 #End Region
