@@ -45,6 +45,7 @@ Partial Public Class lfController
         End If
 
         adoExHistory = CreateObject("ADODB.Connection")
+        Try
         adoExHistory.Open(DSN)
         adoRS = CreateObject("ADODB.Recordset")
         ' Only the first "Interface" filter row is read. The same recordset object is closed and
@@ -215,6 +216,10 @@ Partial Public Class lfController
         adoRS = Nothing
         adoExHistory.Close()
         adoExHistory = Nothing
+        Finally
+            If adoRS IsNot Nothing AndAlso adoRS.State <> 0 Then adoRS.Close()
+            If adoExHistory IsNot Nothing AndAlso adoExHistory.State <> 0 Then adoExHistory.Close()
+        End Try
 
     End Function
 
