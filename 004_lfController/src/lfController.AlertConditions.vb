@@ -69,17 +69,17 @@ Partial Public Class lfController
                 blnOR = True
                 ' Doubling single quotes keeps the term inside the SQL string literal. The double
                 ' quotes make each term a phrase in the full-text expression.
-                strYes = " and not contains(" & strString & ",'""" & Replace(rs.Fields(1).Value, "'", "''") & """"
+                strYes = " and not contains(" & strString & ",'""" & Replace(Replace(rs.Fields(1).Value, "'", "''"), """", """""") & """"
             ElseIf strYes = "" Then
-                strYes = " and contains(" & strString & ",'""" & Replace(rs.Fields(1).Value, "'", "''") & """"
+                strYes = " and contains(" & strString & ",'""" & Replace(Replace(rs.Fields(1).Value, "'", "''"), """", """""") & """"
             Else
                 If blnOR Then
-                    strYes = strYes & " or """ & Replace(rs.Fields(1).Value, "'", "''") & """"
+                    strYes = strYes & " or """ & Replace(Replace(rs.Fields(1).Value, "'", "''"), """", """""") & """"
                 Else
                     If rs.Fields(0).Value = 1 Then
-                        strYes = strYes & " and not """ & Replace(rs.Fields(1).Value, "'", "''") & """"
+                        strYes = strYes & " and not """ & Replace(Replace(rs.Fields(1).Value, "'", "''"), """", """""") & """"
                     Else
-                        strYes = strYes & " and """ & Replace(rs.Fields(1).Value, "'", "''") & """"
+                        strYes = strYes & " and """ & Replace(Replace(rs.Fields(1).Value, "'", "''"), """", """""") & """"
                     End If
                 End If
             End If
