@@ -70,8 +70,9 @@ Partial Public Class lfController
         If Not EventLog.SourceExists(sEventSource, sMachine) Then
             EventLog.CreateEventSource(sEventSource, sEventLogName, sMachine)
         End If
-        Dim ELog As New EventLog(sLog, sMachine, sEventSource)
-        ELog.WriteEntry(sEventMessage, EventLogEntryType.Error, 5233, CType(3, Short))
+        Using ELog As New EventLog(sLog, sMachine, sEventSource)
+            ELog.WriteEntry(sEventMessage, EventLogEntryType.Error, 5233, CType(3, Short))
+        End Using
     End Function
 #End Region
 
@@ -86,6 +87,7 @@ Partial Public Class lfController
         Dim conn
         conn = CreateObject("ADODB.Connection")
         conn.Open(DSN)
+        Try
         Dim rs
         rs = CreateObject("ADODB.Recordset")
         Dim strSQL, strGUID, i
@@ -133,10 +135,12 @@ Partial Public Class lfController
             rs.MoveNext()
         End While
         rs.Close()
-        conn.Close()
         rs = Nothing
-        conn = Nothing
         GetGUID = strGUID
+        Finally
+            conn.Close()
+            conn = Nothing
+        End Try
     End Function
 #End Region
 
