@@ -71,11 +71,11 @@ Partial Public Class lfController
 
     'description: shrinks databases
     Private Function ShrinkDatabases()
+        Dim cnDB, rsSQL
 
         Try
 
             'database connection 
-            Dim cnDB, rsSQL
             cnDB = CreateObject("ADODB.Connection")
             rsSQL = CreateObject("ADODB.Recordset")
             cnDB.Open(DSN)
@@ -140,6 +140,7 @@ Partial Public Class lfController
             intRunOnce = 1
         Catch ex As Exception
             ' Any failure skips the remaining databases and stops grooming.
+            If Not cnDB Is Nothing AndAlso (cnDB.State And 1) = 1 Then cnDB.Close()
             WriteAppLog("Grooming error has occurred with the following message: " & ex.Message)
             StopGrooming()
         End Try
@@ -220,6 +221,8 @@ Partial Public Class lfController
             cnDB = Nothing
 
         Catch ex As Exception
+            If Not rsSQL Is Nothing AndAlso (rsSQL.State And 1) = 1 Then rsSQL.Close()
+            If Not cnDB Is Nothing AndAlso (cnDB.State And 1) = 1 Then cnDB.Close()
             StopGrooming()
             CheckShrinked = 500
         End Try
