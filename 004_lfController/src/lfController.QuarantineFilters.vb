@@ -11,6 +11,7 @@ Partial Public Class lfController
         cnn.Open(DSN)
         Dim rs As Object
         rs = CreateObject("ADODB.Recordset")
+        Try
         rs.Open("SELECT TOP 1 String from lfConfig where Number = 2 and Name = '" & Replace(strVar, "'", "''") & "'", cnn)
         If Not rs.BOF And Not rs.EOF Then
             GetConfig = rs.Fields(0).Value
@@ -32,7 +33,9 @@ Partial Public Class lfController
                 GetConfig = "0"
             End If
         End If
-        cnn.Close()
+        Finally
+            cnn.Close()
+        End Try
         rs = Nothing
         cnn = Nothing
     End Function
@@ -156,7 +159,7 @@ Partial Public Class lfController
         varFilters = Split(strFilter, ",")
         If UBound(varFilters) >= 0 Then
             For x = 0 To UBound(varFilters)
-                If varFilters(x) <> "" Then
+                If Trim(varFilters(x)) <> "" Then
                     If CleanFilter = "" Then
                         CleanFilter = Trim(varFilters(x))
                     Else
