@@ -29,10 +29,10 @@ Partial Public Class lfController
     Private Function Update4dot5()
         ' The whole method is one Try block. An error in any database stops the steps for that
         ' database and for every later one.
+        ' These are declared as Object so ADO is bound late through CreateObject. That needs
+        ' Option Strict Off and the ADODB classes registered on the machine.
+        Dim cn As Object = Nothing, rs As Object = Nothing, tbl As String, ConstraintName As String
         Try
-            ' These are declared as Object so ADO is bound late through CreateObject. That needs
-            ' Option Strict Off and the ADODB classes registered on the machine.
-            Dim cn As Object, rs As Object, tbl As String, ConstraintName As String
             cn = CreateObject("ADODB.Connection")
             ' One recordset is reused for every statement. Opening it on a statement that returns
             ' no rows leaves it closed, which is why the ALTER, CREATE and IF statements need no
@@ -1170,6 +1170,9 @@ Partial Public Class lfController
             ' This log entry is the only trace of a failure. The function returns the same way on
             ' success and on failure, so a caller cannot tell them apart.
             WriteAppLog("Updating LogClarity 4.5 variables failed. Please make sure lfsa account on sql server has been granted the db_owner role on all lfEvent databases. Message: " & ex.Message)
+            If rs IsNot Nothing AndAlso rs.State <> 0 Then rs.Close()
+            If cn IsNot Nothing AndAlso cn.State <> 0 Then cn.Close()
+            rs = Nothing : cn = Nothing
         End Try
     End Function
 End Class
