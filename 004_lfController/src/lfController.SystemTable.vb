@@ -13,6 +13,7 @@ Partial Public Class lfController
         Dim param As Object
         Dim objConn As Object = CreateObject("ADODB.Connection")
         Call objConn.Open(DSN)
+        Try
 
         Dim objRS As Object = CreateObject("ADODB.Recordset")
         Dim SQL As Object = "select top 1 " & strFieldName & " from lfSystem"
@@ -26,8 +27,10 @@ Partial Public Class lfController
         End If
         objRS.Close()
         objRS = Nothing
+        Finally
         objConn.Close()
         objConn = Nothing
+        End Try
 
         Return param
     End Function
@@ -36,6 +39,7 @@ Partial Public Class lfController
         Dim param As Object
         Dim objConn As Object = CreateObject("ADODB.Connection")
         Call objConn.Open(DSN)
+        Try
 
         Dim objRS As Object = CreateObject("ADODB.Recordset")
         ' There is no WHERE clause, so every row of lfSystem gets the value. Quotes are doubled so
@@ -44,8 +48,10 @@ Partial Public Class lfController
 
         Call objRS.Open(SQL, objConn)
         objRS = Nothing
+        Finally
         objConn.Close()
         objConn = Nothing
+        End Try
 
         Return param
     End Function
