@@ -99,6 +99,7 @@ Partial Public Class lfController
                     End If
                     rsDel.Close()
                 Catch e As Exception
+                    lngDelA = 0
                     If Now.Hour > 7 And Now.Hour < 17 Then
                         dtStepA2 = DateAdd(DateInterval.Hour, 17, Now.Date)
                     Else
@@ -149,9 +150,10 @@ Partial Public Class lfController
                 Try
                     ' Message rows go first because these subqueries read lfHash2NS, lfHash and
                     ' lfEventLogsNS rows that are deleted further down.
-                    rsDel.Open("Delete from lfMessageNS where ID IN (select RefID from lfHash2NS where ID IN (select ReHash from lfEventLogsNS where ID < " & lngDelA & " and TimeGenerated < GETUTCDATE() - " & intDays & ") and (Number is null or Number < 2))", conDel)
+                    rsDel.Open("Delete from lfMessageNS where ID IN (select RefID from lfHash2NS where ID IN (select ReHash from lfEventLogsNS where ID < " & lngDelA & " and TimeGenerated < GETUTCDATE() - " & intDays & ") and (Number is null or Number <= (select count(*) from lfEventLogsNS e where e.ReHash = lfHash2NS.ID and e.ID < " & lngDelA & " and e.TimeGenerated < GETUTCDATE() - " & intDays & ")))", conDel)
                     rsDel.Open("Delete from lfMessageNS where ID IN (select a.[Message] from lfEventLogsNS a inner join lfHash b on a.[ReHash] = b.[ID] where a.[ID] < " & lngDelA & " and a.[TimeGenerated] < GETUTCDATE() - " & intDays & " and b.[String] <> '')", conDel)
                 Catch e As Exception
+                    lngDelA = 0
                     If Now.Hour > 7 And Now.Hour < 17 Then
                         dtStepB = DateAdd(DateInterval.Hour, 17, Now.Date)
                     Else
@@ -162,6 +164,7 @@ Partial Public Class lfController
                     rsDel.Open("Delete from lfHash where ID IN (select Hash from lfEventLogsNS where ID < " & lngDelA & " and TimeGenerated < GETUTCDATE() - " & intDays & ")", conDel)
                     rsDel.Open("Delete from lfHash where ID IN (select ReHash from lfEventLogsNS where ID < " & lngDelA & " and TimeGenerated < GETUTCDATE() - " & intDays & ")", conDel)
                 Catch e As Exception
+                    lngDelA = 0
                     If Now.Hour > 7 And Now.Hour < 17 Then
                         dtStepB = DateAdd(DateInterval.Hour, 17, Now.Date)
                     Else
@@ -169,11 +172,13 @@ Partial Public Class lfController
                     End If
                 End Try
                 Try
-                    ' Hash rows with Number null or below 2 are deleted before the decrement. The
-                    ' update then only lowers the rest, for example from 3 to 2.
-                    rsDel.Open("Delete from lfHash2NS where ID IN (select ReHash from lfEventLogsNS where ID < " & lngDelA & " and TimeGenerated < GETUTCDATE() - " & intDays & ") and (Number is null or Number < 2)", conDel)
-                    rsDel.Open("Update lfHash2NS set Number = Number - 1 where ID IN (select ReHash from lfEventLogsNS where ID < " & lngDelA & " and TimeGenerated < GETUTCDATE() - " & intDays & ")", conDel)
+                    ' Hash rows with Number null or not above their event count in this batch are
+                    ' deleted before the decrement. The update then lowers the rest by that count,
+                    ' for example from 3 to 2 when one event uses the row.
+                    rsDel.Open("Delete from lfHash2NS where ID IN (select ReHash from lfEventLogsNS where ID < " & lngDelA & " and TimeGenerated < GETUTCDATE() - " & intDays & ") and (Number is null or Number <= (select count(*) from lfEventLogsNS e where e.ReHash = lfHash2NS.ID and e.ID < " & lngDelA & " and e.TimeGenerated < GETUTCDATE() - " & intDays & "))", conDel)
+                    rsDel.Open("Update lfHash2NS set Number = Number - (select count(*) from lfEventLogsNS e where e.ReHash = lfHash2NS.ID and e.ID < " & lngDelA & " and e.TimeGenerated < GETUTCDATE() - " & intDays & ") where ID IN (select ReHash from lfEventLogsNS where ID < " & lngDelA & " and TimeGenerated < GETUTCDATE() - " & intDays & ")", conDel)
                 Catch e As Exception
+                    lngDelA = 0
                     If Now.Hour > 7 And Now.Hour < 17 Then
                         dtStepB = DateAdd(DateInterval.Hour, 17, Now.Date)
                     Else
@@ -275,10 +280,11 @@ Partial Public Class lfController
                 End Try
                 Try
                     rsDel.Open("Delete from lfHashSyslog where ID IN (select ID from lfSyslog where ID < " & lngDelA & " and TimeGenerated < GETUTCDATE() - " & intDays & ")", conDel)
-                    ' Rows referenced once are removed and the others are decremented. This must
-                    ' happen before the message delete, which checks lfHashSyslog2.
-                    rsDel.Open("Delete from lfHashSyslog2 where Number = 1 and ID IN (select Message from lfSyslog where ID < " & lngDelA & " and TimeGenerated < GETUTCDATE() - " & intDays & ")", conDel)
-                    rsDel.Open("Update lfHashSyslog2 set Number = Number - 1 where Number > 1 and ID IN (select Message from lfSyslog where ID < " & lngDelA & " and TimeGenerated < GETUTCDATE() - " & intDays & ")", conDel)
+                    ' Rows referenced only by this batch are removed and the others are lowered by
+                    ' their count in this batch. This must happen before the message delete, which
+                    ' checks lfHashSyslog2.
+                    rsDel.Open("Delete from lfHashSyslog2 where Number <= (select count(*) from lfSyslog s where s.Message = lfHashSyslog2.ID and s.ID < " & lngDelA & " and s.TimeGenerated < GETUTCDATE() - " & intDays & ") and ID IN (select Message from lfSyslog where ID < " & lngDelA & " and TimeGenerated < GETUTCDATE() - " & intDays & ")", conDel)
+                    rsDel.Open("Update lfHashSyslog2 set Number = Number - (select count(*) from lfSyslog s where s.Message = lfHashSyslog2.ID and s.ID < " & lngDelA & " and s.TimeGenerated < GETUTCDATE() - " & intDays & ") where Number > 1 and ID IN (select Message from lfSyslog where ID < " & lngDelA & " and TimeGenerated < GETUTCDATE() - " & intDays & ")", conDel)
                     ' Only deletes messages whose ID no longer appears in lfHashSyslog2, that is,
                     ' messages with no remaining references.
                     rsDel.Open("Delete from lfMessageNS where ID IN (select Message from lfSyslog where ID < " & lngDelA & " and TimeGenerated < GETUTCDATE() - " & intDays & ") and ID NOT IN (select ID from lfHashSyslog2 where ID IN (select Message from lfSyslog where ID < " & lngDelA & " and TimeGenerated < GETUTCDATE() - " & intDays & "))", conDel)
