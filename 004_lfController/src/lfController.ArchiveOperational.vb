@@ -78,6 +78,7 @@ Partial Public Class lfController
                         intNumber -= 100
                     End If
                 Catch ex As Exception
+                    intNumber = 0
                     If Now.Hour > 7 And Now.Hour < 17 Then
                         dtStep1 = DateAdd(DateInterval.Hour, 17, Now.Date)
                     Else
@@ -160,6 +161,7 @@ Partial Public Class lfController
                         intNumber -= 100
                     End If
                 Catch ex As Exception
+                    intNumber = 0
                     If Now.Hour > 7 And Now.Hour < 17 Then
                         dtStep2 = DateAdd(DateInterval.Hour, 17, Now.Date)
                     Else
@@ -234,6 +236,7 @@ Partial Public Class lfController
                         intNumber -= 100
                     End If
                 Catch ex As Exception
+                    intNumber = 0
                     If Now.Hour > 7 And Now.Hour < 17 Then
                         dtStep3 = DateAdd(DateInterval.Hour, 17, Now.Date)
                     Else
@@ -361,6 +364,7 @@ Partial Public Class lfController
                             intNumber -= 100
                         End If
                     Catch ex As Exception
+                        intNumber = 0
                         If Now.Hour > 7 And Now.Hour < 17 Then
                             dtStep4 = DateAdd(DateInterval.Hour, 17, Now.Date)
                         Else
@@ -399,7 +403,14 @@ Partial Public Class lfController
             CNNADO.Close()
             ' Built from DSN, not from the current connection string, so the target is the same
             ' whether or not the lfEventsSQL branch ran.
-            CNNADO.Open(Replace(DSN, "DATABASE=lfEvents", "DATABASE=lfEventsSyslog"))
+            Try
+                CNNADO.Open(Replace(DSN, "DATABASE=lfEvents", "DATABASE=lfEventsSyslog"))
+            Catch ex As Exception
+                CNNADO5.Close()
+                CNNADO = Nothing
+                CNNADO5 = Nothing
+                Throw
+            End Try
             CNNADO5.Close()
             CNNADO5.Open(DSN5)
             If dtStep5 <= Now Then
@@ -438,6 +449,7 @@ Partial Public Class lfController
                     ' null and the hashes are computed below. Column 5 is the literal 0.
                     RSData.Open("select a.[TimeGenerated], a.[Facility], a.[Priority], coalesce(b.[String], ''), coalesce(c.[String], ''), 0, a.[ID], d.[String], e.[String] from lfSyslog a left join lfString b on a.[Host] = b.[ID] left join lfMessageNS c on a.[Message] = c.[ID] left outer join lfHashSyslog d on a.[ID] = d.[ID] left outer join lfHashSyslog2 e on a.[Message] = e.[ID] where a.[ID] < " & intNumber & " and TimeGenerated < GETUTCDATE() - " & intDays & " order by a.[ID] asc", CNNADO)
                 Catch ex As Exception
+                    intNumber = 0
                 End Try
                 Try
                     Do While Not RSData.BOF And Not RSData.EOF
