@@ -309,11 +309,11 @@ Partial Public Class lfController
                     ' Rows here share their ID with the lfSyslog row, so they are matched on the
                     ' syslog ID itself.
                     rst.Open("Delete from lfHashSyslog where ID IN (select ID from lfSyslog where ID < " & intID & " and TimeGenerated < GETUTCDATE() - " & intDays & ")", adoconn)
-                    ' A count of exactly 1 means this batch holds the last reference, so the row
-                    ' is removed. Rows with Number null or 0 are neither removed here nor
-                    ' decremented below.
-                    rst.Open("Delete from lfHashSyslog2 where Number = 1 and ID IN (select Message from lfSyslog where ID < " & intID & " and TimeGenerated < GETUTCDATE() - " & intDays & ")", adoconn)
-                    rst.Open("Update lfHashSyslog2 set Number = Number - 1 where Number > 1 and ID IN (select Message from lfSyslog where ID < " & intID & " and TimeGenerated < GETUTCDATE() - " & intDays & ")", adoconn)
+                    ' A count no higher than the number of rows in this batch that refer to it means
+                    ' this batch holds the last references, so the row is removed. Rows with Number
+                    ' null or 0 are neither removed here nor decremented below.
+                    rst.Open("Delete from lfHashSyslog2 where Number >= 1 and Number <= (select count(*) from lfSyslog where Message = lfHashSyslog2.ID and ID < " & intID & " and TimeGenerated < GETUTCDATE() - " & intDays & ") and ID IN (select Message from lfSyslog where ID < " & intID & " and TimeGenerated < GETUTCDATE() - " & intDays & ")", adoconn)
+                    rst.Open("Update lfHashSyslog2 set Number = Number - (select count(*) from lfSyslog where Message = lfHashSyslog2.ID and ID < " & intID & " and TimeGenerated < GETUTCDATE() - " & intDays & ") where Number > 1 and ID IN (select Message from lfSyslog where ID < " & intID & " and TimeGenerated < GETUTCDATE() - " & intDays & ")", adoconn)
                     ' Must follow the lfHashSyslog2 delete and update. A message is only removed
                     ' once no lfHashSyslog2 row with its ID is left, so messages still counted by
                     ' other syslog rows stay.
