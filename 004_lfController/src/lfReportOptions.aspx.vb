@@ -20,6 +20,7 @@ Partial Public Class lfController
         ' Create the connections
         mC = CreateObject("ADODB.Connection")
         mC.Open(DSN)
+        Try
         rs = CreateObject("ADODB.Recordset")
 
         ' Time to build the report... several things need to always be included then we can add other stuff based on selected options
@@ -198,6 +199,10 @@ skipAdvanced:
         End If
 
         rs = Nothing
+        Catch
+            If mC.State <> 0 Then mC.Close()
+            Throw
+        End Try
         mC.Close()
         mC = Nothing
 
