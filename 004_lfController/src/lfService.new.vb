@@ -106,7 +106,7 @@ Partial Public Class lfController
         ' TimeGenerated, 4 Description, 5 Client, 6 ClientDomain, 7 ClientDN, 8 Target, 9
         ' TargetDomain, 10 TargetDN, 11 Param, 12 ParamDN, 13 TargetObjectType, 14 Attribute, 15
         ' TargetODN, 16 ID. Changing this list shifts every index.
-        strSQLFrom = "select top 100 a.[IndexNumber], a.[SorF], a.[EventID], a.[TimeGenerated], b.[String], c.[String], d.[String], f.[String], g.[String], h.[String], j.[String], k.[String], m.[String], n.[String], o.[String], p.[String], a.[ID] " & _
+        strSQLFrom = "select a.[IndexNumber], a.[SorF], a.[EventID], a.[TimeGenerated], b.[String], c.[String], d.[String], f.[String], g.[String], h.[String], j.[String], k.[String], m.[String], n.[String], o.[String], p.[String], a.[ID] " & _
             "from lfLogs a " & _
                 "inner join lfLimited b on a.[Description] = b.[ID] " & _
                 "inner join lfString c on a.[Client] = c.[ID] " & _
@@ -122,7 +122,7 @@ Partial Public Class lfController
                 "inner join lfDN p on a.[TargetODN] = p.[ID]"
         ' The merging of rows with the same IndexNumber below only works for rows that come out
         ' adjacent.
-        strSQLEndJoin = " order by a.[TimeGenerated] asc"
+        strSQLEndJoin = " order by a.[TimeGenerated] asc, a.[IndexNumber] asc"
         strSQLAlert = "select a.[SorF], a.[EventID], a.[Agent], a.[Description], " & _
             "a.[Client], a.[ClientDomain], a.[ClientGUID], a.[ClientDN], a.[Target], a.[TargetDomain], a.[TargetGUID], a.[TargetDN], " & _
             "a.[TargetObjectType], a.[Attribute], a.[Param], a.[ParamGUID], a.[ParamDN] from lfAlerts a where a.[ID] = " & CStr(intID)
