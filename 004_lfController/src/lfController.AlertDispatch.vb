@@ -160,6 +160,7 @@ Partial Public Class lfController
         ' An empty result leaves both EOF and BOF set, so the loop does not run.
         Do While Not Rs3.EOF And Not Rs3.BOF
 
+            Try
             intAlertID = Rs3.Fields(0).Value
             strAlertName = Rs3.Fields(1).Value
             intNotifyType = Rs3.Fields(2).Value
@@ -171,6 +172,10 @@ Partial Public Class lfController
             strAlertCategory = Rs3.Fields(8).Value
             strAlertColor = Rs3.Fields(9).Value
             intLogCount = Rs3.Fields(10).Value
+            Catch ex As Exception
+                Rs3.MoveNext()
+                Continue Do
+            End Try
             strCommand = Rs3.Fields(11).Value & ""
             If strCommand <> "" Then
 
