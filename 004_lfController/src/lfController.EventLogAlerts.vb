@@ -82,10 +82,9 @@ Partial Public Class lfController
 
         ' Later code reads the columns by position: 0 IndexNumber, 1 EntryType, 2 EventID, 3
         ' TimeGenerated, 5 user, 8 computer, 13 log name, 16 ID, 17 message. The empty-string
-        ' columns hold those positions. At most 100 rows are read, yet LastProcessed still
-        ' advances to lNewLast.
-        strQuery = "select top 100 a.[IndexNumber], a.[EntryType], a.[EventID], a.[TimeGenerated], '', f.[String], '', d.[String], j.[String], '', e.[String], '', '', c.[String], '', '', a.[ID], g.[String] from lfEventlogsNS a inner join lfString f on a.[UserName] = f.[ID] inner join lfLimited d on a.[Source] = d.[ID] inner join lfString j on a.[Computer] = j.[ID] inner join lfLimited e on a.[Category] = e.[ID] inner join lfLimited c on a.[LogDisplayName] = c.[ID] inner join lfMessageNS g on a.[Message] = g.[ID]"
-        strOrder = " order by a.[TimeGenerated] asc"
+        ' columns hold those positions.
+        strQuery = "select a.[IndexNumber], a.[EntryType], a.[EventID], a.[TimeGenerated], '', f.[String], '', d.[String], j.[String], '', e.[String], '', '', c.[String], '', '', a.[ID], g.[String] from lfEventlogsNS a inner join lfString f on a.[UserName] = f.[ID] inner join lfLimited d on a.[Source] = d.[ID] inner join lfString j on a.[Computer] = j.[ID] inner join lfLimited e on a.[Category] = e.[ID] inner join lfLimited c on a.[LogDisplayName] = c.[ID] inner join lfMessageNS g on a.[Message] = g.[ID]"
+        strOrder = " order by a.[TimeGenerated] asc, a.[IndexNumber] asc"
 
         strQueryCheck = "select a.[SorF], a.[EventID], a.[Agent], a.[Description], a.[Client], a.[ClientDomain], a.[ClientGUID], a.[ClientDN], a.[Target], a.[TargetDomain], a.[TargetGUID], a.[TargetDN], a.[TargetObjectType], a.[Attribute], a.[Param], a.[ParamGUID], a.[ParamDN] from lfAlerts a where a.[ID] = " & intID
         rsAlert.Open(strQueryCheck, cnAlert)

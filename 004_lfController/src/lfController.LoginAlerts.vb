@@ -103,7 +103,7 @@ Partial Public Class lfController
         End If
 
         'used to be full table select
-        strSQLFields = "select top 100 a.[IndexNumber], a.[SorF], a.[EventID], a.[TimeGenerated], b.[String], c.[String], d.[String], f.[String], g.[String], h.[String], j.[String], k.[String], m.[String], '', '', '', a.[ID], q.[String] " & _
+        strSQLFields = "select a.[IndexNumber], a.[SorF], a.[EventID], a.[TimeGenerated], b.[String], c.[String], d.[String], f.[String], g.[String], h.[String], j.[String], k.[String], m.[String], '', '', '', a.[ID], q.[String] " & _
         "from lfLogins a inner join lfLimited b on a.[Type] = b.[ID] inner join lfString c on a.[Client] = c.[ID] inner join lfString d on a.[ClientDomain] = d.[ID]" & _
         " inner join lfDN f on a.[ClientDN] = f.[ID]" & _
         " inner join lfString g on a.[Computer] = g.[ID] inner join lfLimited h on a.[ComputerDomain] = h.[ID]" & _

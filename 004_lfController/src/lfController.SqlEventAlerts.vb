@@ -98,7 +98,7 @@ Partial Public Class lfController
 		'Build Select Clause
 		strSQL = "select a.[IndexNumber], a.[SorF], a.[EventID], a.[TimeGenerated], b.[String], c.[String], d.[String], f.[String], g.[String], h.[String], j.[String], k.[String], m.[String], n.[String], o.[String], p.[String], a.[ID] from lfLogs a inner join lfLimited b on a.[Description] = b.[ID] inner join lfString c on a.[Client] = c.[ID] inner join lfLimited d on a.[ClientDomain] = d.[ID] inner join lfDN f on a.[ClientDN] = f.[ID] inner join lfString g on a.[Target] = g.[ID] inner join lfLimited h on a.[TargetDomain] = h.[ID] inner join lfDN j on a.[TargetDN] = j.[ID] inner join lfString k on a.[Param] = k.[ID] inner join lfDN m on a.[ParamDN] = m.[ID] inner join lfLimited n on a.[TargetObjectType] = n.[ID] inner join lfLimited o on a.[Attribute] = o.[ID] inner join lfDN p on a.[TargetODN] = p.[ID]"
 		' Oldest events are listed first.
-		strSQLEnd = " order by a.[TimeGenerated] asc"
+		strSQLEnd = " order by a.[TimeGenerated] asc, a.[IndexNumber] asc"
 
 		'Build Alert Settings Query
 		strPassback = "select a.[SorF], a.[EventID], a.[Agent], a.[Description], a.[Client], a.[ClientDomain], a.[ClientGUID], a.[ClientDN], a.[Target], a.[TargetDomain], a.[TargetGUID], a.[TargetDN], a.[TargetObjectType], a.[Attribute], a.[Param], a.[ParamGUID], a.[ParamDN] from lfAlerts a where a.[ID] = " & intID

@@ -45,7 +45,7 @@ Partial Public Class lfController
             strWebsite = "http://" & strWebsite
         End If
 
-        strSelect = "select top 100 a.[ID], 0, 0, a.[TimeGenerated], '', '', '', '', b.[String], '', '', '', '', '', '', '', a.[ID], a.[Facility], a.[Priority], c.[String] " & "from lfSyslog a " & "inner join lfString b on a.[Host] = b.[ID] " & "inner join lfMessageNS c on a.[Message] = c.[ID]"
+        strSelect = "select a.[ID], 0, 0, a.[TimeGenerated], '', '', '', '', b.[String], '', '', '', '', '', '', '', a.[ID], a.[Facility], a.[Priority], c.[String] " & "from lfSyslog a " & "inner join lfString b on a.[Host] = b.[ID] " & "inner join lfMessageNS c on a.[Message] = c.[ID]"
 
         Dim strOrderBy As String = " order by a.[TimeGenerated] asc"
         Dim strSQL As String
