@@ -72,6 +72,7 @@ Partial Public Class lfController
 
         cnAlert = CreateObject("ADODB.Connection")
         cnAlert.Open(DSN)
+        Try
 
         rsAlert = CreateObject("ADODB.Recordset")
 
@@ -238,8 +239,10 @@ Partial Public Class lfController
         End If
         rsAlert = Nothing
 
+        Finally
         cnAlert.Close()
         cnAlert = Nothing
+        End Try
     End Function
 
 End Class

@@ -206,6 +206,7 @@ Partial Public Class lfController
         With objLFRS
             .Open(strQuery, objLFADODB)
 
+            Try
             Do While Not .Bof And Not .eof
                 Dim intOwnerID As Integer = .Fields(0).Value
                 Dim strBaseDN As String = .Fields(1).Value
@@ -216,11 +217,13 @@ Partial Public Class lfController
                 .MoveNext()
             Loop
 
-            .Close()
+            Finally
+                .Close()
+                objLFADODB.Close()
+            End Try
         End With
         objLFRS = Nothing
 
-        objLFADODB.Close()
         objLFADODB = Nothing
 
     End Function

@@ -92,6 +92,7 @@ Partial Public Class lfController
         rsdel = CreateObject("ADODB.Connection")
 
         rsdel.Open(DSN)
+        Try
 
         Dim rs As Object 'ADODB.Recordset
         rs = CreateObject("ADODB.Recordset")
@@ -253,8 +254,10 @@ Partial Public Class lfController
         End If
         rs = Nothing
 
+        Finally
         rsdel.Close()
         rsdel = Nothing
+        End Try
 
     End Function
 

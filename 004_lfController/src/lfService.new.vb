@@ -94,6 +94,7 @@ Partial Public Class lfController
 
         objConnection = CreateObject("ADODB.Connection")
         objConnection.Open(DSN)
+        Try
         objRecordSet = CreateObject("ADODB.Recordset")
 
         strWebServer = GetSystem("WebServer")
@@ -298,8 +299,10 @@ Partial Public Class lfController
 
         objRecordSet = Nothing
 
+        Finally
         objConnection.Close()
         objConnection = Nothing
+        End Try
 
     End Function
 
