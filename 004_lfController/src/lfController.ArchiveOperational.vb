@@ -267,9 +267,10 @@ Partial Public Class lfController
                 Try
                     ' Messages are deleted first because both statements find them through
                     ' lfHash2NS, lfHash and lfEventLogsNS rows that the later steps delete. Only
-                    ' messages whose lfHash2NS entry has Number null or below 2 are removed by
-                    ' this statement. If it throws, the second statement is skipped.
-                    RSData.Open("Delete from lfMessageNS where ID IN (select RefID from lfHash2NS where ID IN (select ReHash from lfEventLogsNS where ID < " & intNumber & " and TimeGenerated < GETUTCDATE() - " & intDays & ") and (Number is null or Number < 2))", CNNADO)
+                    ' messages whose lfHash2NS entry has Number null or not above its count in
+                    ' this batch are removed by this statement. If it throws, the second
+                    ' statement is skipped.
+                    RSData.Open("Delete from lfMessageNS where ID IN (select RefID from lfHash2NS where ID IN (select ReHash from lfEventLogsNS where ID < " & intNumber & " and TimeGenerated < GETUTCDATE() - " & intDays & ") and (Number is null or Number <= (select count(*) from lfEventLogsNS e where e.ReHash = lfHash2NS.ID and e.ID < " & intNumber & " and e.TimeGenerated < GETUTCDATE() - " & intDays & ")))", CNNADO)
                     RSData.Open("Delete from lfMessageNS where ID IN (select a.[Message] from lfEventLogsNS a inner join lfHash b on a.[ReHash] = b.[ID] where a.[ID] < " & intNumber & " and a.[TimeGenerated] < GETUTCDATE() - " & intDays & " and b.[String] <> '')", CNNADO)
                 Catch ex As Exception
                     If Now.Hour > 7 And Now.Hour < 17 Then
@@ -291,11 +292,12 @@ Partial Public Class lfController
                     End If
                 End Try
                 Try
-                    ' Delete before decrement. Entries with Number null or 1 are removed; the rest
-                    ' lose one, e.g. 3 becomes 2. Reversing the order would turn a 2 into 1 and
+                    ' Delete before decrement. Entries with Number null or not above their count
+                    ' in this batch are removed; the rest lose that count, e.g. 3 becomes 2 for one
+                    ' event. Reversing the order would turn a 2 into 1 and
                     ' then delete it.
-                    RSData.Open("Delete from lfHash2NS where ID IN (select ReHash from lfEventLogsNS where ID < " & intNumber & " and TimeGenerated < GETUTCDATE() - " & intDays & ") and (Number is null or Number < 2)", CNNADO)
-                    RSData.Open("Update lfHash2NS set Number = Number - 1 where ID IN (select ReHash from lfEventLogsNS where ID < " & intNumber & " and TimeGenerated < GETUTCDATE() - " & intDays & ")", CNNADO)
+                    RSData.Open("Delete from lfHash2NS where ID IN (select ReHash from lfEventLogsNS where ID < " & intNumber & " and TimeGenerated < GETUTCDATE() - " & intDays & ") and (Number is null or Number <= (select count(*) from lfEventLogsNS e where e.ReHash = lfHash2NS.ID and e.ID < " & intNumber & " and e.TimeGenerated < GETUTCDATE() - " & intDays & "))", CNNADO)
+                    RSData.Open("Update lfHash2NS set Number = Number - (select count(*) from lfEventLogsNS e where e.ReHash = lfHash2NS.ID and e.ID < " & intNumber & " and e.TimeGenerated < GETUTCDATE() - " & intDays & ") where ID IN (select ReHash from lfEventLogsNS where ID < " & intNumber & " and TimeGenerated < GETUTCDATE() - " & intDays & ")", CNNADO)
                 Catch ex As Exception
                     If Now.Hour > 7 And Now.Hour < 17 Then
                         dtStep3 = DateAdd(DateInterval.Hour, 17, Now.Date)
@@ -493,10 +495,11 @@ Partial Public Class lfController
                     ' These statements run in order and all depend on lfSyslog rows that are
                     ' deleted last. A failure skips the rest, including the lfSyslog delete.
                     RSData.Open("Delete from lfHashSyslog where ID IN (select ID from lfSyslog where ID < " & intNumber & " and TimeGenerated < GETUTCDATE() - " & intDays & ")", CNNADO)
-                    ' Delete before decrement. Number = 1 is removed, and Number 3 becomes 2.
+                    ' Delete before decrement. A Number not above its count in this batch is
+                    ' removed, and Number 3 becomes 2 for one row.
                     ' Reversed, a 2 would drop to 1 and then be deleted.
-                    RSData.Open("Delete from lfHashSyslog2 where Number = 1 and ID IN (select Message from lfSyslog where ID < " & intNumber & " and TimeGenerated < GETUTCDATE() - " & intDays & ")", CNNADO)
-                    RSData.Open("Update lfHashSyslog2 set Number = Number - 1 where Number > 1 and ID IN (select Message from lfSyslog where ID < " & intNumber & " and TimeGenerated < GETUTCDATE() - " & intDays & ")", CNNADO)
+                    RSData.Open("Delete from lfHashSyslog2 where Number >= 1 and Number <= (select count(*) from lfSyslog where Message = lfHashSyslog2.ID and ID < " & intNumber & " and TimeGenerated < GETUTCDATE() - " & intDays & ") and ID IN (select Message from lfSyslog where ID < " & intNumber & " and TimeGenerated < GETUTCDATE() - " & intDays & ")", CNNADO)
+                    RSData.Open("Update lfHashSyslog2 set Number = Number - (select count(*) from lfSyslog where Message = lfHashSyslog2.ID and ID < " & intNumber & " and TimeGenerated < GETUTCDATE() - " & intDays & ") where Number > 1 and ID IN (select Message from lfSyslog where ID < " & intNumber & " and TimeGenerated < GETUTCDATE() - " & intDays & ")", CNNADO)
                     ' Keeps any message still listed in lfHashSyslog2 after the decrement.
                     ' Messages with no remaining entry, or with none at all, are deleted.
                     RSData.Open("Delete from lfMessageNS where ID IN (select Message from lfSyslog where ID < " & intNumber & " and TimeGenerated < GETUTCDATE() - " & intDays & ") and ID NOT IN (select ID from lfHashSyslog2 where ID IN (select Message from lfSyslog where ID < " & intNumber & " and TimeGenerated < GETUTCDATE() - " & intDays & "))", CNNADO)

@@ -149,9 +149,9 @@ Partial Public Class lfController
                 End Try
                 Try
                     ' Must run before the lfHash2 delete, because it finds the messages through
-                    ' lfHash2 rows with Number null or below 2. Once those rows are gone, the
-                    ' messages can no longer be reached.
-                    rst.Open("Delete from lfMessage where ID IN (select RefID from lfHash2 where ID IN (select ReHash from lfEventLogs where ID < " & intID & " and TimeGenerated < GETUTCDATE() - " & intDays & ") and (Number is null or Number < 2))", adoconn)
+                    ' lfHash2 rows with Number null or not above their count in this batch. Once
+                    ' those rows are gone, the messages can no longer be reached.
+                    rst.Open("Delete from lfMessage where ID IN (select RefID from lfHash2 where ID IN (select ReHash from lfEventLogs where ID < " & intID & " and TimeGenerated < GETUTCDATE() - " & intDays & ") and (Number is null or Number <= (select count(*) from lfEventLogs e where e.ReHash = lfHash2.ID and e.ID < " & intID & " and e.TimeGenerated < GETUTCDATE() - " & intDays & ")))", adoconn)
                     ' Must run before the lfHash deletes below, since it joins on lfHash to find
                     ' the message rows. It only takes log rows whose lfHash String is not empty.
                     rst.Open("Delete from lfMessage where ID IN (select a.[Message] from lfEventLogs a inner join lfHash b on a.[ReHash] = b.[ID] where a.[ID] < " & intID & " and a.[TimeGenerated] < GETUTCDATE() - " & intDays & " and b.[String] <> '')", adoconn)
@@ -175,13 +175,13 @@ Partial Public Class lfController
                     End If
                 End Try
                 Try
-                    ' Rows with Number null or below 2 are removed first. The decrement then only
-                    ' affects rows that survive. In the reverse order, a row at 2 would drop to 1
-                    ' and then be deleted too.
-                    rst.Open("Delete from lfHash2 where ID IN (select ReHash from lfEventLogs where ID < " & intID & " and TimeGenerated < GETUTCDATE() - " & intDays & ") and (Number is null or Number < 2)", adoconn)
-                    ' IN lowers each lfHash2 row by 1 per batch, however many of the deleted log
-                    ' rows refer to it.
-                    rst.Open("Update lfHash2 set Number = Number - 1 where ID IN (select ReHash from lfEventLogs where ID < " & intID & " and TimeGenerated < GETUTCDATE() - " & intDays & ")", adoconn)
+                    ' Rows with Number null or not above their count in this batch are removed
+                    ' first. The decrement then only affects rows that survive. In the reverse
+                    ' order, a row at 2 would drop to 1 and then be deleted too.
+                    rst.Open("Delete from lfHash2 where ID IN (select ReHash from lfEventLogs where ID < " & intID & " and TimeGenerated < GETUTCDATE() - " & intDays & ") and (Number is null or Number <= (select count(*) from lfEventLogs e where e.ReHash = lfHash2.ID and e.ID < " & intID & " and e.TimeGenerated < GETUTCDATE() - " & intDays & "))", adoconn)
+                    ' Each lfHash2 row is lowered by the number of deleted log rows that refer to
+                    ' it.
+                    rst.Open("Update lfHash2 set Number = Number - (select count(*) from lfEventLogs e where e.ReHash = lfHash2.ID and e.ID < " & intID & " and e.TimeGenerated < GETUTCDATE() - " & intDays & ") where ID IN (select ReHash from lfEventLogs where ID < " & intID & " and TimeGenerated < GETUTCDATE() - " & intDays & ")", adoconn)
                 Catch ex As Exception
                     If Now.Hour > 7 And Now.Hour < 17 Then
                         dtStep7 = DateAdd(DateInterval.Hour, 17, Now.Date)
@@ -234,7 +234,7 @@ Partial Public Class lfController
                     End If
                 End Try
                 Try
-                    rst.Open("Delete from lfMessageNS where ID IN (select RefID from lfHash2NS where ID IN (select ReHash from lfEventLogsNS where ID < " & intID & " and TimeGenerated < GETUTCDATE() - " & intDays & ") and (Number is null or Number < 2))", adoconn)
+                    rst.Open("Delete from lfMessageNS where ID IN (select RefID from lfHash2NS where ID IN (select ReHash from lfEventLogsNS where ID < " & intID & " and TimeGenerated < GETUTCDATE() - " & intDays & ") and (Number is null or Number <= (select count(*) from lfEventLogsNS e where e.ReHash = lfHash2NS.ID and e.ID < " & intID & " and e.TimeGenerated < GETUTCDATE() - " & intDays & ")))", adoconn)
                     rst.Open("Delete from lfMessageNS where ID IN (select a.[Message] from lfEventLogsNS a inner join lfHash b on a.[ReHash] = b.[ID] where a.[ID] < " & intID & " and a.[TimeGenerated] < GETUTCDATE() - " & intDays & " and b.[String] <> '')", adoconn)
                 Catch ex As Exception
                     If Now.Hour > 7 And Now.Hour < 17 Then
@@ -254,8 +254,8 @@ Partial Public Class lfController
                     End If
                 End Try
                 Try
-                    rst.Open("Delete from lfHash2NS where ID IN (select ReHash from lfEventLogsNS where ID < " & intID & " and TimeGenerated < GETUTCDATE() - " & intDays & ") and (Number is null or Number < 2)", adoconn)
-                    rst.Open("Update lfHash2NS set Number = Number - 1 where ID IN (select ReHash from lfEventLogsNS where ID < " & intID & " and TimeGenerated < GETUTCDATE() - " & intDays & ")", adoconn)
+                    rst.Open("Delete from lfHash2NS where ID IN (select ReHash from lfEventLogsNS where ID < " & intID & " and TimeGenerated < GETUTCDATE() - " & intDays & ") and (Number is null or Number <= (select count(*) from lfEventLogsNS e where e.ReHash = lfHash2NS.ID and e.ID < " & intID & " and e.TimeGenerated < GETUTCDATE() - " & intDays & "))", adoconn)
+                    rst.Open("Update lfHash2NS set Number = Number - (select count(*) from lfEventLogsNS e where e.ReHash = lfHash2NS.ID and e.ID < " & intID & " and e.TimeGenerated < GETUTCDATE() - " & intDays & ") where ID IN (select ReHash from lfEventLogsNS where ID < " & intID & " and TimeGenerated < GETUTCDATE() - " & intDays & ")", adoconn)
                 Catch ex As Exception
                     If Now.Hour > 7 And Now.Hour < 17 Then
                         dtStep8 = DateAdd(DateInterval.Hour, 17, Now.Date)
