@@ -101,6 +101,7 @@ Partial Public Class lfController
                     End If
                     rst.Close()
                 Catch ex As Exception
+                    intID = 0
                     If Now.Hour > 7 And Now.Hour < 17 Then
                         dtStep6B = DateAdd(DateInterval.Hour, 17, Now.Date)
                     Else
@@ -141,6 +142,7 @@ Partial Public Class lfController
                     End If
                     rst.Close()
                 Catch ex As Exception
+                    intID = 0
                     If Now.Hour > 7 And Now.Hour < 17 Then
                         dtStep7 = DateAdd(DateInterval.Hour, 17, Now.Date)
                     Else
@@ -156,6 +158,7 @@ Partial Public Class lfController
                     ' the message rows. It only takes log rows whose lfHash String is not empty.
                     rst.Open("Delete from lfMessage where ID IN (select a.[Message] from lfEventLogs a inner join lfHash b on a.[ReHash] = b.[ID] where a.[ID] < " & intID & " and a.[TimeGenerated] < GETUTCDATE() - " & intDays & " and b.[String] <> '')", adoconn)
                 Catch ex As Exception
+                    intID = 0
                     If Now.Hour > 7 And Now.Hour < 17 Then
                         dtStep7 = DateAdd(DateInterval.Hour, 17, Now.Date)
                     Else
@@ -168,6 +171,7 @@ Partial Public Class lfController
                     rst.Open("Delete from lfHash where ID IN (select Hash from lfEventLogs where ID < " & intID & " and TimeGenerated < GETUTCDATE() - " & intDays & ")", adoconn)
                     rst.Open("Delete from lfHash where ID IN (select ReHash from lfEventLogs where ID < " & intID & " and TimeGenerated < GETUTCDATE() - " & intDays & ")", adoconn)
                 Catch ex As Exception
+                    intID = 0
                     If Now.Hour > 7 And Now.Hour < 17 Then
                         dtStep7 = DateAdd(DateInterval.Hour, 17, Now.Date)
                     Else
@@ -183,6 +187,7 @@ Partial Public Class lfController
                     ' it.
                     rst.Open("Update lfHash2 set Number = Number - (select count(*) from lfEventLogs e where e.ReHash = lfHash2.ID and e.ID < " & intID & " and e.TimeGenerated < GETUTCDATE() - " & intDays & ") where ID IN (select ReHash from lfEventLogs where ID < " & intID & " and TimeGenerated < GETUTCDATE() - " & intDays & ")", adoconn)
                 Catch ex As Exception
+                    intID = 0
                     If Now.Hour > 7 And Now.Hour < 17 Then
                         dtStep7 = DateAdd(DateInterval.Hour, 17, Now.Date)
                     Else
@@ -191,7 +196,7 @@ Partial Public Class lfController
                 End Try
                 Try
                     ' The log rows go last because every step above selects its linked entries
-                    ' through them. This delete runs even if the linked deletes failed.
+                    ' through them. A failed linked delete has set intID to 0, so none go then.
                     rst.Open("Delete from lfEventLogs Where ID < " & intID & " and TimeGenerated < GETUTCDATE() - " & intDays, adoconn)
                 Catch ex As Exception
                     If Now.Hour > 7 And Now.Hour < 17 Then
@@ -227,6 +232,7 @@ Partial Public Class lfController
                     End If
                     rst.Close()
                 Catch ex As Exception
+                    intID = 0
                     If Now.Hour > 7 And Now.Hour < 17 Then
                         dtStep8 = DateAdd(DateInterval.Hour, 17, Now.Date)
                     Else
@@ -237,6 +243,7 @@ Partial Public Class lfController
                     rst.Open("Delete from lfMessageNS where ID IN (select RefID from lfHash2NS where ID IN (select ReHash from lfEventLogsNS where ID < " & intID & " and TimeGenerated < GETUTCDATE() - " & intDays & ") and (Number is null or Number <= (select count(*) from lfEventLogsNS e where e.ReHash = lfHash2NS.ID and e.ID < " & intID & " and e.TimeGenerated < GETUTCDATE() - " & intDays & ")))", adoconn)
                     rst.Open("Delete from lfMessageNS where ID IN (select a.[Message] from lfEventLogsNS a inner join lfHash b on a.[ReHash] = b.[ID] where a.[ID] < " & intID & " and a.[TimeGenerated] < GETUTCDATE() - " & intDays & " and b.[String] <> '')", adoconn)
                 Catch ex As Exception
+                    intID = 0
                     If Now.Hour > 7 And Now.Hour < 17 Then
                         dtStep8 = DateAdd(DateInterval.Hour, 17, Now.Date)
                     Else
@@ -247,6 +254,7 @@ Partial Public Class lfController
                     rst.Open("Delete from lfHash where ID IN (select Hash from lfEventLogsNS where ID < " & intID & " and TimeGenerated < GETUTCDATE() - " & intDays & ")", adoconn)
                     rst.Open("Delete from lfHash where ID IN (select ReHash from lfEventLogsNS where ID < " & intID & " and TimeGenerated < GETUTCDATE() - " & intDays & ")", adoconn)
                 Catch ex As Exception
+                    intID = 0
                     If Now.Hour > 7 And Now.Hour < 17 Then
                         dtStep8 = DateAdd(DateInterval.Hour, 17, Now.Date)
                     Else
@@ -257,6 +265,7 @@ Partial Public Class lfController
                     rst.Open("Delete from lfHash2NS where ID IN (select ReHash from lfEventLogsNS where ID < " & intID & " and TimeGenerated < GETUTCDATE() - " & intDays & ") and (Number is null or Number <= (select count(*) from lfEventLogsNS e where e.ReHash = lfHash2NS.ID and e.ID < " & intID & " and e.TimeGenerated < GETUTCDATE() - " & intDays & "))", adoconn)
                     rst.Open("Update lfHash2NS set Number = Number - (select count(*) from lfEventLogsNS e where e.ReHash = lfHash2NS.ID and e.ID < " & intID & " and e.TimeGenerated < GETUTCDATE() - " & intDays & ") where ID IN (select ReHash from lfEventLogsNS where ID < " & intID & " and TimeGenerated < GETUTCDATE() - " & intDays & ")", adoconn)
                 Catch ex As Exception
+                    intID = 0
                     If Now.Hour > 7 And Now.Hour < 17 Then
                         dtStep8 = DateAdd(DateInterval.Hour, 17, Now.Date)
                     Else
@@ -299,6 +308,7 @@ Partial Public Class lfController
                     End If
                     rst.Close()
                 Catch ex As Exception
+                    intID = 0
                     If Now.Hour > 7 And Now.Hour < 17 Then
                         dtStep9 = DateAdd(DateInterval.Hour, 17, Now.Date)
                     Else
@@ -319,6 +329,7 @@ Partial Public Class lfController
                     ' other syslog rows stay.
                     rst.Open("Delete from lfMessageNS where ID IN (select Message from lfSyslog where ID < " & intID & " and TimeGenerated < GETUTCDATE() - " & intDays & ") and ID NOT IN (select ID from lfHashSyslog2 where ID IN (select Message from lfSyslog where ID < " & intID & " and TimeGenerated < GETUTCDATE() - " & intDays & "))", adoconn)
                 Catch ex As Exception
+                    intID = 0
                     If Now.Hour > 7 And Now.Hour < 17 Then
                         dtStep9 = DateAdd(DateInterval.Hour, 17, Now.Date)
                     Else
@@ -326,8 +337,7 @@ Partial Public Class lfController
                     End If
                 End Try
                 Try
-                    ' Runs in its own Try, so the syslog rows are deleted even when the linked
-                    ' cleanup above failed.
+                    ' A failed linked cleanup above has set intID to 0, so no syslog rows go then.
                     rst.Open("Delete from lfSyslog where ID < " & intID & " and TimeGenerated < GETUTCDATE() - " & intDays, adoconn)
                 Catch ex As Exception
                     If Now.Hour > 7 And Now.Hour < 17 Then

@@ -141,6 +141,7 @@ Partial Public Class lfController
                     End If
                     rsDel.Close()
                 Catch e As Exception
+                    lngDelA = 0
                     If Now.Hour > 7 And Now.Hour < 17 Then
                         dtStepB = DateAdd(DateInterval.Hour, 17, Now.Date)
                     Else
@@ -227,6 +228,7 @@ Partial Public Class lfController
                         End If
                         rsDel.Close()
                     Catch e As Exception
+                        lngDelA = 0
                         If Now.Hour > 7 And Now.Hour < 17 Then
                             dtStepC = DateAdd(DateInterval.Hour, 17, Now.Date)
                         Else
@@ -272,6 +274,7 @@ Partial Public Class lfController
                     End If
                     rsDel.Close()
                 Catch e As Exception
+                    lngDelA = 0
                     If Now.Hour > 7 And Now.Hour < 17 Then
                         dtStepD = DateAdd(DateInterval.Hour, 17, Now.Date)
                     Else
@@ -289,6 +292,7 @@ Partial Public Class lfController
                     ' messages with no remaining references.
                     rsDel.Open("Delete from lfMessageNS where ID IN (select Message from lfSyslog where ID < " & lngDelA & " and TimeGenerated < GETUTCDATE() - " & intDays & ") and ID NOT IN (select ID from lfHashSyslog2 where ID IN (select Message from lfSyslog where ID < " & lngDelA & " and TimeGenerated < GETUTCDATE() - " & intDays & "))", conDel)
                 Catch e As Exception
+                    lngDelA = 0
                     If Now.Hour > 7 And Now.Hour < 17 Then
                         dtStepD = DateAdd(DateInterval.Hour, 17, Now.Date)
                     Else
