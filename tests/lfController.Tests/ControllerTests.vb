@@ -27,7 +27,8 @@ Public Class ControllerTests
     ''' <summary>
     ''' A day later: live rows past DeleteLogs are purged, rows past ArchiveLogs move to lfEventsArchive through
     ''' lfinsertevent/lfinsertlogins, also when a name they refer to is gone, archive rows past DeleteArchiveLogs go.
-    ''' A batch of fewer than 101 keeps its newest row for the next run.
+    ''' A batch of fewer than 101 keeps its newest row for the next run. A syslog message that two purged rows share
+    ''' goes with them.
     ''' </summary>
     <Fact>
     Public Sub ArchivePassPurgesMovesAndPurgesTheArchive()
@@ -43,6 +44,11 @@ Public Class ControllerTests
         Host.LoginRow("lfEvents", 40, "dave", 8)
         Host.LogRow("lfEventsArchive", 100, "old1")
         Host.LogRow("lfEventsArchive", 100, "old2")
+        For Each database As String In {"lfEventsSyslog", "lfEventsArchive"}
+            For Each text As String In {"port flap", "port flap", "port up"}
+                Host.Execute("select " & database & ".lfinsertsyslog2((getutcdate() - interval '100 days')::timestamp, 4, 2, 'fw1', @p0, 0, md5(@p0 || random()), md5(@p0))", text)
+            Next
+        Next
         Host.Execute("update lfEvents.lfSystem set DeleteLogs = 60, ArchiveLogs = 30, DeleteArchiveLogs = 90")
         Dim service As Global.lfController.lfController = ControllerHost.NewService()
         For Each name As String In {"dtStepA", "dtStepA2", "dtStepB", "dtStepC", "dtStepD", "dtStep1", "dtStep2", "dtStep3", "dtStep4", "dtStep5", "dtStep6", "dtStep6B", "dtStep7", "dtStep8", "dtStep9"}
@@ -58,13 +64,16 @@ Public Class ControllerTests
         Assert.Equal("move1,old2,purge3", Targets("lfEventsArchive"))
         Assert.Equal("carol", CStr(Host.Execute("select string_agg(c.String, ',') from lfEventsArchive.lfLogins a join lfEventsArchive.lfString c on c.ID = a.Client")))
         Assert.Equal("dave", CStr(Host.Execute("select string_agg(c.String, ',') from lfEvents.lfLogins a join lfEvents.lfString c on c.ID = a.Client")))
-        Host.Execute("truncate lfEvents.lfLogs, lfEvents.lfLogins, lfEventsArchive.lfLogs, lfEventsArchive.lfLogins")
+        For Each database As String In {"lfEventsSyslog", "lfEventsArchive"}
+            Assert.Equal("port up", CStr(Host.Execute("select string_agg(String, ',') from " & database & ".lfMessageNS where String like 'port %'")))
+        Next
+        Host.Execute("truncate lfEvents.lfLogs, lfEvents.lfLogins, lfEventsArchive.lfLogs, lfEventsArchive.lfLogins, lfEventsSyslog.lfSyslog, lfEventsArchive.lfSyslog")
     End Sub
 
     ''' <summary>
     ''' The daily step: lfGenerateStats counts the day's edits and logons per BaseDN, the syslog dashboard alert
     ''' (type 9) stores its counts, the privileged-user alert (type 12) its day and week activity, and each user's two
-    ''' charts are exported as PNGs and listed in lfViews.
+    ''' charts are exported as PNGs and listed in lfViews. An alert with a Null column is passed over.
     ''' </summary>
     <Fact>
     Public Sub DailyStepWritesStatisticsDashboardChartsAndViews()
@@ -79,6 +88,7 @@ Public Class ControllerTests
         For Each text As String In {"deny tcp", "deny udp", "permit tcp"}
             Host.Execute("select lfEventsSyslog.lfinsertsyslog2(getutcdate()::timestamp, 4, 2, 'fw1', @p0, 0, md5(@p0 || random()), md5(@p0))", text)
         Next
+        Host.AddAlert("No address", 9, "EMail = null")
         Host.AddAlert("Firewall", 9, "Target = 'fw1', ClientDNCE = '4', TargetDNCE = '2'")
         Host.AddAlert("alice", 12, "OwnerID = 1")
         For Each file As String In IO.Directory.GetFiles(Host.GraphFolder)
@@ -154,17 +164,21 @@ Public Class ControllerTests
     ''' <summary>
     ''' Each event alert type raises one message with the matching events only, and mails it: directory changes (1),
     ''' logons by IP address (2), file access by event ID (3), SQL tracking in lfEventsSQL (4), event logs by user,
-    ''' with its domain column left aside (5), syslog by host (6).
+    ''' with its domain column left aside (5), syslog by host (6). All events since the last run count, also past 100;
+    ''' an alert with a Null column is passed over.
     ''' </summary>
     <Fact>
     Public Sub EventAlertsRaiseMessagesAndMails()
-        Host.AddAlert("Directory watch", 1, "Target = 'watched'")
+        Host.AddAlert("No address", 1, "EMail = null")
+        Host.AddAlert("Directory watch", 1, "Target = 'watched', LogCount = 101")
         Host.AddAlert("Logon watch", 2, "IPAddress = '10.9.9.9'")
         Host.AddAlert("Event log watch", 5, "Client = 'jack', ClientDomain = 'EXAMPLE'")
         Host.AddAlert("Syslog watch", 6, "Target = 'fw2', ClientDNCE = '4', TargetDNCE = '2'")
         Host.AddAlert("File watch", 3, "EventID = '4663'")
         Host.AddAlert("SQL watch", 4, "Description = 'Login'")
-        Host.LogRow("lfEvents", 0.01, "watched")
+        For i As Integer = 1 To 101
+            Host.LogRow("lfEvents", 0.01, "watched")
+        Next
         Host.LogRow("lfEvents", 0.01, "ignored")
         Host.LogRow("lfEvents", 0.01, "share1", eventID:=4663)
         Host.LogRow("lfEventsSQL", 0.01, "dbuser1", eventID:=1001, description:="SQL Tracking Login")
