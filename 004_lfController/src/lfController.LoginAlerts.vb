@@ -17,7 +17,7 @@ Partial Public Class lfController
         Dim lngLastLogonID As Long
 
         'recordset stuff
-        Dim rsdel As Object 'ADODB.Recordset
+        Dim cnAlert As Object 'ADODB.Connection
         Dim LngThisID As Long
 
         'summary stuff
@@ -89,9 +89,9 @@ Partial Public Class lfController
         intAccountType = GetAccountInfo(intOwnerID, "Control")
         strBaseDN = GetAccountInfo(intOwnerID, "BaseDN")
         lngLastLogonID = GetLastLogonID()
-        rsdel = CreateObject("ADODB.Connection")
+        cnAlert = CreateObject("ADODB.Connection")
 
-        rsdel.Open(DSN)
+        cnAlert.Open(DSN)
         Try
 
         Dim rs As Object 'ADODB.Recordset
@@ -118,7 +118,7 @@ Partial Public Class lfController
         "a.[ClientDN], a.[Target], a.[TargetDomain], a.[TargetGUID], a.[TargetDN], a.[TargetObjectType], a.[Attribute], a.[Param]," & _
         " a.[ParamGUID], a.[ParamDN], '', a.[IPAddress] from lfAlerts a where a.[ID] = " & intID
 
-        rs.Open(strRecConnection, rsdel)
+        rs.Open(strRecConnection, cnAlert)
         If Not rs.BOF And Not rs.EOF Then
             For intCurrentField = 0 To 18
                 If intCurrentField <> 12 And intCurrentField <> 13 And intCurrentField <> 17 Then
@@ -154,7 +154,7 @@ Partial Public Class lfController
 
         strRecConnection2 = strSQLFields & strRecConnection2 & strGUID & strSortOrder
 
-        rs.Open(strRecConnection2, rsdel)
+        rs.Open(strRecConnection2, cnAlert)
 
 
         Do While Not rs.EOF And Not rs.BOF
@@ -201,7 +201,7 @@ Partial Public Class lfController
 
         If strFullDetail = "" Then
 
-            rs.Open("update lfAlerts set LastRun = GETDATE(),NextRun = '" & DateAdd("n", intSuppression, Now) & "',LastProcessed = " & lngLastLogonID & " where ID = " & intID, rsdel)
+            rs.Open("update lfAlerts set LastRun = GETDATE(),NextRun = '" & DateAdd("n", intSuppression, Now) & "',LastProcessed = " & lngLastLogonID & " where ID = " & intID, cnAlert)
 
         Else
 
@@ -249,14 +249,14 @@ Partial Public Class lfController
                 End Try
 
             End If
-            rs.Open("update lfAlerts set LastRun = GETDATE(),NextRun = '" & DateAdd("n", intSuppression, Now) & "',LastProcessed = " & lngLastLogonID & " where ID = " & intID, rsdel)
+            rs.Open("update lfAlerts set LastRun = GETDATE(),NextRun = '" & DateAdd("n", intSuppression, Now) & "',LastProcessed = " & lngLastLogonID & " where ID = " & intID, cnAlert)
 
         End If
         rs = Nothing
 
         Finally
-        rsdel.Close()
-        rsdel = Nothing
+        cnAlert.Close()
+        cnAlert = Nothing
         End Try
 
     End Function
