@@ -170,14 +170,16 @@ Public Class ControllerTests
     <Fact>
     Public Sub EventAlertsRaiseMessagesAndMails()
         Host.AddAlert("No address", 1, "EMail = null")
-        Host.AddAlert("Directory watch", 1, "Target = 'watched', LogCount = 101")
+        Host.AddAlert("Directory watch", 1, "Target = 'watched'")
+        Host.AddAlert("Busy directory", 1, "Target = 'busy', LogCount = 101")
         Host.AddAlert("Logon watch", 2, "IPAddress = '10.9.9.9'")
         Host.AddAlert("Event log watch", 5, "Client = 'jack', ClientDomain = 'EXAMPLE'")
         Host.AddAlert("Syslog watch", 6, "Target = 'fw2', ClientDNCE = '4', TargetDNCE = '2'")
         Host.AddAlert("File watch", 3, "EventID = '4663'")
         Host.AddAlert("SQL watch", 4, "Description = 'Login'")
+        Host.LogRow("lfEvents", 0.01, "watched")
         For i As Integer = 1 To 101
-            Host.LogRow("lfEvents", 0.01, "watched")
+            Host.LogRow("lfEvents", 0.01, "busy")
         Next
         Host.LogRow("lfEvents", 0.01, "ignored")
         Host.LogRow("lfEvents", 0.01, "share1", eventID:=4663)
@@ -194,7 +196,8 @@ Public Class ControllerTests
 
         ControllerHost.Pass(ControllerHost.NewService())
 
-        For Each alert As String() In {New String() {"Directory watch", "Target: EXAMPLE\watched", "ignored"}, New String() {"Logon watch", "henry", "ivan"},
+        For Each alert As String() In {New String() {"Directory watch", "Target: EXAMPLE\watched", "ignored"}, New String() {"Busy directory", "Target: EXAMPLE\busy", "watched"},
+                                       New String() {"Logon watch", "henry", "ivan"},
                                        New String() {"Event log watch", "bad password for jack", "kim"}, New String() {"Syslog watch", "link down on fw2", "fw3"},
                                        New String() {"File watch", "share1", "watched"}, New String() {"SQL watch", "Description: SQL Tracking Login", "Logout"}}
             Dim text As String = CStr(Host.Execute("select Message from lfEvents.lfMessages where Subject = @p0", "Alert Triggered: " & alert(0)))
