@@ -199,11 +199,9 @@ skipAdvanced:
         End If
 
         rs = Nothing
-        Catch
+        Finally
             If mC.State <> 0 Then mC.Close()
-            Throw
         End Try
-        mC.Close()
         mC = Nothing
 
         ' Always returns Nothing.
