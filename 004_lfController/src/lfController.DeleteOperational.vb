@@ -286,7 +286,7 @@ Partial Public Class lfController
                     ' Rows referenced only by this batch are removed and the others are lowered by
                     ' their count in this batch. This must happen before the message delete, which
                     ' checks lfHashSyslog2.
-                    rsDel.Open("Delete from lfHashSyslog2 where Number <= (select count(*) from lfSyslog s where s.Message = lfHashSyslog2.ID and s.ID < " & lngDelA & " and s.TimeGenerated < GETUTCDATE() - " & intDays & ") and ID IN (select Message from lfSyslog where ID < " & lngDelA & " and TimeGenerated < GETUTCDATE() - " & intDays & ")", conDel)
+                    rsDel.Open("Delete from lfHashSyslog2 where Number >= 1 and Number <= (select count(*) from lfSyslog s where s.Message = lfHashSyslog2.ID and s.ID < " & lngDelA & " and s.TimeGenerated < GETUTCDATE() - " & intDays & ") and ID IN (select Message from lfSyslog where ID < " & lngDelA & " and TimeGenerated < GETUTCDATE() - " & intDays & ")", conDel)
                     rsDel.Open("Update lfHashSyslog2 set Number = Number - (select count(*) from lfSyslog s where s.Message = lfHashSyslog2.ID and s.ID < " & lngDelA & " and s.TimeGenerated < GETUTCDATE() - " & intDays & ") where Number > 1 and ID IN (select Message from lfSyslog where ID < " & lngDelA & " and TimeGenerated < GETUTCDATE() - " & intDays & ")", conDel)
                     ' Only deletes messages whose ID no longer appears in lfHashSyslog2, that is,
                     ' messages with no remaining references.
