@@ -382,14 +382,15 @@ namespace SolvoTro.IxsaVex.Charting
           anglePercentOfCircle -= degreesToFloat;
         }
 
-        float directionSign = -1.0f;
+        float directionSign = 1.0f;
         if (RotationDirection.CounterClockwise == this.propRotationDirection) 
         {
-          directionSign = 1.0f;
+          directionSign = -1.0f;
         }
 
-        // For Right start and counter-clockwise with angle π/2, the modifiers are (0, 1).
-        // Clockwise gives (0, -1). The caller multiplies these by a radius and adds the origin.
+        // For Right start and counter-clockwise with angle π/2, the modifiers are (0, -1): up on
+        // the screen, whose Y grows downward. Clockwise gives (0, 1). The caller multiplies these
+        // by a radius and adds the origin.
         xPointModifier = (float) (System.Math.Cos(anglePercentOfCircle));        
         yPointModifier = (float) (directionSign * System.Math.Sin(anglePercentOfCircle));
       } 
@@ -444,13 +445,9 @@ namespace SolvoTro.IxsaVex.Charting
         double xAngle = System.Math.Acos(degreeX);
         double yAngle = System.Math.Asin(degreeY);
 
-        // In radian mode the revolution is converted to its degree-equivalent count. The rest of
-        // this method works in that scale.
+        // Values are in the units of DegreesPerRevolution in both angular units, as in
+        // TransformPoint, so the rest of this method works in that scale.
         double totalAngleInDegrees = this.propDegreesPerRevolution;
-        if (AngularUnits.Radians == this.AngularUnits) 
-        {
-          totalAngleInDegrees = totalAngleInDegrees * (180 / System.Math.PI);
-        }
                 
         //modify the radians to degrees        
         double radiansToDegreesFactor = totalAngleInDegrees / (2 * System.Math.PI);
@@ -559,7 +556,7 @@ namespace SolvoTro.IxsaVex.Charting
           {
             if (QUAD_1 == quadrant) 
             {
-              val = this.activeMinValue + startDegrees + totalDegreesInAngle + xAngle;
+              val = this.activeMinValue - startDegrees + totalDegreesInAngle + xAngle;
             } 
             else if (QUAD_2 == quadrant)
             {
@@ -693,9 +690,9 @@ namespace SolvoTro.IxsaVex.Charting
             }
           }
 
-          // Counter-clockwise is obtained by mirroring inside the active range. With min 0 and max
-          // 360, a clockwise value of 90 becomes 270.
-          if (RotationDirection.CounterClockwise == this.propRotationDirection) 
+          // Clockwise is obtained by mirroring inside the active range. With min 0 and max 360, a
+          // counter-clockwise value of 90 becomes 270.
+          if (RotationDirection.Clockwise == this.propRotationDirection) 
           {
             val = this.activeMaxValue + this.activeMinValue - val;
           }
@@ -724,8 +721,8 @@ namespace SolvoTro.IxsaVex.Charting
         //get new axis visual to handle clipping for axis
         using (GraphicsPath path = new GraphicsPath()) 
         {       
-          // The axis visual is clipped to an ellipse grown by hitTestOffset on every side, so the
-          // area near the circle edge belongs to the axis.
+          // The axis visual is clipped to a ring hitTestOffset wide on each side of the circle, so
+          // the area near the circle edge belongs to the axis.
           Rectangle outerRect = new Rectangle(worldExtent.Location, worldExtent.Size);
           outerRect.Inflate(this.hitTestOffset, this.hitTestOffset);
           path.AddEllipse(outerRect);    
@@ -736,10 +733,10 @@ namespace SolvoTro.IxsaVex.Charting
           path.Reset();
 
           Rectangle innerRect = new Rectangle(worldExtent.Location, worldExtent.Size);
-          outerRect.Inflate(-1 * this.hitTestOffset, -1*this.hitTestOffset);
+          innerRect.Inflate(-1 * this.hitTestOffset, -1*this.hitTestOffset);
           path.AddEllipse(innerRect);
           Region adjustClipRegion = new Region(path);
-          clipRegion.Intersect(adjustClipRegion);
+          clipRegion.Exclude(adjustClipRegion);
 
           AxisVisual2DAngular axisVisual = new AxisVisual2DAngular(this, worldExtent, clipRegion);
           visualAxisList.Add(axisVisual);
