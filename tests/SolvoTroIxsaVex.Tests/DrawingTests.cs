@@ -183,6 +183,28 @@ namespace SolvoTroIxsaVex.Tests
 		}
 
 		[Fact]
+		public void APolarPointReadsBackAsTheAngleDrawnThere()
+		{
+			Chart chart = NewChart(ChartType.Polar2D, Values(Values(SeriesComponent.Angle, 0, 90, 200), SeriesComponent.Radius, 4, 8, 6));
+			AxisAngular axis = chart.Grid.AxisAngular;
+			Render(chart).Dispose();
+			// counter-clockwise: 90 is above the centre
+			Assert.True(axis.TransformPointOnAxis(90, 0).Y < axis.GetCenterPoint().Y - 50);
+			axis.StartPosition = PolarAxisPositionType.Top;
+			Render(chart).Dispose();
+			Assert.InRange(axis.TransformToValue(Point.Round(axis.TransformPointOnAxis(300, 0))), 298, 302);
+			axis.StartPosition = PolarAxisPositionType.UseStartAngle;
+			axis.StartAngle = 60;
+			Render(chart).Dispose();
+			Assert.InRange(axis.TransformToValue(Point.Round(axis.TransformPointOnAxis(30, 0))), 28, 32);
+			axis.StartPosition = PolarAxisPositionType.Top;
+			axis.AngularUnits = AngularUnits.Radians;
+			axis.DegreesPerRevolution = (float)(2 * Math.PI);
+			Render(chart).Dispose();
+			Assert.InRange(axis.TransformToValue(Point.Round(axis.TransformPointOnAxis(5.5, 0))), 5.45, 5.55);
+		}
+
+		[Fact]
 		public void PieSlicesTakeTheirShareOfTheCircle()
 		{
 			double[] values = { 10, 20, 30, 40 };
@@ -322,6 +344,10 @@ namespace SolvoTroIxsaVex.Tests
 							Assert.True(c.R % 51 == 0 && c.G % 51 == 0 && c.B % 51 == 0, c.ToString());
 						}
 				}
+
+				// an animated GIF that cannot be written says so
+				chart.AnimatedGif.FrameList.Add(Render(chart));
+				Assert.Throws<DirectoryNotFoundException>(() => chart.AnimatedGif.ExportAnimatedGif(Path.Combine(dir, "missing", "chart.gif")));
 			}
 			finally
 			{

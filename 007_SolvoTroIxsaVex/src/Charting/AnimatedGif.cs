@@ -94,8 +94,8 @@ namespace SolvoTro.IxsaVex.Charting
 
         /// <summary>
         /// Joins the GIF output of each frame into one animated file. Frames are written in list
-        /// order and must all be Image objects. Any error is caught here and no exception reaches
-        /// the caller.
+        /// order and must all be Image objects. An error is passed on to the caller, so a failed
+        /// export is not taken for a written file.
         /// </summary>
         public void ExportAnimatedGif(string fileName)
         {
@@ -202,7 +202,7 @@ namespace SolvoTro.IxsaVex.Charting
             }
             catch (Exception ee)
             {
-
+                throw;
             }
         }
 	}
