@@ -498,10 +498,10 @@ namespace SolvoTro.IxsaVex.Charting
 					boundingrect.Height=tmp;
 				}
 				float size = GenerateFontSizeForRect(g,boundingrect,this.TextFormat.Font, this.Text);
-				// The new Font is built from properties of the disposed one; the order of these
-				// two lines reads FontFamily, Style and charset after Dispose.
-				this.TextFormat.Font.Dispose();
-				this.TextFormat.Font = new Font(this.TextFormat.Font.FontFamily, size, this.TextFormat.Font.Style, GraphicsUnit.Pixel, this.TextFormat.Font.GdiCharSet, this.TextFormat.Font.GdiVerticalFont);
+				// The new Font is built from the old one's properties before the old one is disposed.
+				Font oldFont = this.TextFormat.Font;
+				this.TextFormat.Font = new Font(oldFont.FontFamily, size, oldFont.Style, GraphicsUnit.Pixel, oldFont.GdiCharSet, oldFont.GdiVerticalFont);
+				oldFont.Dispose();
 				generateNewFontSize = false;
 			}
 		}
