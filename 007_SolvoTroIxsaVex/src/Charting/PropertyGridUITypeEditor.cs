@@ -47,13 +47,13 @@ namespace SolvoTro.IxsaVex.Charting
 						f.propertyGrid1.SelectedObject = pValue;
 						f.context = pContext;
 						// The grid edits pValue in place, so Changing is raised before the dialog
-						// opens. Changed follows only when it returns OK.
+						// opens, and Changed follows however it closes.
 						pContext.OnComponentChanging();
 						if (f.ShowDialog() == DialogResult.OK)
 						{
 							pValue = f.propertyGrid1.SelectedObject;
-							pContext.OnComponentChanged();
 						}
+						pContext.OnComponentChanged();
 					}
 				}
 				finally
