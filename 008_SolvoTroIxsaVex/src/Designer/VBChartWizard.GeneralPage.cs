@@ -334,14 +334,12 @@ namespace SolvoTro.IxsaVex.Designer
 			// Template Option
 			cboTemplates.Items.Clear();
 			RegistryKey localMachine = Registry.LocalMachine;
-			// CreateSubKey under LocalMachine opens the key, or creates it if it is missing, and
-			// needs write access to HKLM; without that access it throws. This call is outside the
-			// try blocks.
-			RegistryKey wizardRegKey = localMachine.CreateSubKey(WIZARD_REGKEY_TEMPLATES);
+			// The key is only read, so it is opened read-only; it is null when it is missing.
+			RegistryKey wizardRegKey = localMachine.OpenSubKey(WIZARD_REGKEY_TEMPLATES);
 
-			// Without a templateDirectory value, the template list stays empty and no "None" entry
-			// is added.
-			if (wizardRegKey.GetValue("templateDirectory") != null)
+			// Without the key or its templateDirectory value, the template list stays empty and no
+			// "None" entry is added.
+			if (wizardRegKey != null && wizardRegKey.GetValue("templateDirectory") != null)
 			{
 				// Set the default file path
 				string filePath = Path.GetFullPath(Convert.ToString(wizardRegKey.GetValue("templateDirectory")));

@@ -110,9 +110,9 @@ namespace SolvoTro.IxsaVex.Designer
 				{
 					
 					RegistryKey rk = Registry.LocalMachine;
-					// CreateSubKey opens the key or creates it. If that throws, the outer catch
-					// leaves the chart unchanged.
-					RegistryKey key = rk.CreateSubKey(WIZARD_REGKEY_TEMPLATES);
+					// The key is opened for reading only. If it is missing or that throws, the outer
+					// catch leaves the chart unchanged.
+					RegistryKey key = rk.OpenSubKey(WIZARD_REGKEY_TEMPLATES);
 					// The template path is the registry directory, then "//", then the item text,
 					// then ".xml". For example, directory "C:\T" and item "Default" give
 					// "C:\T//Default.xml", which GetFullPath normalises.
@@ -551,7 +551,7 @@ namespace SolvoTro.IxsaVex.Designer
 					{
 					
 						RegistryKey rk = Registry.LocalMachine;
-						RegistryKey key = rk.CreateSubKey(WIZARD_REGKEY_TEMPLATES);
+						RegistryKey key = rk.OpenSubKey(WIZARD_REGKEY_TEMPLATES);
 						// The path is built the same way as in cboTemplates_SelectedIndexChanged.
 						string file = Path.GetFullPath(key.GetValue("templateDirectory") +"//"+ cboTemplates.SelectedItem.ToString()+".xml");
 						TemplateFlags flags = new TemplateFlags();
