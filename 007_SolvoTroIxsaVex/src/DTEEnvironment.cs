@@ -187,7 +187,7 @@ namespace SolvoTro.IxsaVex
 					if(nIndex >= 0)
 					{
 						string subfolders = string.Empty;
-						if(activeDocument.Path.Length > nIndex)
+						if(activeDocument.Path.Length > nIndex + prop_FullPath.Length)
 							subfolders = activeDocument.Path.Substring(nIndex + prop_FullPath.Length + 1);
 						
 						bool bFound = false;
