@@ -45,10 +45,9 @@ Partial Public Class lfController
 
     End Function
     ''' <summary>
-    ''' Returns the matching agent ID, or 0 when none is found. The ID is narrowed to Short, so an
-    ''' ID above 32767 throws OverflowException.
+    ''' Returns the matching agent ID, or 0 when none is found.
     ''' </summary>
-    Private Function AgentExists(ByVal intID As Integer) As Short
+    Private Function AgentExists(ByVal intID As Integer) As Integer
         Dim strSQL As Object
         Dim Conn2 As Object
         Conn2 = CreateObject("ADODB.Connection")
