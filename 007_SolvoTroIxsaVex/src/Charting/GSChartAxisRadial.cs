@@ -393,7 +393,8 @@ namespace SolvoTro.IxsaVex.Charting
 				// The hit area spans the line from p1 to p2, in either direction, widened by the hit
 				// test offset on each side. Any exception thrown while building the visuals is
 				// swallowed, and the list is left unchanged.
-				RectangleF area = RectangleF.FromLTRB(Math.Min(p1.X, p2.X) - GetHitTestOffset(), Math.Min(p1.Y, p2.Y) - GetHitTestOffset(), Math.Max(p1.X, p2.X) + GetHitTestOffset(), Math.Max(p1.Y, p2.Y) + GetHitTestOffset());
+				RectangleF area = RectangleF.FromLTRB(Math.Min(p1.X, p2.X), Math.Min(p1.Y, p2.Y), Math.Max(p1.X, p2.X), Math.Max(p1.Y, p2.Y));
+				area.Inflate(GetHitTestOffset(), GetHitTestOffset());
 				AxisVisual2DRadial visualAxis = new AxisVisual2DRadial(this, p1, p2, area);
 			
 				visualAxisList.Add(visualAxis);	
