@@ -37,8 +37,8 @@ Public Class dorveLia
     Dim strHash, strVersion, strServer As String
     ''' <summary>
     ''' intDSNGetErr is 1 when the last setup pass failed a read, 2 when every read succeeded, and 0
-    ''' only while a pass is running. intFlag becomes 1 once the listener has been started and never
-    ''' resets.
+    ''' only while a pass is running. intFlag becomes 1 once the 4.5 upgrade has run and 2 once the
+    ''' listener has been started, and never resets.
     ''' </summary>
     Dim intDSNGetErr As Int16, intFlag As Int16
     ''' <summary>
@@ -349,22 +349,22 @@ Public Class dorveLia
             End If
         End If
 
-        ' The schema update and the listener start run once per process. They wait for a setup
-        ' pass that loaded both connection strings and the license and registered the agent
-        ' without an insert error.
+        ' The schema update runs once per process, and the listener starts once after it. Both
+        ' wait for a setup pass that loaded both connection strings and the license and
+        ' registered the agent without an insert error.
         If intFlag = 0 Then
             ' On ticks that skip the setup block, intFlag6 and intDSNGetErr keep the values from
             ' the last setup pass.
             If intFlag6 = 0 And intDSNGetErr = 2 Then
                 'Update 4.5 variables
                 Update4dot5()
-                ' The port comes from the SyslogPort registry value, or 514 when the key is
-                ' missing.
-                StartListener(GetPort())
-                ' Set after both calls, so neither runs again in this process.
+                ' Set after the upgrade, so it does not run again in this process.
                 intFlag = 1
             End If
         End If
+        ' The port comes from the SyslogPort registry value, or 514 when the key is missing. A port
+        ' that fails to bind is logged, and the next pass tries again.
+        If intFlag = 1 AndAlso StartListener(GetPort()) Then intFlag = 2
         On Error GoTo 0
 
         ' The COM objects dropped during this pass are only released once their wrappers are
@@ -381,8 +381,8 @@ Public Class dorveLia
     Private Shared thdUdp As Thread
     Private Shared UDP_Listener As System.Net.Sockets.UdpClient
     ''' <summary>
-    ''' Binds the port and starts the receive thread. A bind failure, such as the port already being
-    ''' in use, is caught and no thread starts. The return value is never set, so it stays False.
+    ''' Binds the port and starts the receive thread, and returns True. A bind failure, such as the
+    ''' port already being in use, is logged and no thread starts.
     ''' </summary>
     Private Function UDP_Listen(ByVal Port As Integer) As Boolean
         Try
@@ -396,8 +396,10 @@ Public Class dorveLia
             thdUdp = New Thread(New ThreadStart(AddressOf GetUDPData))
             thdUdp.Name = "thdUdp"
             thdUdp.Start()
+            Return True
 
         Catch exc As Exception
+            WriteAppLog("Listening for syslog on port " & Port & " failed: " & exc.Message)
         End Try
     End Function
 
@@ -596,7 +598,7 @@ Public Class dorveLia
     End Function
 
     Private Function StartListener(ByVal intPort As Integer)
-        UDP_Listen(intPort)
+        Return UDP_Listen(intPort)
     End Function
 
     ''' <summary>

@@ -50,6 +50,25 @@ Public Class DorveLiaTests
         Assert.True(DirectCast(SharedField(service, "thdUdp"), Thread).Join(5000), "listener still running")
     End Sub
 
+    <Fact>
+    Public Sub APortInUseIsTriedAgainOnTheNextPass()
+        Dim port As Integer = FreePort()
+        Db.WriteSettings(port)
+        Dim service As New Global.dorveLia.dorveLia()
+        ' Mono's sockets share a port through SO_REUSEADDR, so the holder binds without it.
+        Dim holder As New UdpClient()
+        holder.Client.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.ReuseAddress, False)
+        holder.Client.Bind(New IPEndPoint(IPAddress.Any, port))
+        ServiceDatabase.Invoke(service, "tmrMain_Elapsed", Nothing, Nothing)
+        holder.Close()
+        ServiceDatabase.Invoke(service, "tmrMain_Elapsed", Nothing, Nothing)
+        Try
+            Assert.Equal(port, CType(DirectCast(SharedField(service, "UDP_Listener"), UdpClient).Client.LocalEndPoint, IPEndPoint).Port)
+        Finally
+            ServiceDatabase.Invoke(service, "OnStop")
+        End Try
+    End Sub
+
     Private Shared Function SharedField(ByVal service As Object, ByVal name As String) As Object
         Return service.GetType().GetField(name, Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic).GetValue(Nothing)
     End Function
