@@ -168,7 +168,12 @@ namespace SolvoTroIxsaVex.Tests
 		public void XmlPropertiesRoundTripAndDefaultsAreLeftOut()
 		{
 			Chart source = StyledChart();
+			source.Grid.AxisXList.Add(new AxisX());
+			source.Grid.AxisXList.Add(new AxisX());
 			string xml = Properties(source);
+			// an axis entry of an unknown type is passed over, and the one after it still loads
+			string axisType = "<axisType>SolvoTro.IxsaVex.Charting.AxisX</axisType>";
+			xml = xml.Substring(0, xml.IndexOf(axisType)) + "<axisType>NoSuchAxis</axisType>" + xml.Substring(xml.IndexOf(axisType) + axisType.Length);
 			MemoryStream changedOnly = new MemoryStream();
 			source.WriteChartProperties(changedOnly, new TemplateFlags());
 			Assert.DoesNotContain("<mapToYPrime>", Encoding.UTF8.GetString(changedOnly.ToArray()));
@@ -182,6 +187,7 @@ namespace SolvoTroIxsaVex.Tests
 			Assert.Equal(LegendBoxMode.BoxesOn, copy.Legend.BoxMode);
 			Assert.Equal(PaletteType.Ocean, copy.SeriesDefaults.PaletteType);
 			Assert.Equal(Color.FromArgb(10, 20, 30), copy.SeriesDefaults.MarkerColorList.GetColor(0));
+			Assert.Single(copy.Grid.AxisXList);
 			// a second round trip gives the same XML
 			string again = Properties(copy);
 			Chart third = NewChart();

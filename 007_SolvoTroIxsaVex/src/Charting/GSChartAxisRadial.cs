@@ -1243,13 +1243,20 @@ namespace SolvoTro.IxsaVex.Charting
 				{
 					AxisBase axis = null;
 
-					string axisType = XmlHelper.ReadElementString(axisList[i], "axisType");
-					Assembly asmb = Assembly.GetExecutingAssembly();
-					// The type is looked up only in this assembly, and an unknown name throws.
-					// Because the catch wraps the whole loop, one bad entry stops all the entries
-					// that follow it.
-					Type ty = asmb.GetType(axisType, true);
-					axis = (AxisBase)Activator.CreateInstance(ty);
+					try
+					{
+						string axisType = XmlHelper.ReadElementString(axisList[i], "axisType");
+						Assembly asmb = Assembly.GetExecutingAssembly();
+						// The type is looked up only in this assembly, and an unknown name throws.
+						Type ty = asmb.GetType(axisType, true);
+						axis = (AxisBase)Activator.CreateInstance(ty);
+					}
+					catch (Exception)
+					{
+						// An entry whose type is unknown or not an axis is skipped, and the entries
+						// that follow it still load.
+						continue;
+					}
 
 					if(axis != null)
 					{
