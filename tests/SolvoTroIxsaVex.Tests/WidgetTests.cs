@@ -188,6 +188,9 @@ namespace SolvoTroIxsaVex.Tests
 			Thermometer thermometer = new Thermometer();
 			thermometer.Value = 37.5;
 			thermometer.ThermometerOffset = 4;
+			// properties left null are written empty, and the ones after them are not lost
+			thermometer.DeviceName = thermometer.TooltipText = thermometer.ImageMapUrl = thermometer.ImageMapExtraString = null;
+			thermometer.ScaleLabelFormatMask = thermometer.BorderLabelName = thermometer.LabelFormatMask = null;
 			widget.DeviceList.Add(thermometer);
 			Meter meter = new Meter();
 			meter.NeedleList.Add(new MeterNeedle());

@@ -736,10 +736,10 @@ namespace SolvoTro.IxsaVex.Charting
 				// Optional elements are skipped when the helper reports a default value under
 				// these flags; the reader only assigns properties whose elements exist.
 				if (!XmlHelper.IgnoreDefaultValue(flags, this, "ImageMapExtraString"))
-					XmlHelper.WriteElementString(doc, element, "imageMapExtraString", this.ImageMapExtraString.ToString());
+					XmlHelper.WriteElementString(doc, element, "imageMapExtraString", this.ImageMapExtraString);
 
 				if (!XmlHelper.IgnoreDefaultValue(flags, this, "ImageMapUrl"))
-					XmlHelper.WriteElementString(doc, element, "imageMapUrl", this.ImageMapUrl.ToString());
+					XmlHelper.WriteElementString(doc, element, "imageMapUrl", this.ImageMapUrl);
 
 				if (!XmlHelper.IgnoreDefaultValue(flags, this, "IsMovable"))
 					XmlHelper.WriteElementString(doc, element, "isMovable", this.IsMovable.ToString());

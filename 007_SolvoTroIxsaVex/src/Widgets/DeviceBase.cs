@@ -308,7 +308,7 @@ namespace SolvoTro.IxsaVex.Widgets
 
                 if (XmlHelper.IgnoreDefaultValue(flags, this, "DeviceName") == false) {
                     XmlHelper.WriteElementString(doc, element, "deviceName", 
-                        DeviceName.ToString());
+                        DeviceName);
                 }
                 if (XmlHelper.IgnoreDefaultValue(flags, this, "MarginLeft") == false) {
                     XmlHelper.WriteElementString(doc, element, "marginLeft", 
@@ -328,7 +328,7 @@ namespace SolvoTro.IxsaVex.Widgets
                 }
                 if (XmlHelper.IgnoreDefaultValue(flags, this, "TooltipText") == false) {
                     XmlHelper.WriteElementString(doc, element, "tooltipText",
-                        TooltipText.ToString());
+                        TooltipText);
                 }
                 //borderLabelList
                 XmlElement borderLabelListElement = 

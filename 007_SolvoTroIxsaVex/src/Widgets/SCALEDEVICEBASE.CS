@@ -437,7 +437,7 @@ namespace SolvoTro.IxsaVex.Widgets
 					XmlHelper.WriteElementString(doc, element, "scaleLabelOffset", ScaleLabelOffset.ToString());
 			
 				if(!XmlHelper.IgnoreDefaultValue(flags, this, "ScaleLabelFormatMask")) 
-					XmlHelper.WriteElementString(doc, element, "scaleLabelFormatMask", ScaleLabelFormatMask.ToString());
+					XmlHelper.WriteElementString(doc, element, "scaleLabelFormatMask", ScaleLabelFormatMask);
 
 				if(!XmlHelper.IgnoreDefaultValue(flags, this, "ScaleLabelsOn")) 
 					XmlHelper.WriteElementString(doc, element, "scaleLabelsOn", ScaleLabelsOn.ToString());

@@ -328,11 +328,11 @@ namespace SolvoTro.IxsaVex.Widgets
                 }
                 if (!Charting.XmlHelper.IgnoreDefaultValue(flags, this, "BorderLabelName"))
                 {
-                    Charting.XmlHelper.WriteElementString(doc, element, "borderLabelName", BorderLabelName.ToString());
+                    Charting.XmlHelper.WriteElementString(doc, element, "borderLabelName", BorderLabelName);
                 }
                 if (!Charting.XmlHelper.IgnoreDefaultValue(flags, this, "LabelFormatMask"))
                 {
-                    Charting.XmlHelper.WriteElementString(doc, element, "labelFormatMask", LabelFormatMask.ToString());
+                    Charting.XmlHelper.WriteElementString(doc, element, "labelFormatMask", LabelFormatMask);
                 }
                 if (!Charting.XmlHelper.IgnoreDefaultValue(flags, this, "Value"))
                 {
